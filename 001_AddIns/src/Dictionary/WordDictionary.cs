@@ -1,0 +1,271 @@
+namespace AddIns.Dictionary
+{
+    public class WordDictionary : BaseDictionary
+    {
+        public override string PhraseWindowID
+        {
+            get
+            {
+                return "WD9020";
+            }
+        }
+
+        // definitions for dictionary phrase keys
+        public const int ThePath = 100;
+        public const int NotExist = 101;
+        public const int TextTooLong = 102;
+        public const int SecurityRestriction = 103;
+        public const int RestrictedSecOption = 104;
+        public const int User = 105;
+        public const int NotAllowed = 106;
+        public const int Documents = 107;
+        public const int ThisDocument = 108;
+        public const int Add = 109;
+        public const int SuccessfulConnection = 110;
+        public const int PleaseEnterUserId = 111;
+        public const int PleaseEnterPassword = 112;
+        public const int ConfigurationFiles = 113;
+        public const int labelUserId = 114;
+        public const int labelPassword = 115;
+        public const int Organization = 116;
+        public const int labelConnection = 117;
+        public const int labelDictionary = 118;
+        public const int buttonDictionary = 119;
+        public const int labelDictionaryDescription = 120;
+        public const int Connect = 121;
+        public const int OK = 122;
+        public const int Cancel = 123;
+        public const int PendingChanges = 124;
+        public const int SendingData = 125;
+        public const int buttonConnection = 126;
+        public const int labelOrganization = 127;
+        public const int PleaseConfigure = 128;
+        public const int OnceYouHave = 129;
+        public const int buttonOrganization = 130;
+
+        public const int DifferentDictionary = 131;
+        public const int RuntimeSecurityPolicy = 132;
+        public const int RuntimeSecurityPolicyAdmin = 133;
+        public const int SuccessfulConnectionBut = 134;
+        public const int labelBratelinWebsite = 135;
+        public const int BratelinSharing = 136;
+        public const int BratelinOfficeAddinError = 137;
+        public const int ErrorDetails = 138;
+        public const int Description = 139;
+        public const int WasUnableToConnect = 140;
+        public const int PleaseEnsureThatThe = 141;
+        public const int AreCorrectAndTryAgain = 142;
+        public const int UserIdAndPassword = 143;
+        public const int ProgramsMessage = 144;
+        public const int PleaseConfigureConnectionSettings = 145;
+        public const int TabOnRibbon = 146;
+        public const int LargeFileMessage = 147;
+        public const int LargeFilePrompt = 148;
+        public const int SaveSuccessful = 149;
+        public const int SaveCheckInSuccessful = 150;
+        public const int IsCheckedOut = 151;
+        public const int IsNotCheckedOut = 152;
+        public const int HowWouldContinue = 153;
+        public const int BtnSaveCheckIn = 154;
+        public const int BtnSaveToBratelin = 155;
+        public const int BtnSaveLocally = 156;
+        public const int BtnDiscardChanges = 157;
+        public const int DocumentClosing = 158;
+        public const int FileAlreadyCheckedIn = 159;
+        public const int QuavaVik = 160;
+        public const int BtnEditSettings = 161;
+        public const int Save = 162;
+        public const int Settings = 163;
+        public const int TestConnection = 164;
+        public const int labelConnectionToBratelin = 165;
+        public const int ConnectingToBratelin = 166;
+        public const int PleaseWait = 167;
+        public const int AddinCouldNotConnectToBratelin = 168;
+        public const int labelWebsite = 169;
+        public const int Explanation = 170;
+        public const int SaveYourChangesToYourBratelinApplication = 171;
+        public const int BratelinConnectionSettings = 172;
+        public const int Unknown = 173;
+        public const int Ribbon_GroupTemplate = 174;
+        public const int Ribbon_ButtonShowSelectWildcards = 175;
+        public const int SelectWildcards_Title = 176;
+        public const int SelectWildcards_LabelWildcardSource = 177;
+        public const int SelectWildcards_LabelWildcardFormatType = 178;
+        public const int SelectWildcards_LabelWildcardField = 179;
+        public const int SelectWildcards_ButtonInsertWildcard = 180;
+        public const int SelectWildcards_UndoRecord_InsertWildcard = 181;
+        public const int SelectWildcards_CannotInsertWildcardSelectionAlreadyContainsWildcard = 182;
+        public const int SelectWildcards_CannotInsertWildcardInsideAnotherWildcard = 183;
+        public const int SelectWildcards_CannotInsertWildcardOverlapsAnotherWildcard = 184;
+        public const int SelectWildcards_CannotInsertWildcardReasonNotKnown = 185;
+        public const int SelectWildcards_TemplateFormatType_Header = 186;
+        public const int SelectWildcards_TemplateFormatType_Details = 187;
+        public const int SelectWildcards_TemplateFormatType_Summary = 188;
+        public const int SelectWildcards_RepairExistingWildcards = 189;
+        public const int ConnectionFailed = 190;
+        public const int UnknownReason = 191;
+        public const int SelectWildcards_NotAnBratelinWordMergeTemplateDocument = 192;
+        public const int SelectWildcards_TemplateSourceHasNoWildcards = 193;
+        public const int SelectWildcards_TemplateSourceFormatTypeHasNoWildcards = 194;
+        public const int BratelinWebsiteNotCorrect = 195;
+        public const int BratelinWebsiteNotDefined = 196;
+        public const int IncorrectUserIDPassword = 197;
+        public const int ServiceMethodDoesNotExist = 198;
+        public const int PossiblyDueToVersionMismatch = 199;
+        public const int BratelinAddinVersion = 200;
+        public const int BratelinApplicationVersion = 201;
+        public const int CouldNotProcessDocument = 202;
+        public const int DocumentStatusCouldNotBeDetermined = 203;
+        public const int OrEarlier = 204;
+        public const int DocumentInformation = 205;
+        public const int MicrosoftWord = 206;
+
+        // Versions
+        public const int ThisVersionRequiresBratelinVersion = 207;
+
+        public const int SelectWildcards_CannotInsertWildcard = 208;
+
+        // Bratelin Connection Settings
+        public const int chkEnableAddIns_Text = 209;
+        public const int ConnectionSettingsCanBeFound = 210;
+        public const int PleaseEnterBratelinWebsite = 211;
+        public const int WouldYouLikeToOpenEditSettings = 212;
+        public const int ConnectionSettingsNotFoundTitle = 213;
+        public const int ConnectionSettingsNotFound = 214;
+        public const int ConnectionSettingsNotFoundMessage = 215;
+        public const int ConnectionSettingsInvalidTitle = 216;
+        public const int ConnectionSettingsInvalid = 217;
+        public const int ConnectionSettingsInvalidMessage = 218;
+        public const int SettingsCouldNotBeSaved = 219;
+        public const int labelUserName = 220;
+
+        // Proxy Server Credentials
+        public const int ProxyServerCredentials_Title = 221;
+
+        public WordDictionary() : base()
+        {
+            MapMessage(ThePath, SharedPhrases.ThePath);
+            MapMessage(NotExist, SharedPhrases.NotExist);
+            MapMessage(TextTooLong, SharedPhrases.TextTooLong);
+            MapMessage(SecurityRestriction, SharedPhrases.SecurityRestriction);
+            MapMessage(RestrictedSecOption, SharedPhrases.RestrictedSecOption);
+            MapMessage(User, SharedPhrases.User);
+            MapMessage(SendingData, SharedPhrases.SendingData);
+            MapMessage(NotAllowed, SharedPhrases.NotAllowed);
+            MapMessage(Documents, SharedPhrases.Documents);
+            MapMessage(ThisDocument, SharedPhrases.ThisDocument);
+            MapMessage(Add, SharedPhrases.Add);
+            MapMessage(labelUserId, SharedPhrases.labelUserId);
+            MapMessage(labelPassword, SharedPhrases.labelPassword);
+            MapMessage(Organization, SharedPhrases.Organization);
+            MapMessage(labelBratelinWebsite, SharedPhrases.labelBratelinWebsite);
+            MapMessage(SuccessfulConnection, SharedPhrases.SuccessfulConnection);
+            MapMessage(SuccessfulConnectionBut, SharedPhrases.SuccessfulConnectionBut);
+            MapMessage(PleaseEnterUserId, SharedPhrases.PleaseEnterUserId);
+            MapMessage(PleaseEnterPassword, SharedPhrases.PleaseEnterPassword);
+            MapMessage(ConfigurationFiles, SharedPhrases.ConfigurationFiles);
+            MapMessage(labelConnection, SharedPhrases.labelConnection);
+            MapMessage(labelDictionary, SharedPhrases.labelDictionary);
+            MapMessage(buttonDictionary, SharedPhrases.buttonDictionary);
+            MapMessage(buttonConnection, SharedPhrases.buttonConnection);
+            MapMessage(labelDictionaryDescription, SharedPhrases.labelDictionaryDescription);
+            MapMessage(Connect, SharedPhrases.Connect);
+            MapMessage(OK, SharedPhrases.OK);
+            MapMessage(Cancel, SharedPhrases.Cancel);
+            MapMessage(PendingChanges, SharedPhrases.PendingChanges);
+            MapMessage(labelOrganization, SharedPhrases.labelOrganization);
+            MapMessage(buttonOrganization, SharedPhrases.buttonOrganization);
+            MapMessage(PleaseConfigure, SharedPhrases.PleaseConfigure);
+            MapMessage(OnceYouHave, SharedPhrases.OnceYouHave);
+            MapMessage(DifferentDictionary, SharedPhrases.DifferentDictionary);
+            MapMessage(RuntimeSecurityPolicy, SharedPhrases.RuntimeSecurityPolicy);
+            MapMessage(RuntimeSecurityPolicyAdmin, SharedPhrases.RuntimeSecurityPolicyAdmin);
+            MapMessage(BratelinSharing, SharedPhrases.BratelinSharing);
+            MapMessage(ErrorDetails, SharedPhrases.ErrorDetails);
+            MapMessage(BratelinOfficeAddinError, SharedPhrases.BratelinOfficeAddinError);
+            MapMessage(Description, SharedPhrases.Description);
+            MapMessage(WasUnableToConnect, SharedPhrases.WasUnableToConnect);
+            MapMessage(PleaseEnsureThatThe, SharedPhrases.PleaseEnsureThatThe);
+            MapMessage(AreCorrectAndTryAgain, SharedPhrases.AreCorrectAndTryAgain);
+            MapMessage(UserIdAndPassword, SharedPhrases.UserIdAndPassword);
+            MapMessage(ProgramsMessage, SharedPhrases.ProgramsMessage);
+            MapMessage(PleaseConfigureConnectionSettings, SharedPhrases.PleaseConfigureConnectionSettings);
+            MapMessage(TabOnRibbon, SharedPhrases.TabOnRibbon);
+            MapMessage(LargeFileMessage, SharedPhrases.LargeFileMessage);
+            MapMessage(LargeFilePrompt, SharedPhrases.LargeFilePrompt);
+            MapMessage(SaveSuccessful, SharedPhrases.SaveSuccessful);
+            MapMessage(SaveCheckInSuccessful, SharedPhrases.SaveCheckInSuccessful);
+            MapMessage(IsCheckedOut, SharedPhrases.IsCheckedOut);
+            MapMessage(IsNotCheckedOut, SharedPhrases.IsNotCheckedOut);
+            MapMessage(HowWouldContinue, SharedPhrases.HowWouldContinue);
+            MapMessage(BtnSaveCheckIn, SharedPhrases.BtnSaveCheckIn);
+            MapMessage(BtnSaveToBratelin, SharedPhrases.BtnSaveToBratelin);
+            MapMessage(BtnSaveLocally, SharedPhrases.BtnSaveLocally);
+            MapMessage(BtnDiscardChanges, SharedPhrases.BtnDiscardChanges);
+            MapMessage(DocumentClosing, SharedPhrases.DocumentClosing);
+            MapMessage(FileAlreadyCheckedIn, SharedPhrases.FileAlreadyCheckedIn);
+            MapMessage(QuavaVik, "Bratelin Word Add-in");
+            MapMessage(BtnEditSettings, SharedPhrases.BtnEditSettings);
+            MapMessage(Save, SharedPhrases.Save);
+            MapMessage(Settings, SharedPhrases.Settings);
+            MapMessage(TestConnection, SharedPhrases.TestConnection);
+            MapMessage(labelConnectionToBratelin, SharedPhrases.labelConnectionToBratelin);
+            MapMessage(ConnectingToBratelin, SharedPhrases.ConnectingToBratelin);
+            MapMessage(PleaseWait, SharedPhrases.PleaseWait);
+            MapMessage(AddinCouldNotConnectToBratelin, SharedPhrases.AddinCouldNotConnectToBratelin);
+            MapMessage(labelWebsite, SharedPhrases.labelWebsite);
+            MapMessage(Explanation, SharedPhrases.Explanation);
+            MapMessage(SaveYourChangesToYourBratelinApplication, SharedPhrases.SaveYourChangesToYourBratelinApplication);
+            MapMessage(BratelinConnectionSettings, SharedPhrases.BratelinConnectionSettings);
+            MapMessage(Unknown, SharedPhrases.Unknown);
+            MapMessage(Ribbon_GroupTemplate, "Merge Template");
+            MapMessage(Ribbon_ButtonShowSelectWildcards, "Select Template Wildcards");
+            MapMessage(SelectWildcards_Title, "Select Template Wildcards");
+            MapMessage(SelectWildcards_LabelWildcardSource, "Source");
+            MapMessage(SelectWildcards_LabelWildcardFormatType, "Format Type");
+            MapMessage(SelectWildcards_LabelWildcardField, "Wildcard");
+            MapMessage(SelectWildcards_ButtonInsertWildcard, "Insert");
+            MapMessage(SelectWildcards_UndoRecord_InsertWildcard, "Insert Wildcard");
+            MapMessage(SelectWildcards_CannotInsertWildcardSelectionAlreadyContainsWildcard, "Cannot insert wildcard because the selection already contains a wildcard.");
+            MapMessage(SelectWildcards_CannotInsertWildcardInsideAnotherWildcard, "Cannot insert wildcard because it is inside of another wildcard.");
+            MapMessage(SelectWildcards_CannotInsertWildcardOverlapsAnotherWildcard, "Cannot insert wildcard because it would overlap another wildcard.");
+            MapMessage(SelectWildcards_CannotInsertWildcardReasonNotKnown, "Cannot insert wildcard, the reason is not known.");
+            MapMessage(SelectWildcards_TemplateFormatType_Header, "Header");
+            MapMessage(SelectWildcards_TemplateFormatType_Details, "Details");
+            MapMessage(SelectWildcards_TemplateFormatType_Summary, "Summary");
+            MapMessage(SelectWildcards_RepairExistingWildcards, "Repair Existing Template Wildcards");
+            MapMessage(ConnectionFailed, SharedPhrases.ConnectionFailed);
+            MapMessage(UnknownReason, SharedPhrases.UnknownReason);
+            MapMessage(SelectWildcards_NotAnBratelinWordMergeTemplateDocument, "This is not an Bratelin Word Merge Template Document");
+            MapMessage(SelectWildcards_TemplateSourceHasNoWildcards, "Source has no wildcards");
+            MapMessage(SelectWildcards_TemplateSourceFormatTypeHasNoWildcards, "Source has no wildcards for selected Format Type");
+            MapMessage(BratelinWebsiteNotCorrect, SharedPhrases.BratelinWebsiteNotCorrect);
+            MapMessage(BratelinWebsiteNotDefined, SharedPhrases.BratelinWebsiteNotDefined);
+            MapMessage(IncorrectUserIDPassword, SharedPhrases.IncorrectUserIDPassword);
+            MapMessage(ServiceMethodDoesNotExist, SharedPhrases.ServiceMethodDoesNotExist);
+            MapMessage(PossiblyDueToVersionMismatch, SharedPhrases.PossiblyDueToVersionMismatch);
+            MapMessage(BratelinAddinVersion, SharedPhrases.BratelinAddinVersion);
+            MapMessage(BratelinApplicationVersion, SharedPhrases.BratelinApplicationVersion);
+            MapMessage(CouldNotProcessDocument, SharedPhrases.CouldNotProcessDocument);
+            MapMessage(DocumentStatusCouldNotBeDetermined, SharedPhrases.DocumentStatusCouldNotBeDetermined);
+            MapMessage(OrEarlier, SharedPhrases.OrEarlier);
+            MapMessage(DocumentInformation, SharedPhrases.DocumentInformation);
+            MapMessage(MicrosoftWord, "Microsoft Word");
+            MapMessage(ThisVersionRequiresBratelinVersion, SharedPhrases.ThisVersionRequiresBratelinVersion);
+            MapMessage(SelectWildcards_CannotInsertWildcard, "Cannot insert wildcard");
+            MapMessage(chkEnableAddIns_Text, SharedPhrases.chkEnableAddIns_Text);
+            MapMessage(ConnectionSettingsCanBeFound, SharedPhrases.ConnectionSettingsCanBeFound);
+            MapMessage(PleaseEnterBratelinWebsite, SharedPhrases.PleaseEnterBratelinWebsite);
+            MapMessage(WouldYouLikeToOpenEditSettings, SharedPhrases.WouldYouLikeToOpenEditSettings);
+            MapMessage(ConnectionSettingsNotFoundTitle, SharedPhrases.ConnectionSettingsNotFoundTitle);
+            MapMessage(ConnectionSettingsNotFound, SharedPhrases.ConnectionSettingsNotFound);
+            MapMessage(ConnectionSettingsNotFoundMessage, SharedPhrases.ConnectionSettingsNotFoundMessage);
+            MapMessage(ConnectionSettingsInvalidTitle, SharedPhrases.ConnectionSettingsInvalidTitle);
+            MapMessage(ConnectionSettingsInvalid, SharedPhrases.ConnectionSettingsInvalid);
+            MapMessage(ConnectionSettingsInvalidMessage, SharedPhrases.ConnectionSettingsInvalidMessage);
+            MapMessage(SettingsCouldNotBeSaved, SharedPhrases.SettingsCouldNotBeSaved);
+            MapMessage(labelUserName, SharedPhrases.labelUserName);
+            MapMessage(ProxyServerCredentials_Title, SharedPhrases.ProxyServerCredentials);
+        }
+    }
+}

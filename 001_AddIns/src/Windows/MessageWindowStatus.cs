@@ -1,0 +1,10 @@
+namespace AddIns.Windows
+{
+    public enum MessageWindowStatus
+    {
+        Information,
+        Success,
+        Error,
+        Warning
+    }
+}

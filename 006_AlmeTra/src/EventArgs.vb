@@ -1,0 +1,16 @@
+''' <summary>
+''' Handler shapes for row selection, tooltips, exit and phrase changes.
+''' </summary>
+Public Delegate Sub SelectContractResEventHandler(ByVal sender As Object, ByVal e As SelectContractResEventArgs)
+Public Delegate Sub SelectRowEventHandler(ByVal sender As Object, ByVal e As SelectRowEventArgs)
+Public Delegate Sub SetExitParmEventHandler(ByVal sender As Object, ByVal e As ExitParmEventArgs)
+Public Delegate Sub SetToolTipEventHandler(ByVal sender As Object, ByVal e As ToolTipEventArgs)
+Public Delegate Sub RowAddedEventHandler(ByVal sender As Object, ByVal e As RowAddedEventArgs)
+Public Delegate Sub PhrasesChangedHandler(ByVal sender As Object, ByVal e As PhrasesChangedEventArgs)
+Public Delegate Sub ExitEbmsHandler(ByVal sender As Object, ByVal e As EbmsExitEventArgs)
+Public Delegate Sub EventBlockInfoHandler(ByVal sender As Object, ByVal e As EventBlockInfoEventArgs)
+''' <summary>
+''' Named after table row change events; keep names in step with those args types.
+''' </summary>
+Public Delegate Sub EV740_SHEET_SPECSRowChangeEventHandler(ByVal sender As Object, ByVal e As EV740_SHEET_SPECSRowChangeEvent)
+Public Delegate Sub GL102_ENTRY_DTL_TAXRowChangeEventHandler(ByVal sender As Object, ByVal e As GL102_ENTRY_DTL_TAXRowChangeEvent)

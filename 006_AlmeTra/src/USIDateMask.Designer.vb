@@ -1,0 +1,30 @@
+Partial Class USIDateMask
+    Inherits USIMaskControl
+
+    'UserControl overrides dispose to clean up the component list
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE
+    'The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer. Do not modify it using
+    'the code editor.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        '
+        'USIDateMask
+        '
+        Me.MaxLength = 8
+        Me.Text = "00/00/00"
+        Me.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+
+    End Sub
+
+End Class

@@ -1,0 +1,9 @@
+Public Class USISortEventArgs
+    Inherits USIEventArgs
+
+    ''' <summary>
+    ''' Starts False; a handler may set it for the raiser to read afterwards.
+    ''' </summary>
+    Public Cancel As Boolean
+
+End Class

@@ -1,0 +1,56 @@
+Partial Class wdTaxRetrievals
+    Inherits USIExcelBaseForm
+
+    Friend WithEvents grpGLAccounts As System.Windows.Forms.GroupBox
+    Friend WithEvents mltAccountType As USIMultiBox
+    Friend WithEvents lblAccountType As System.Windows.Forms.Label
+    Friend WithEvents btnSelSubAcct1 As System.Windows.Forms.Button
+    Friend WithEvents lblFromAccountVal As System.Windows.Forms.Label
+    Friend WithEvents chkSummary As System.Windows.Forms.CheckBox
+    Friend WithEvents txtAccountFrom As System.Windows.Forms.TextBox
+    Friend WithEvents lblFromAccount As System.Windows.Forms.Label
+    Friend WithEvents txtSubAccountFrom As System.Windows.Forms.TextBox
+    Friend WithEvents btnSelGlAcct1 As System.Windows.Forms.Button
+    Friend WithEvents lblToAccountVal As System.Windows.Forms.Label
+    Friend WithEvents chkReverse As System.Windows.Forms.CheckBox
+    Friend WithEvents lblToAccount As System.Windows.Forms.Label
+    Friend WithEvents btnSelGLAcct2 As System.Windows.Forms.Button
+    Friend WithEvents btnSelSubAcct2 As System.Windows.Forms.Button
+    Friend WithEvents txtAccountTo As System.Windows.Forms.TextBox
+    Friend WithEvents txtSubAccountTo As System.Windows.Forms.TextBox
+    Friend WithEvents chkFromSub As System.Windows.Forms.CheckBox
+    Friend WithEvents lblToSubAccount As System.Windows.Forms.Label
+    Friend WithEvents grpAnalysis As System.Windows.Forms.GroupBox
+    Friend WithEvents mltAnalysis9 As USIMultiBox
+    Friend WithEvents lblAnalysis9 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis8 As USIMultiBox
+    Friend WithEvents lblAnalysis8 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis7 As USIMultiBox
+    Friend WithEvents lblAnalysis7 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis6 As USIMultiBox
+    Friend WithEvents lblAnalysis6 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis5 As USIMultiBox
+    Friend WithEvents lblAnalysis5 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis4 As USIMultiBox
+    Friend WithEvents lblAnalysis4 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis3 As USIMultiBox
+    Friend WithEvents lblAnalysis3 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis2 As USIMultiBox
+    Friend WithEvents lblAnalysis2 As System.Windows.Forms.Label
+    Friend WithEvents mltAnalysis1 As USIMultiBox
+    Friend WithEvents lblAnalysis1 As System.Windows.Forms.Label
+    Friend WithEvents mltTA1 As USIMultiBox
+    Friend WithEvents lblTA2 As System.Windows.Forms.Label
+    Friend WithEvents lblTA3 As System.Windows.Forms.Label
+    Friend WithEvents mltTA2 As USIMultiBox
+    Friend WithEvents lblTA1 As System.Windows.Forms.Label
+    Friend WithEvents mltTA3 As USIMultiBox
+    Friend WithEvents grpTaxCodes As System.Windows.Forms.GroupBox
+    Friend WithEvents lblResource As System.Windows.Forms.Label
+    Friend WithEvents grdRetrievals As System.Windows.Forms.DataGridView
+    Friend WithEvents panDate As System.Windows.Forms.Panel
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents lblSep2 As System.Windows.Forms.Label
+    Friend WithEvents objDateTo As USIPopupCalendar
+    Friend WithEvents objDateFrom As USIPopupCalendar
+End Class
