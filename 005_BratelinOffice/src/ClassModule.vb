@@ -53,6 +53,7 @@ Public Module ClassModule
 #Region "If Null Use..."
 
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfNullUse(Of T As Class)(aobjObject As T, aobjAlternate As T) As T
         If aobjObject IsNot Nothing Then
             Return aobjObject
@@ -65,6 +66,7 @@ Public Module ClassModule
     ''' object exists.
     ''' </summary>
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfNullUse(Of T As Class)(aobjObject As T, aobjAlternate As Func(Of T)) As T
         If aobjObject IsNot Nothing Then
             Return aobjObject
@@ -77,6 +79,7 @@ Public Module ClassModule
     ''' value is returned and the selector is never called.
     ''' </summary>
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfNullUse(Of T As Class, V)(aobjObject As T, aobjBreakWithReturnValue As V, otherwiseUseValueFrom As Func(Of T, V)) As V
         If aobjObject IsNot Nothing Then
             Return otherwiseUseValueFrom(aobjObject)
@@ -89,6 +92,7 @@ Public Module ClassModule
     ''' between them.
     ''' </summary>
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfNullUse(Of T As Class, V)(aobjObject As T, aobjBreakWithReturnValue As V, otherwiseUseValue As V) As V
         If aobjObject IsNot Nothing Then
             Return otherwiseUseValue
@@ -106,11 +110,13 @@ Public Module ClassModule
     ''' value types.
     ''' </summary>
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfIsConstructed(Of T As Class, V)(aobjObject As T, adelUseFunction As Func(Of T, V)) As V
         Return If(aobjObject Is Nothing, Nothing, adelUseFunction(aobjObject))
     End Function
 
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfIsConstructed(Of T As Class, V)(aobjObject As T, aIsConstructedValue As V, aIsNullValue As V) As V
         If aobjObject IsNot Nothing Then
             Return aIsConstructedValue
@@ -120,6 +126,7 @@ Public Module ClassModule
     End Function
 
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfIsConstructed(Of T As Class, V)(aobjObject As T, adelUseFunction As Func(Of T, V), aobjElseValue As V) As V
         If aobjObject Is Nothing Then
             Return aobjElseValue
@@ -129,6 +136,7 @@ Public Module ClassModule
     End Function
 
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Function IfIsConstructed(Of T As Class, V)(aobjObject As T, adelUseFunction As Func(Of T, V), adelElseValueFunction As Func(Of V)) As V
         If aobjObject Is Nothing Then
             Return adelElseValueFunction.Invoke
@@ -138,12 +146,14 @@ Public Module ClassModule
     End Function
 
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Sub IfIsConstructed(Of T As Class, V)(aobjObject As T, adelUseFunction As Action(Of T))
         If aobjObject IsNot Nothing Then
             adelUseFunction.Invoke(aobjObject)
         End If
     End Sub
     <DebuggerNonUserCode()>
+    <Extension()>
     Public Sub IfIsConstructed(Of T As Class, V)(aobjObject As T, adelUseFunction As Action(Of T), adelElseFunction As Action)
         If aobjObject Is Nothing Then
             adelElseFunction.Invoke

@@ -11,7 +11,7 @@ Public Class DateTimeInfo
 	' used by website to show date times. We always convert universal
 	' date times to these type of date times before storing them in
 	' the database.
-	Public Const USIDBTimeZone As String = "Central Standard Time"
+	Public Shared ReadOnly USIDBTimeZone As String = If(Environment.OSVersion.Platform = PlatformID.Unix, "America/Chicago", "Central Standard Time")
 #End Region
 
 #Region "Members"

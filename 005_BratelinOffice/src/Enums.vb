@@ -47,6 +47,11 @@ Public Enum OfficeVersion
     Office2010
     Office2013
     Office2016
+    Outlook2007 = Office2007
+    Outlook2010 = Office2010
+    Outlook2013 = Office2013
+    Outlook2016 = Office2016
+    Version2010 = Office2010
 End Enum
 ''' <summary>
 ''' Determines whether the object should be saved or checked in.

@@ -876,7 +876,7 @@ Public Class GARSAZAOfficeComboBox : Inherits ComboBox
             mblnNoResults = True
             ' When nothing matches, only the blank placeholder row is shown instead of an empty
             ' list.
-            lDtvSource.RowFilter = ValueMember & " = " & CStr(NoResults)
+            lDtvSource.RowFilter = ValueMember & " = " & CStr(IIf(lDtvSource.Table.Columns(ValueMember).DataType Is GetType(String), "'" & CStr(NoResults) & "'", NoResults))
         Else
             mblnNoResults = False
         End If
