@@ -1,19 +1,8 @@
+Imports ControlsExample
 Imports System.Globalization
 Imports System.Threading
 
 Public Class ControlsTests
-
-    Public Class Item
-        Implements IComparable, IComparable(Of Item)
-        Public Property Code As String
-        Public Property Name As String
-        Public Function CompareTo(aobjOther As Item) As Integer Implements IComparable(Of Item).CompareTo
-            Return String.Compare(Name, aobjOther.Name)
-        End Function
-        Public Function CompareTo(aobjOther As Object) As Integer Implements IComparable.CompareTo
-            Return CompareTo(CType(aobjOther, Item))
-        End Function
-    End Class
 
     Private Class TypingCombo : Inherits GARSAZAOfficeComboBox
         Public Sub Type(astrText As String)
@@ -42,8 +31,8 @@ Public Class ControlsTests
         Dim lcboCombo As New TypingCombo
         Dim lobjSelected As Object = Nothing
         Using lfrmForm = Shown(lcboCombo)
-            lcboCombo.Load(New List(Of Item) From {New Item With {.Code = "AMS", .Name = "Amsterdam"},
-                New Item With {.Code = "BER", .Name = "Berlin"}, New Item With {.Code = "BRN", .Name = "Bern"}}, "Name", "Code")
+            lcboCombo.Load(New List(Of City) From {New City With {.Code = "AMS", .Name = "Amsterdam"},
+                New City With {.Code = "BER", .Name = "Berlin"}, New City With {.Code = "BRN", .Name = "Bern"}}, "Name", "Code")
             AddHandler lcboCombo.GARSAZASelectionChanged, Sub(s, e) lobjSelected = e.SelectedItem
             Dim ldtvView = CType(lcboCombo.DataSource, DataView)
 
@@ -56,7 +45,7 @@ Public Class ControlsTests
             Assert.Equal("-9", CStr(ldtvView(0)("Code")))
 
             lcboCombo.SetSelectedValue("AMS")
-            Assert.Equal("Amsterdam", CType(lobjSelected, Item).Name)
+            Assert.Equal("Amsterdam", CType(lobjSelected, City).Name)
         End Using
     End Sub
 
