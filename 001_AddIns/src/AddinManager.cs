@@ -135,7 +135,7 @@ namespace AddIns
                         break;
                     case Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations.SharedConstants.AddInType.EBMSExcel:
                         USIOffice.OfficeApplication = Constants.OfficeApplication.Excel;
-                        Phrases = new ExcelDictionary();
+                        Phrases = new ExcelReportingDictionary();
                         break;
                     case Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations.SharedConstants.AddInType.EBMSReporting:
                         USIOffice.OfficeApplication = Constants.OfficeApplication.Excel;

@@ -35,6 +35,8 @@ public static class USIOffice
         }
     }
     public static List<string> DeleteFiles { get; } = new List<string>();
+    /// <summary>The access check result that grants access (the Excel add-in compares its security check with it).</summary>
+    public enum AccessIDs { HasAccess = 0 }
     public static EBMSSpreadsheetInitializationModel EBMSInitializationModel
     {
         get

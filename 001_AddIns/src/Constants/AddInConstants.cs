@@ -51,7 +51,11 @@ namespace AddIns.Constants
         Office2007 = 4,
         Office2010 = 5,
         Office2013 = 6,
-        Office2016 = 7
+        Office2016 = 7,
+        Word2007 = Office2007,
+        Word2010 = Office2010,
+        Word2013 = Office2013,
+        Word2016 = Office2016
     }
 
     public enum AdditionalValueKeys
@@ -144,7 +148,15 @@ namespace AddIns.Constants
         SaveToBratelin,
         SaveLocally,
         DontSave,
-        Cancel
+        Cancel,
+        NoSave,
+        YesSave,
+        Yes,
+        YesAll,
+        SaveAsNew,
+        KeepOpenUnsaved,
+        CheckInAndContinue,
+        CheckOut
     }
 
     public enum ControlType
@@ -168,14 +180,16 @@ namespace AddIns.Constants
         Unknown,
         Header,
         Details,
-        Summary
+        Summary,
+        Detail = Details
     }
 
     public enum Defaults
     {
         Workbook = 1,
         Worksheet,
-        Column
+        Column,
+        Columns = Column
     }
 
     public enum Objects

@@ -558,6 +558,7 @@ namespace AddIns.Dictionary {
       MapMessage(PleaseSelectAnExhibitorFile, "Please select an Exhibitor File");
       MapMessage(PleaseSelectAPurchaseOrder, "Please select a Purchase Order");
       MapMessage(PleaseSelectARequisition, "Please select a Requisition");
+      MapMessage(PleaseSelectAnOrder, "Please select an Order");
       MapMessage(PleaseSelectAMeeting, "Please select a Meeting.");
       MapMessage(PleaseSelectAnOpportunity, "Please select an Opportunity.");
       MapMessage(ErrorDetails, SharedPhrases.ErrorDetails);
@@ -653,6 +654,7 @@ namespace AddIns.Dictionary {
 
       MapMessage(ExhibitorHeader, "Please use the provided filters to find the Exhibitor you would like to copy to. Highlight the Exhibitor and select OK.");
       MapMessage(PleaseSelectAnExhibitor, "Please select an Exhibitor");
+      MapMessage(SelectExhibitorHeader, "Use the provided filters to locate the appropriate exhibitor.  Highlight the exhibitor and select OK.");
       MapMessage(SearchForExhibitorTitle, "Search for Exhibitor");
       MapMessage(WebsiteMessage, "website");
       MapMessage(IsCorrectlyConfigured, "is correctly configured and try again.");

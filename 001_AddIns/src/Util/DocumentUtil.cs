@@ -160,7 +160,7 @@ namespace AddIns.Util
                     }
             }
 
-            if(result == CloseResult.DontSave || result == CloseResult.CheckInToBratelin)
+            if(result == CloseResult.DontSave || (result == CloseResult.CheckInToBratelin && document.Sequence == -1))
             {
                 USIOffice.DeleteFiles.Add(fullName);
             }

@@ -152,8 +152,9 @@ namespace AddIns.Windows
 
         public void ShowDocumentInformation(USIDocumentModel document)
         {
-            using (var window = new DocumentInformation())
+            using (var window = new DocumentInformation(document))
             {
+                window.ShowDialog();
             }
         }
 
