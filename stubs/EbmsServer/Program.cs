@@ -77,10 +77,10 @@ namespace EbmsServer
             }
             Console.WriteLine("{0} {1} -> {2}", ctx.Request.HttpMethod, endpoint, status);
             var text = new StringWriter();
-            Json.Serialize(text, result);
+            if (status == 200) Json.Serialize(text, result); else text.Write(result);
             var bytes = Encoding.UTF8.GetBytes(text.ToString());
             ctx.Response.StatusCode = status;
-            ctx.Response.ContentType = "application/json; charset=utf-8";
+            ctx.Response.ContentType = (status == 200 ? "application/json" : "text/plain") + "; charset=utf-8";
             ctx.Response.ContentLength64 = bytes.Length;
             ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
             ctx.Response.Close();
