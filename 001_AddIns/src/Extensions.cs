@@ -39,7 +39,7 @@ namespace AddIns
             return (value ?? "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).Select(v => v.Trim()).ToList();
         }
         /// <summary>A DataTable filter "COLUMN IN ('a','b')"; an empty list gives an empty filter.</summary>
-        public static string CreateInListFilter(IList<string> values, string column)
+        public static string CreateInListFilter(this IList<string> values, string column)
         {
             return values.HasItems() ? string.Format("{0} IN ({1})", column, values.CreateInList(true)) : string.Empty;
         }

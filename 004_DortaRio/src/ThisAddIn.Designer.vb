@@ -2,6 +2,8 @@
  System.CodeDom.Compiler.GeneratedCode("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "14.0.0.0")>
 Partial Friend NotInheritable Class Globals
 
+    Private Shared _ThisAddIn As ThisAddIn
+
     Private Shared _factory As Microsoft.Office.Tools.Excel.ApplicationFactory
 
     Private Shared _ThisRibbonCollection As ThisRibbonCollection

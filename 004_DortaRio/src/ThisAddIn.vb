@@ -9,6 +9,8 @@ Partial Public NotInheritable Class ThisAddIn
     Inherits Microsoft.Office.Tools.AddInBase
 
 #Region "Startup & Shutdown"
+    Private mobjRibbon As USIRibbon
+
     Protected Overrides Function CreateRibbonExtensibilityObject() As IRibbonExtensibility
         ' Cleared first so that a failure during startup returns Nothing and no custom ribbon is
         ' loaded, instead of a half-built one.
@@ -28,7 +30,7 @@ Partial Public NotInheritable Class ThisAddIn
     Public Sub SetRibbonButtonsEnabled()
         ' The ribbon can be missing when its creation failed, and workbook events can still
         ' arrive, so the invalidation is skipped in that case.
-        If IsConstructed(mobjRibbon) = True Then
+        If mobjRibbon.IsConstructed() = True Then
             mobjRibbon.InvalidateSaveToBratelin()
             mobjRibbon.InvalidateEditSettings()
         End If
@@ -69,7 +71,7 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
         End Try
     End Sub
 
@@ -79,7 +81,7 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Sh)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Sh) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Sh)
         End Try
     End Sub
 
@@ -89,8 +91,8 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Sh)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Target)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Sh) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Sh)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Target) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Target)
         End Try
     End Sub
 
@@ -100,8 +102,8 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wn)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wn) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wn)
         End Try
     End Sub
 
@@ -111,7 +113,7 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
         End Try
     End Sub
 
@@ -157,7 +159,7 @@ Partial Public NotInheritable Class ThisAddIn
         Finally
             ' Each handler releases its COM arguments in Finally so the reference is dropped even
             ' when the refresh throws; the arguments must not be used after this point.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
         End Try
     End Sub
 
@@ -167,7 +169,7 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
         End Try
     End Sub
 
@@ -177,7 +179,7 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             LogException(ex)
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
         End Try
     End Sub
 
@@ -192,7 +194,7 @@ Partial Public NotInheritable Class ThisAddIn
     Private Sub CloseActiveWorkbook()
         ' Only the active workbook is checked, and only when one exists; it is closed only if its
         ' full path is listed in USIOffice.DeleteFiles.
-        If IsConstructed(Globals.ThisAddIn.Application.ActiveWorkbook) = True AndAlso USIOffice.DeleteFiles.Contains(Globals.ThisAddIn.Application.ActiveWorkbook.FullName) Then Globals.ThisAddIn.Application.ActiveWorkbook.Close()
+        If Globals.ThisAddIn.Application.ActiveWorkbook.IsConstructed() = True AndAlso USIOffice.DeleteFiles.Contains(Globals.ThisAddIn.Application.ActiveWorkbook.FullName) Then Globals.ThisAddIn.Application.ActiveWorkbook.Close()
     End Sub
 
     Friend WithEvents Application As Microsoft.Office.Interop.Excel.Application

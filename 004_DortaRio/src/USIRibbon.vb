@@ -227,19 +227,19 @@ Public Class USIRibbon
                             ControlNames.btnSaveToBratelinRibbon,
                             ControlNames.btnSaveToBratelinFastButton,
                          ControlNames.taskSaveToBratelin
-                        strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Save_To_Bratelin)
+                        strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Save_To_Bratelin)
 
                     Case ControlNames.btnCheckInToBratelinBackstage,
                             ControlNames.btnCheckInToBratelinRibbon
-                        strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Check_In_To_Bratelin)
+                        strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Check_In_To_Bratelin)
 
                     Case ControlNames.btnDocumentInformationRibbon
-                        strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_BratelinData)
+                        strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_BratelinData)
 
                     Case ControlNames.btnEditSettingsBackstage,
                             ControlNames.btnEditSettingsRibbon,
                             ControlNames.btnEditSettingsMenu
-                        strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Settings)
+                        strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Settings)
 
                     Case ControlNames.grpSaveToRibbon,
                          ControlNames.grpSettingsRibbon
@@ -247,7 +247,7 @@ Public Class USIRibbon
 
                     ' Any id without its own case gets the generic product name.
                     Case Else
-                        strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Bratelin)
+                        strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Bratelin)
                 End Select
             End If
 
@@ -272,11 +272,11 @@ Public Class USIRibbon
             Select Case aobjControl.Id
                 Case ControlNames.grpSave,
                         ControlNames.taskSaveToBratelin
-                    strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Save_Tooltip)
+                    strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Save_Tooltip)
 
                 Case ControlNames.grpSettingsBackstage,
                         ControlNames.taskSettings
-                    strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Settings_Tooltip)
+                    strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Settings_Tooltip)
 
                 Case Else
                     strResults = String.Empty
@@ -302,10 +302,10 @@ Public Class USIRibbon
 
             Select Case aobjControl.Id
                 Case ControlNames.btnSaveToBratelinRibbon
-                    strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Save_Tooltip)
+                    strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Save_Tooltip)
 
                 Case ControlNames.btnEditSettingsRibbon
-                    strResults = USIOffice.Phrases.LookUp(USIConstants.PhraseLU.STR_Settings_Tooltip)
+                    strResults = USIOffice.Phrases.LookUp(AddIns.Constants.USIConstants.PhraseLU.STR_Settings_Tooltip)
 
                 Case Else
 
@@ -367,6 +367,10 @@ Public Class USIRibbon
                     ControlNames.btnSaveToBratelinFastButton
                     btnSaveToBratelin_Click()
 
+                Case ControlNames.btnCheckInToBratelinBackstage,
+                     ControlNames.btnCheckInToBratelinRibbon
+                    btnCheckInToBratelin_Click()
+
                 Case ControlNames.btnEditSettingsBackstage,
                      ControlNames.btnEditSettingsRibbon,
                      ControlNames.btnEditSettingsMenu
@@ -402,8 +406,26 @@ Public Class USIRibbon
         End Try
     End Sub ' btnSaveToBratelin_Click
 
-    Private Sub btnDocumentInformation_Click()
+    ''' <summary>
+    ''' Checks the workbook in, as the closing window's check-in choice does.
+    ''' </summary>
+    Private Sub btnCheckInToBratelin_Click()
+        Try
+            If GetEnabled() Then
+                DocumentUtil.HandleDocumentResult(AddIns.Constants.CloseResult.CheckInToBratelin, Globals.ThisAddIn.Application.ActiveWorkbook.FullName, ExcelFunctions.GetDocBytes(Globals.ThisAddIn.Application.ActiveWorkbook))
+                InvalidateSaveToBratelin()
+            End If
+        Catch ex As Exception
+            USIOffice.LogException(ex)
+        End Try
+    End Sub ' btnCheckInToBratelin_Click
 
+    Private Sub btnDocumentInformation_Click()
+        Try
+            USIOffice.Windows.ShowDocumentInformation(USIOffice.ServiceProxy.GetUSIDocumentModel(Globals.ThisAddIn.Application.ActiveWorkbook.Name, True))
+        Catch ex As Exception
+            USIOffice.LogException(ex)
+        End Try
     End Sub ' btnDocumentInformation_Click
 
     Private Sub btnSettings_Click()

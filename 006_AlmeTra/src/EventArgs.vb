@@ -9,8 +9,3 @@ Public Delegate Sub RowAddedEventHandler(ByVal sender As Object, ByVal e As RowA
 Public Delegate Sub PhrasesChangedHandler(ByVal sender As Object, ByVal e As PhrasesChangedEventArgs)
 Public Delegate Sub ExitEbmsHandler(ByVal sender As Object, ByVal e As EbmsExitEventArgs)
 Public Delegate Sub EventBlockInfoHandler(ByVal sender As Object, ByVal e As EventBlockInfoEventArgs)
-''' <summary>
-''' Named after table row change events; keep names in step with those args types.
-''' </summary>
-Public Delegate Sub EV740_SHEET_SPECSRowChangeEventHandler(ByVal sender As Object, ByVal e As EV740_SHEET_SPECSRowChangeEvent)
-Public Delegate Sub GL102_ENTRY_DTL_TAXRowChangeEventHandler(ByVal sender As Object, ByVal e As GL102_ENTRY_DTL_TAXRowChangeEvent)

@@ -5,6 +5,10 @@ Public Class ExcelReportingPopup
     Public USIMenuItems As USIMenuItems
     Dim mobjOwner As Object
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
 	''' <summary>
 	''' Returns the custom collection, so menu items added through this property use its
 	''' after-position insert.

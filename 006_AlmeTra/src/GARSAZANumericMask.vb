@@ -1,6 +1,6 @@
 ''' <exclude />
 Public Class GARSAZANumericMask
-    Inherits AlmeTra.GARSAZAMaskControl
+    Inherits AlmeTra.USIMaskControl
 #Region "Member Variables"
     Private mobjDigits As New Digits()
     Private mobjNegative As New Negative()
@@ -23,7 +23,7 @@ Public Class GARSAZANumericMask
     Private mstrOperator As String
     Private mstrDefaultValue As String
     Private mstrDataColumn As String
-    Private mobjDelegate As GARSAZAEventHandler
+    Private mobjDelegate As USIEventHandler
 #End Region
 
 #Region "Constructor"
@@ -35,7 +35,7 @@ Public Class GARSAZANumericMask
         InitializeComponent()
         ' The delegate is kept in a field so that Dispose removes the same handler instance from
         ' mobjDigits.
-        mobjDelegate = New GARSAZAEventHandler(AddressOf DigitsHandler)
+        mobjDelegate = New USIEventHandler(AddressOf DigitsHandler)
         AddHandler mobjDigits.DigitsChanged, mobjDelegate
         ' Runs after InitializeComponent and the handler hookup. It reads the culture separators
         ' and the digit definition, and resets Text to the default.

@@ -21,7 +21,7 @@ Partial Class GARSAZAPopupCalendar
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
     Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(GARSAZAPopupCalendar))
-    Me.dmkPopup = New AlmeTra.GARSAZADateMask()
+    Me.dmkPopup = New AlmeTra.USIDateMask()
     Me.btnPopup = New System.Windows.Forms.Button()
     Me.SuspendLayout()
     '

@@ -201,8 +201,8 @@ Partial Public Class GARSAZAPopupCalendar
 
 #End Region
 #Region "External Event Declarations"
-  Public Event DateChanged As GARSAZAEventHandler
-  Public Event DateNulled As GARSAZAEventHandler
+  Public Event DateChanged As USIEventHandler
+  Public Event DateNulled As USIEventHandler
   ''' <summary>
   ''' Raised only for keys this control did not handle. The sender is the button or this control,
   ''' depending on which had focus.

@@ -1,5 +1,5 @@
 Partial Class GARSAZATimeMask
-    Inherits AlmeTra.GARSAZAMaskControl
+    Inherits AlmeTra.USIMaskControl
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

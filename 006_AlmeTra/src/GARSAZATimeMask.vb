@@ -1,7 +1,7 @@
 Imports AddIns.AddInManager
-Imports DateTimeConversions.ConvertDateTime
-Imports DateTimeConversions.ConvertString
-Imports DateTimeConversions.ConvertGARSAZAInteger
+Imports AlmeTra.DateTimeConversions.ConvertDateTime
+Imports AlmeTra.DateTimeConversions.ConvertString
+Imports AlmeTra.DateTimeConversions.ConvertUSIInteger
 Imports AddIns.Util.DataUtil
 
 Public Class GARSAZATimeMask
@@ -782,7 +782,7 @@ Public Class GARSAZATimeMask
                             End If
                         End If
                     Else
-                        Me.Text = ToTimeString(Nothing, False)
+                        Me.Text = DateTimeConversions.ConvertDateTime.ToTimeString(Nothing, False)
                         mblnValidTime = True
                     End If
 

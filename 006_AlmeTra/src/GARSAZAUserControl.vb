@@ -167,7 +167,7 @@ Partial Public Class GARSAZAUserControl
   Protected Sub RemoveEventHandler(ByRef astrWindowKey As String, _
                                    ByRef astrEventName As String)
     Dim strK As String = astrWindowKey & "|" & astrEventName
-    Dim objForm As GARSAZAExcelBaseForm = WindowManager.Ref.Item(astrWindowKey)
+    Dim objForm As GARSAZAExcelBaseForm = WindowManager.Ref.AppWindows(astrWindowKey)
     Dim objInfo As EventInfo
     Dim objDeleg As [Delegate]
 

@@ -9,15 +9,13 @@ Imports AddIns.Constants
 Imports AddIns.Saves
 Imports Excel = Microsoft.Office.Interop.Excel
 
-Partial Public Class GARSAZAWorkbook2
+Partial Public Class USIWorkbook2
     Implements INotifyPropertyChanged 'allows properties here to be used for binding; in this class for Smart Tags/Actions
 
 #Region " Variables and Properties "
 
 #Region " Main Storage containers "
 
-    Private mobjCopy As SortedList
-    Public WithEvents Phrases As WorkbookPhrases
 
 #End Region
 

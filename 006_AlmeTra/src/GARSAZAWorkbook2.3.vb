@@ -9,7 +9,7 @@ Imports GARSAZAOffice.EBMSInitializationModel
 
 Imports AddIns.Constants
 
-Partial Public Class GARSAZAWorkbook2
+Partial Public Class USIWorkbook2
     Implements INotifyPropertyChanged
 
     Private Function GetAALabel(ByVal astrType As String, ByVal aintCode As Integer) As String
@@ -17,7 +17,7 @@ Partial Public Class GARSAZAWorkbook2
         Dim dr As DataRow
         Dim blnUseGLAnalysisLabels As Boolean
 
-        dr = GetGLAnalysisLabelRow(OrgCode)
+        dr = SpreadSheetFunctions.GetGLAnalysisLabelRow(OrgCode)
         blnUseGLAnalysisLabels = True
 
         ' Columns 0 to 11 of the label row hold the analysis captions and 12 to 17 the
@@ -244,9 +244,9 @@ Partial Public Class GARSAZAWorkbook2
             ' single date.
             If datFromDate <> GARSAZAConstants.NullDate Then
                 If datFromDate = datToDate Then
-                    strText.Append("BOOKED DATE: " & datFromDate.ToString(strDateFormat) & ", ")
+                    strText.Append("BOOKED DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 Else
-                    strText.Append("BOOKED DATE: " & datFromDate.ToString(strDateFormat) & " - " & datToDate.ToString(strDateFormat) & ", ")
+                    strText.Append("BOOKED DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & " - " & datToDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 End If
             End If
 
@@ -323,9 +323,9 @@ Partial Public Class GARSAZAWorkbook2
             datToDate = DenullDateTime(.Item("EndDateTo"))
             If datFromDate <> GARSAZAConstants.NullDate Then
                 If datFromDate = datToDate Then
-                    strText.Append("MOVE OUT DATE: " & datFromDate.ToString(strDateFormat) & ", ")
+                    strText.Append("MOVE OUT DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 Else
-                    strText.Append("MOVE OUT DATE: " & datFromDate.ToString(strDateFormat) & " - " & datToDate.ToString(strDateFormat) & ", ")
+                    strText.Append("MOVE OUT DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & " - " & datToDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 End If
             End If
 
@@ -414,9 +414,9 @@ Partial Public Class GARSAZAWorkbook2
             datToDate = DenullDateTime(.Item("TransDateTo"))
             If datFromDate <> GARSAZAConstants.NullDate Then
                 If datFromDate = datToDate Then
-                    strText.Append("DATE: " & datFromDate.ToString(strDateFormat) & ", ")
+                    strText.Append("DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 Else
-                    strText.Append("DATE: " & datFromDate.ToString(strDateFormat) & " - " & datToDate.ToString(strDateFormat) & ", ")
+                    strText.Append("DATE: " & datFromDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & " - " & datToDate.ToString(USIOffice.EBMSInitializationModel.strDateFormat) & ", ")
                 End If
             End If
         End With

@@ -9,13 +9,7 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
 
-Partial Public Class GARSAZAWorkbook2 : Implements INotifyPropertyChanged
-
-    ''' <summary>
-    ''' Used as the TYPE of a new workbook's skeleton and to choose the benefits workbook's
-    ''' transaction info setting.
-    ''' </summary>
-    Private _mstrDocSubject As String
+Partial Public Class USIWorkbook2 : Implements INotifyPropertyChanged
 
     Private Sub LoadData(ByVal aobjWorkbook As Excel.Workbook, ByVal ablnImport As Boolean, Optional ByVal astrImport As String = "")
 
@@ -216,7 +210,7 @@ Partial Public Class GARSAZAWorkbook2 : Implements INotifyPropertyChanged
             ' General ledger workbooks map SS codes to GL codes. Every other type except
             ' TaxMiningER maps GL codes the other way to SS, JE and BT codes.
             Select Case Type
-                Case Constants.WorkbookType.GeneralLedger
+                Case Constants.WorkbookType.GeneralLedger, Constants.WorkbookType.Financial
                     Dim tblGLSources As DataTable = GARSAZAOffice.InternalAccess.GetTableDatamap(Constants.TableDatamaps.GARSAZABusinessUnits, OrgCode, "EV741_SEL = 'EV' AND EV741_SOURCE <> 'GL'")
                     For Each row As DataRow In tblGLSources.Rows
                         Dim strColSource As String = DenullString(row("EV741_SOURCE"))
@@ -420,11 +414,11 @@ Partial Public Class GARSAZAWorkbook2 : Implements INotifyPropertyChanged
 
             ' Types not listed get no dialog. The IsConstructed check below then skips opening.
             Select Case Type
-                Case Constants.WorkbookType.GeneralLedger
+                Case Constants.WorkbookType.GeneralLedger, Constants.WorkbookType.Financial
                     frmWorkflow = WindowManager.Ref.CreateFormForExcelAddin(GetType(wdGLRetrievals), objParams, blnCancelled, True, Nothing)
-                Case Constants.WorkbookType.BenefitsAdmin, Constants.WorkbookType.ERM, Constants.WorkbookType.TimeMgmt, Constants.WorkbookType.TaxMiningEE
+                Case Constants.WorkbookType.BenefitsAdmin, Constants.WorkbookType.ERM, Constants.WorkbookType.TimeMgmt, Constants.WorkbookType.TaxMiningEE, Constants.WorkbookType.Event
                     frmWorkflow = WindowManager.Ref.CreateFormForExcelAddin(GetType(wdEventRetrievals), objParams, blnCancelled, True, Nothing)
-                Case Constants.WorkbookType.TaxMiningER
+                Case Constants.WorkbookType.TaxMiningER, Constants.WorkbookType.Tax
                     frmWorkflow = WindowManager.Ref.CreateFormForExcelAddin(GetType(wdTaxRetrievals), objParams, blnCancelled, True, Nothing)
                 Case Else
                     frmWorkflow = Nothing

@@ -1,12 +1,12 @@
 <CLSCompliant(False)>
-Public Class GARSAZAWorkbookEventArgs
+Public Class USIWorkbookEventArgs
 
 
     Private _GARSAZAWorkbook As GARSAZAWorkbook2
     ''' <summary>
     ''' Writable, so the workbook can be replaced after construction.
     ''' </summary>
-    Public Property GARSAZAWorkbook As GARSAZAWorkbook2
+    Public Property USIWorkbook As USIWorkbook2
         Get
             Return Me._GARSAZAWorkbook
         End Get
@@ -21,7 +21,7 @@ Public Class GARSAZAWorkbookEventArgs
     Public Sub New(aobjGARSAZAWorkbook As GARSAZAWorkbook2)
 
 
-        Me.GARSAZAWorkbook = aobjGARSAZAWorkbook
+        Me.USIWorkbook = aobjGARSAZAWorkbook
 
     End Sub
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SearchEvents
-    Inherits AlmeTra.GARSAZAExcelBaseForm
+    Inherits AlmeTra.USIExcelBaseForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,9 +26,9 @@ Partial Class SearchEvents
         Me.lblWindowSubtitle = New System.Windows.Forms.Label()
         Me.panFilter = New System.Windows.Forms.Panel()
         Me.btnSearch = New System.Windows.Forms.Button()
-        Me.objEndDate = New AlmeTra.GARSAZADateMask()
+        Me.objEndDate = New AlmeTra.USIDateMask()
         Me.lblDateRange = New System.Windows.Forms.Label()
-        Me.objStartDate = New AlmeTra.GARSAZADateMask()
+        Me.objStartDate = New AlmeTra.USIDateMask()
         Me.txtDescription = New System.Windows.Forms.TextBox()
         Me.lblDescription = New System.Windows.Forms.Label()
         Me.lblHyphen = New System.Windows.Forms.Label()

@@ -1,14 +1,14 @@
 Imports System.ComponentModel
-Imports GARSAZAOffice
+Imports USIOffice
 
 Public Class SearchEvents
-    Inherits AlmeTra.GARSAZAExcelBaseForm
+    Inherits AlmeTra.USIExcelBaseForm
 
 
     Private mtblEvents As DataTable
 
     Private mblnLoaded As Boolean
-    Public Event EventSelected As GARSAZAEventHandler
+    Public Event EventSelected As USIEventHandler
 
     Public Overrides Sub SetFormData(ByVal aobjData As System.Collections.SortedList)
         ' A missing "OrgCode" key makes ToString throw on Nothing.

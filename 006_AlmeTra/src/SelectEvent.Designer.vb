@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SelectEvent
-    Inherits AlmeTra.USIUserControl
+    Inherits AlmeTra.GARSAZAUserControl
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -12,7 +12,7 @@ Partial Class SelectEvent
         End If
         MyBase.Dispose(disposing)
     End Sub
-    Friend WithEvents nmkEvent As AlmeTra.USINumericMask
+    Friend WithEvents nmkEvent As AlmeTra.GARSAZANumericMask
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -25,7 +25,7 @@ Partial Class SelectEvent
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
-		Me.nmkEvent = New AlmeTra.USINumericMask()
+		Me.nmkEvent = New AlmeTra.GARSAZANumericMask()
 		Me.btnSelect = New System.Windows.Forms.Button()
 		Me.lblEventDesc = New System.Windows.Forms.Label()
 		Me.SuspendLayout()

@@ -266,7 +266,7 @@ Partial Public Class SpreadSheetFunctions
     Public Shared Function ReturnTableIsEmpty(aobjSpreadsheetDataModel As EBMSSpreadsheetDataModel) As Boolean
         ' A table that exists but has no columns is treated as an empty response, and any server
         ' error message is shown. A missing table is not reported as empty here.
-        If aobjSpreadsheetDataModel.tblReturnDataTable.IsConstructed AndAlso aobjSpreadsheetDataModel.tblReturnDataTable.Columns.Count = 0 Then
+        If IsConstructed(aobjSpreadsheetDataModel.tblReturnDataTable) AndAlso aobjSpreadsheetDataModel.tblReturnDataTable.Columns.Count = 0 Then
             ValidateResponse(aobjSpreadsheetDataModel)
             Return True
         End If
@@ -274,7 +274,7 @@ Partial Public Class SpreadSheetFunctions
     End Function
 
     Private Shared Sub ValidateResponse(aobjSpreadsheetDataModel As EBMSSpreadsheetDataModel)
-        If aobjSpreadsheetDataModel.IsConstructed() AndAlso aobjSpreadsheetDataModel.strErrorMessage.IsNotNullOrEmpty() Then
+        If IsConstructed(aobjSpreadsheetDataModel) AndAlso aobjSpreadsheetDataModel.strErrorMessage.IsNotNullOrEmpty() Then
             Utils.MsgBox(aobjSpreadsheetDataModel.strErrorMessage, MessageBoxButtons.OK, "Communication Error")
         End If
     End Sub
@@ -648,7 +648,7 @@ Partial Public Class SpreadSheetFunctions
     ''' </summary>
     Public Shared Function GetSourceDescription(astrSource As String,
             aobjSourceDataMap As Hashtable) As String
-        If aobjSourceDataMap.IsConstructed AndAlso aobjSourceDataMap.Contains(astrSource) Then
+        If IsConstructed(aobjSourceDataMap) AndAlso aobjSourceDataMap.Contains(astrSource) Then
             Return DenullString(aobjSourceDataMap(astrSource))
         Else
             Return astrSource
@@ -687,19 +687,19 @@ Partial Public Class SpreadSheetFunctions
         Dim arList As ArrayList
         ' The first table is read only to find out which reporting-flag column this database has.
         ' The filtered list is then fetched again with the matching column name.
-        If tblCurr.IsConstructed Then
+        If IsConstructed(tblCurr) Then
             ' Resilience to outdated databases.
             If tblCurr.Columns.Contains("COMP_MM022_REPORTING") Then
                 ' Return ArrayList of accessible currencies
-                arList = GARSAZAOffice.InternalAccess.GetTableDatamap(TableDatamaps.REP_CURRENCY,
+                arList = Bratelin.Office.StdFuncs.GetArrayList(GARSAZAOffice.InternalAccess.GetTableDatamap(TableDatamaps.REP_CURRENCY,
                     astrOrgCode,
                     String.Format("MM022_ORG_CODE = '{0}' AND COMP_MM022_REPORTING = 'Y'", If(astrOrgCode, "").Replace("'", "''"))
-                    ).GetArrayList("MM022_CURRENCY_CODE")
+                    ), "MM022_CURRENCY_CODE")
             Else
-                arList = GARSAZAOffice.InternalAccess.GetTableDatamap(TableDatamaps.REP_CURRENCY,
+                arList = Bratelin.Office.StdFuncs.GetArrayList(GARSAZAOffice.InternalAccess.GetTableDatamap(TableDatamaps.REP_CURRENCY,
                     astrOrgCode,
                     String.Format("MM022_ORG_CODE = '{0}' AND MM022_REPORTING = 'Y'", If(astrOrgCode, "").Replace("'", "''"))
-                    ).GetArrayList("MM022_CURRENCY_CODE")
+                    ), "MM022_CURRENCY_CODE")
             End If
         Else
             arList = New ArrayList
@@ -730,14 +730,14 @@ Partial Public Class SpreadSheetFunctions
 
         objSpreadsheetModel = GARSAZAOffice.InternalAccess.GetEBMSSpreadsheetData(objSpreadsheetModel)
 
-        If objSpreadsheetModel.IsConstructed Then
+        If IsConstructed(objSpreadsheetModel) Then
             tblUserOrgs = objSpreadsheetModel.tblReturnDataTable
         Else
             tblUserOrgs = New DataTable
         End If
         ' The org code and name columns are added when missing, so code that reads them gets empty
         ' columns rather than an error.
-        If tblUserOrgs.IsConstructed Then
+        If IsConstructed(tblUserOrgs) Then
             If Not tblUserOrgs.Columns.Contains("CCFIL_ORG_CODE") Then
                 tblUserOrgs.Columns.Add("CCFIL_ORG_CODE", GetType(String))
             End If
@@ -758,9 +758,9 @@ Partial Public Class SpreadSheetFunctions
     ''' fetched again on every call.
     ''' </summary>
     Private Shared Function ShouldAddTableToCache(ByVal atblData As DataTable, ByVal aobjSpreadsheetModel As EBMSSpreadsheetDataModel)
-        If aobjSpreadsheetModel.IsConstructed() AndAlso
-            aobjSpreadsheetModel.tblReturnDataTable.IsConstructed AndAlso
-            atblData.IsConstructed() AndAlso atblData.Columns.Count > 0 AndAlso
+        If IsConstructed(aobjSpreadsheetModel) AndAlso
+            IsConstructed(aobjSpreadsheetModel.tblReturnDataTable) AndAlso
+            IsConstructed(atblData) AndAlso atblData.Columns.Count > 0 AndAlso
             atblData.Rows.Count < 300 Then
             Return True
         End If

@@ -30,7 +30,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "GetGLControlDataReader"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If lobjEBMSSpreadsheetDataModel.tblReturnDataTable IsNot Nothing Then
@@ -174,7 +174,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "GetTotalGLAccountAnalysisOrgCount"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If lobjEBMSSpreadsheetDataModel IsNot Nothing Then
@@ -237,7 +237,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "GetTotalGL15AccountTransAnalysisOrgCount"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If (ClassModule.IsConstructed(lobjEBMSSpreadsheetDataModel) AndAlso
@@ -295,7 +295,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "LoadIssueMaster"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
         lobjIssueMasterTable = lobjEBMSSpreadsheetDataModel.tblReturnDataTable
 
         '' Check to see if we got a data return
@@ -345,7 +345,7 @@ Partial Public Class SpreadSheetFunctions
 
             '' Define the query we will be running and run it
             lobjEBMSSpreadsheetDataModel.strMethodName = "LoadIssueMasterDetail"
-            lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+            lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
             '' Get Results
             If lobjEBMSSpreadsheetDataModel.tblReturnDataTable IsNot Nothing Then
@@ -395,7 +395,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "LoadTransactionTSMTransType"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         ''get results
         If Not lobjEBMSSpreadsheetDataModel.tblReturnDataTable Is Nothing Then
@@ -435,7 +435,7 @@ Partial Public Class SpreadSheetFunctions
         ''get results
         lobjEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
         lobjEBMSSpreadsheetDataModel.strMethodName = "LoadTransactionTSMTransSource"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
         If Not lobjEBMSSpreadsheetDataModel.tblReturnDataTable Is Nothing Then
             lobjTSMTransSources = lobjEBMSSpreadsheetDataModel.tblReturnDataTable
         End If
@@ -473,7 +473,7 @@ Partial Public Class SpreadSheetFunctions
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
         lobjEBMSSpreadsheetDataModel.strMethodName = "LoadTransactionTSMTransTrans"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         ''get results
         If Not lobjEBMSSpreadsheetDataModel.tblReturnDataTable Is Nothing Then
@@ -523,7 +523,7 @@ Partial Public Class SpreadSheetFunctions
         ' The dictionary holds strings, so True goes in as its string form "True".
         lobjEBMSSpreadsheetDataModel.objQueryParams.Add("ablnFilterStatus", True)
         lobjEBMSSpreadsheetDataModel.strMethodName = "GetGLBookTable"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If Not lobjEBMSSpreadsheetDataModel.tblReturnDataTable Is Nothing Then
@@ -574,7 +574,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running and run it
         lobjEBMSSpreadsheetDataModel.strMethodName = "LoadTaxCodes"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If lobjEBMSSpreadsheetDataModel.tblReturnDataTable IsNot Nothing Then
@@ -686,7 +686,7 @@ Partial Public Class SpreadSheetFunctions
 
         '' Define the query we will be running 
         lobjEBMSSpreadsheetDataModel.strMethodName = "GetCurrencyData"
-        lobjEBMSSpreadsheetDataModel = InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
+        lobjEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(lobjEBMSSpreadsheetDataModel)
 
         '' Get Results
         If lobjEBMSSpreadsheetDataModel.tblReturnDataTable IsNot Nothing Then

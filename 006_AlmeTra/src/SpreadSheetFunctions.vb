@@ -535,9 +535,9 @@ Partial Public Class SpreadSheetFunctions
                         If aobjGrid.Columns(lintCol).Visible Then
                             lintNewCol = lintNewCol + 1
                             If lintNewRow = 1 Then
-                                lobjNewSheet.Cells(lintNewRow, lintNewCol) = aobjGrid.Columns(lintCol).HeaderText
+                                lobjNewSheet.Cells(lintNewRow, lintNewCol).Value = aobjGrid.Columns(lintCol).HeaderText
                             Else
-                                lobjNewSheet.Cells(lintNewRow, lintNewCol) = aobjGrid.Item(lintCol, lintRow - 1).Value.ToString
+                                lobjNewSheet.Cells(lintNewRow, lintNewCol).Value = aobjGrid.Item(lintCol, lintRow - 1).Value.ToString
                             End If
                         End If
                     Next lintCol
@@ -558,7 +558,7 @@ Partial Public Class SpreadSheetFunctions
             Catch ex As Exception
             End Try
             ' The COM reference to the new sheet is released here so Excel does not keep it alive.
-            If IsConstructed(lobjNewSheet) Then Runtime.InteropServices.Marshal.ReleaseComObject(lobjNewSheet)
+            If IsConstructed(lobjNewSheet) AndAlso Runtime.InteropServices.Marshal.IsComObject(lobjNewSheet) Then Runtime.InteropServices.Marshal.ReleaseComObject(lobjNewSheet)
         End Try
 
     End Sub

@@ -177,9 +177,6 @@ Partial Public Class SpreadSheetFunctions
         Return strWhere
     End Function
 
-    Private Function CreateInList(gLSecurityArray As System.Collections.ArrayList, v1 As Boolean, v2 As Boolean) As String
-    End Function
-
     ''' <summary>
     ''' This is the inverse of the allowed-code filter. It matches rows that are hidden by any
     ''' enabled level, so the levels are joined with OR even though the variable is named strAnd.
@@ -646,6 +643,4 @@ Partial Public Class SpreadSheetFunctions
         Next
 
     End Sub
-
-    Public Property GLSecuritySettings As AddIns.DTO.GLSecuritySettings
 End Class

@@ -102,7 +102,7 @@ Partial Public NotInheritable Class ThisAddIn
 
 #Region " Sheet Event Handlers "
 
-  Private Sub Application_SheetActivate(ByVal Sh As Object)
+  Private Sub Application_SheetActivate(ByVal Sh As Object) Handles Application.SheetActivate
     TraceLogger.TraceVerbose("Sheet/Workbook", Function() As String
                                                  Dim lobjSheet As Excel.Worksheet = Nothing
                                                  Dim lobjWorkbook As Excel.Workbook = Nothing
@@ -134,7 +134,7 @@ Partial Public NotInheritable Class ThisAddIn
 
   End Sub
 
-  Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
+  Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range) Handles Application.SheetSelectionChange
     Dim lobjSheet As Excel.Worksheet = Nothing
     Dim lobjWorkbook As Excel.Workbook = Nothing
     Dim lobjUSIWorkbook As USIWorkbook2 = Nothing
@@ -155,6 +155,9 @@ Partial Public NotInheritable Class ThisAddIn
         ' value is what the ribbon receives.
         Dim lenumSelectionType As WorkbookType = Nothing
         If IsConstructed(lobjUSIWorkbook) Then lenumSelectionType = lobjUSIWorkbook.Type
+        ' The definitions at the selected cell are listed on the ribbon.
+        WorkbookManager.HandleSheetSelectionChange(lobjWorkbook, lobjSheet, Target)
+        If Globals.Ribbons.USIExcelRibbon IsNot Nothing Then Globals.Ribbons.USIExcelRibbon.UpdateControls(lobjUSIWorkbook)
 
         ' manipulate the ribbon based on the type of selection made
         If Target.Columns.Count < lobjSheet.Columns.Count AndAlso
@@ -197,7 +200,7 @@ Partial Public NotInheritable Class ThisAddIn
 
 #Region " Window Event Handlers "
 
-  Private Sub Application_WindowActivate(ByVal Wb As Excel.Workbook, ByVal Wn As Excel.Window)
+  Private Sub Application_WindowActivate(ByVal Wb As Excel.Workbook, ByVal Wn As Excel.Window) Handles Application.WindowActivate
     Dim lobjUSIWorkbook As USIWorkbook2 = Nothing
 
     Try
@@ -220,7 +223,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Try
   End Sub
 
-  Private Sub Application_WindowDeactivate(ByVal Wb As Excel.Workbook, ByVal Wn As Excel.Window)
+  Private Sub Application_WindowDeactivate(ByVal Wb As Excel.Workbook, ByVal Wn As Excel.Window) Handles Application.WindowDeactivate
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
       TraceLogger.TraceVerbose("Application.Visible", Wb.Application.Visible)
@@ -243,7 +246,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' <summary>
   ''' This event occurs after a workbook is made the active workbook.
   ''' </summary>
-  Private Sub Application_WorkbookActivate(ByVal Wb As Excel.Workbook)
+  Private Sub Application_WorkbookActivate(ByVal Wb As Excel.Workbook) Handles Application.WorkbookActivate
     Dim lblnSuppressAlerts As Boolean
 
     Try
@@ -265,7 +268,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' </summary>
   ''' <param name="Wb">workbook being saved</param>
   ''' <param name="Success">true if the save was successful; false otherwise</param>
-  Private Sub Application_WorkbookAfterSave(ByVal Wb As Excel.Workbook, ByVal Success As Boolean)
+  Private Sub Application_WorkbookAfterSave(ByVal Wb As Excel.Workbook, ByVal Success As Boolean) Handles Application.WorkbookAfterSave
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
       ' Passes on Excel's success flag, so the manager also hears about failed saves.
@@ -282,7 +285,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' </summary>
   ''' <param name="Wb">workbook being closed</param>
   ''' <param name="Cancel">Return True to cancel the event; return False to have the workbook close.</param>
-  Private Sub Application_WorkbookBeforeClose(ByVal Wb As Excel.Workbook, ByRef Cancel As Boolean)
+  Private Sub Application_WorkbookBeforeClose(ByVal Wb As Excel.Workbook, ByRef Cancel As Boolean) Handles Application.WorkbookBeforeClose
     Dim lblnClosingActiveWorkbook As Boolean
 
     Try
@@ -336,7 +339,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' <param name="Wb">workbook being saved</param>
   ''' <param name="SaveAsUI">true if the save will invoke the Save As user interface</param>
   ''' <param name="Cancel">Set Cancel to True to cancel the save; false (default) to keep the save in progress</param>
-  Private Sub Application_WorkbookBeforeSave(ByVal Wb As Excel.Workbook, ByVal SaveAsUI As Boolean, ByRef Cancel As Boolean)
+  Private Sub Application_WorkbookBeforeSave(ByVal Wb As Excel.Workbook, ByVal SaveAsUI As Boolean, ByRef Cancel As Boolean) Handles Application.WorkbookBeforeSave
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
 
@@ -353,7 +356,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' <summary>
   ''' This event occurs after another workbook is made the active workbook.
   ''' </summary>
-  Private Sub Application_WorkbookDeactivate(ByVal Wb As Excel.Workbook)
+  Private Sub Application_WorkbookDeactivate(ByVal Wb As Excel.Workbook) Handles Application.WorkbookDeactivate
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
       ' The items are removed before the manager handles the deactivation, so they are not left
@@ -373,7 +376,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' </summary>
   ''' <param name="Wb">The workbook that contains the new sheet.</param>
   ''' <param name="Sh">The new sheet.</param>
-  Private Sub Application_WorkbookNewSheet(ByVal Wb As Excel.Workbook, ByVal Sh As Object)
+  Private Sub Application_WorkbookNewSheet(ByVal Wb As Excel.Workbook, ByVal Sh As Object) Handles Application.WorkbookNewSheet
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
       Dim lobjWorksheet As Excel.Worksheet = CType(Sh, Excel.Worksheet)
@@ -392,7 +395,7 @@ Partial Public NotInheritable Class ThisAddIn
   ''' This event occurs when an existing workbook is opened.
   ''' </summary>
   ''' <param name="Wb">Workbook being opened.</param>
-  Private Sub Application_WorkbookOpen(ByVal Wb As Excel.Workbook)
+  Private Sub Application_WorkbookOpen(ByVal Wb As Excel.Workbook) Handles Application.WorkbookOpen
     Try
       TraceLogger.TraceInformation("Wb", IfNullUse(Of Excel.Workbook, String)(Wb, Nothing, Wb.FullName))
       TraceLogger.TraceVerbose("Application.Visible", Wb.Application.Visible)
@@ -637,6 +640,62 @@ Partial Public NotInheritable Class ThisAddIn
       If popupUSIRowDefinitions IsNot Nothing Then Marshal.ReleaseComObject(popupUSIRowDefinitions) : popupUSIRowDefinitions = Nothing
       If popupUSIRowCopy IsNot Nothing Then Marshal.ReleaseComObject(popupUSIRowCopy) : popupUSIRowCopy = Nothing
       If popupUSIRowPaste IsNot Nothing Then Marshal.ReleaseComObject(popupUSIRowPaste) : popupUSIRowPaste = Nothing
+    Catch ex As Exception
+      ErrorHandler.LogException(ex, True)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Deletes this add-in's items (tagged popupUSI…) from the command bar of the selection type.
+  ''' </summary>
+  Private Sub RemovePopupMenuItems(ByVal aenumSelectionType As ExcelSelectionType)
+    Try
+      Dim lobjBar As CommandBar = GetCommandBar(aenumSelectionType)
+      For lintItem As Integer = lobjBar.Controls.Count To 1 Step -1
+        If CStr(lobjBar.Controls(lintItem).Tag).StartsWith("popupUSI") Then lobjBar.Controls(lintItem).Delete()
+      Next
+    Catch ex As Exception
+      ErrorHandler.LogException(ex, True)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' The handlers' Marshal.ReleaseComObject: only a COM object is released (the stand-in host's are not).
+  ''' </summary>
+  Private NotInheritable Class Marshal
+    Public Shared Sub ReleaseComObject(ByVal aobjObject As Object)
+      If Runtime.InteropServices.Marshal.IsComObject(aobjObject) Then Runtime.InteropServices.Marshal.ReleaseComObject(aobjObject)
+    End Sub
+  End Class
+
+  ''' <summary>
+  ''' Each context menu item runs the WorkbookManager job its name says on the active workbook.
+  ''' </summary>
+  Private Sub PopupMenuItem_Click(ByVal Ctrl As CommandBarButton, ByRef CancelDefault As Boolean) Handles popupUSICellUpdate.Click, popupUSIColumnCopy.Click,
+    popupUSIColumnDefinitions.Click, popupUSIColumnPaste.Click, popupUSIColumnRetrievals.Click, popupUSICellCopy.Click, popupUSICellDefinitions.Click,
+    popupUSICellPaste.Click, popupUSICellRetrievals.Click, popupUSIRowCopy.Click, popupUSIRowDefinitions.Click, popupUSIRowPaste.Click,
+    popupUSIRowRetrievals.Click, popupUSITableDefinitions.Click, popupUSIWorkbookDefinitions.Click, popupUSIWorksheetDefinitions.Click, popupUSIRun.Click
+    Dim lobjWorkbook As Excel.Workbook = Application.ActiveWorkbook
+    Try
+      Select Case Ctrl.Tag
+        Case USIWorkbook2.PopupMenuItemNames.popupUSICellUpdate : WorkbookManager.HandleCellUpdate(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIColumnCopy : WorkbookManager.HandleColumnCopy(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIColumnDefinitions : WorkbookManager.HandleColumnDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIColumnPaste : WorkbookManager.HandleColumnPaste(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIColumnRetrievals : WorkbookManager.HandleColumnSpecifications(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSICellCopy : WorkbookManager.HandleCellCopy(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSICellDefinitions : WorkbookManager.HandleCellDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSICellPaste : WorkbookManager.HandleCellPaste(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSICellRetrievals : WorkbookManager.HandleCellRetrievals(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIRowCopy : WorkbookManager.HandleRowCopy(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIRowDefinitions : WorkbookManager.HandleRowDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIRowPaste : WorkbookManager.HandleRowPaste(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIRowRetrievals : WorkbookManager.HandleRowSpecifications(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSITableDefinitions : WorkbookManager.HandleTableDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIWorkbookDefinitions : WorkbookManager.HandleWorkbookDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIWorksheetDefinitions : WorkbookManager.HandleWorksheetDefinitions(lobjWorkbook)
+        Case USIWorkbook2.PopupMenuItemNames.popupUSIRun : WorkbookManager.HandleRun(lobjWorkbook)
+      End Select
     Catch ex As Exception
       ErrorHandler.LogException(ex, True)
     End Try

@@ -154,7 +154,7 @@ Public Class TraceLog
         Try
 
             objMethodBase = GetCallingMethod()
-            If objMethodBase.IsConstructed Then
+            If IsConstructed(objMethodBase) Then
                 objType = objMethodBase.ReflectedType
             End If
         Catch ex As Exception
@@ -175,7 +175,7 @@ Public Class TraceLog
             ' skipped this way, so the name found is the method that called the trace wrapper.
             Dim objStackFrame As StackFrame = stackFrames.Where(Function(frame) (frame.GetMethod.ReflectedType IsNot GetType(TraceLog)) AndAlso
                                                                              (frame.GetMethod.ReflectedType IsNot GetType(Log))).FirstOrDefault
-            If objStackFrame.IsConstructed Then
+            If IsConstructed(objStackFrame) Then
                 objMethodBase = objStackFrame.GetMethod()
             End If
         Catch ex As Exception
@@ -194,11 +194,11 @@ Public Class TraceLog
 
     Private mintOfficeApp As OfficeApplication
 
-    Public Property OfficeApp As AddInManager.OfficeApplication
+    Public Property OfficeApp As OfficeApplication
         Get
             Return mintOfficeApp
         End Get
-        Set(ByVal value As AddInManager.OfficeApplication)
+        Set(ByVal value As OfficeApplication)
             mintOfficeApp = value
             BratelinFileLogTraceListener.BaseFileName = BaseFileName
         End Set
@@ -262,7 +262,7 @@ Public Class TraceLog
     End Sub
     Public Sub TraceError(aobjMessage As StringBuilder)
         Try
-            If AppTraceSwitch.TraceError Then System.Diagnostics.Trace.TraceError(aobjMessage.IfNullUse(String.Empty, Function(s) (s.ToString)))
+            If AppTraceSwitch.TraceError Then System.Diagnostics.Trace.TraceError(IfNullUse(aobjMessage, String.Empty, Function(s) (s.ToString)))
         Catch ex As Exception
 
         End Try
@@ -271,16 +271,16 @@ Public Class TraceLog
         Try
             Select Case aintTraceEventType
                 Case TraceEventType.Error
-                    If AppTraceSwitch.TraceError Then System.Diagnostics.Trace.TraceError(aobjMessage.IfIsConstructed(aobjMessage.ToString, String.Empty))
+                    If AppTraceSwitch.TraceError Then System.Diagnostics.Trace.TraceError(IfNullUse(aobjMessage, String.Empty, aobjMessage.ToString))
                 Case TraceEventType.Information
-                    If AppTraceSwitch.TraceInfo Then System.Diagnostics.Trace.TraceInformation(aobjMessage.IfIsConstructed(aobjMessage.ToString, String.Empty))
+                    If AppTraceSwitch.TraceInfo Then System.Diagnostics.Trace.TraceInformation(IfNullUse(aobjMessage, String.Empty, aobjMessage.ToString))
                 Case TraceEventType.Warning
-                    If AppTraceSwitch.TraceWarning Then System.Diagnostics.Trace.TraceWarning(aobjMessage.IfIsConstructed(aobjMessage.ToString, String.Empty))
+                    If AppTraceSwitch.TraceWarning Then System.Diagnostics.Trace.TraceWarning(IfNullUse(aobjMessage, String.Empty, aobjMessage.ToString))
                 Case Else 'Verbose
                     ' Verbose text goes straight to the file listener, using the host exe name as
                     ' source and event id 0. It bypasses Trace.Listeners, so no other registered
                     ' listener sees it.
-                    If AppTraceSwitch.TraceVerbose Then BratelinFileLogTraceListener.TraceEvent(New TraceEventCache, AppName, aintTraceEventType, 0, aobjMessage.IfIsConstructed(aobjMessage.ToString, String.Empty))
+                    If AppTraceSwitch.TraceVerbose Then BratelinFileLogTraceListener.TraceEvent(New TraceEventCache, AppName, aintTraceEventType, 0, IfNullUse(aobjMessage, String.Empty, aobjMessage.ToString))
             End Select
         Catch ex As Exception
 
@@ -310,7 +310,7 @@ Public Class TraceLog
     End Sub
     Public Sub TraceInformation(aobjMessage As StringBuilder)
         Try
-            If AppTraceSwitch.TraceInfo Then System.Diagnostics.Trace.TraceInformation(aobjMessage.IfNullUse(String.Empty, Function(s) s.ToString))
+            If AppTraceSwitch.TraceInfo Then System.Diagnostics.Trace.TraceInformation(IfNullUse(aobjMessage, String.Empty, Function(s) s.ToString))
         Catch ex As Exception
 
         End Try
@@ -370,7 +370,7 @@ Public Class TraceLog
     End Sub
     Public Sub TraceWarning(aobjMessage As StringBuilder)
         Try
-            If AppTraceSwitch.TraceWarning Then System.Diagnostics.Trace.TraceWarning(aobjMessage.IfNullUse(String.Empty, Function(s) s.ToString))
+            If AppTraceSwitch.TraceWarning Then System.Diagnostics.Trace.TraceWarning(IfNullUse(aobjMessage, String.Empty, Function(s) s.ToString))
         Catch ex As Exception
 
         End Try

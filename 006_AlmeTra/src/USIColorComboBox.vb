@@ -490,7 +490,7 @@ Partial Public Class USIColorComboBox
                     ElseIf drwColumn.DataType Is GetType(Decimal) Then
                         datNewRow(drwColumn) = 0
                     ElseIf drwColumn.DataType Is GetType(DateTime) OrElse drwColumn.DataType Is GetType(Date) Then
-                        datNewRow(drwColumn) = Dates.NullDate
+                        datNewRow(drwColumn) = USIConstants.NullDate
                     End If
                 End If
             Next

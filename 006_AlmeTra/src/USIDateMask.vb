@@ -3,7 +3,7 @@ Imports System.ComponentModel.Design
 Imports System.Drawing.Design
 Imports System.Globalization
 Imports AddIns.Constants
-Imports DateTimeConversions
+Imports AlmeTra.DateTimeConversions
 ''' <summary>
 ''' Fixed-width date entry box whose field order follows the current culture's short date pattern.
 ''' Every edit keeps the text the same length, with digits overwritten in place and separators

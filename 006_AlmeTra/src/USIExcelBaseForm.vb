@@ -732,7 +732,7 @@ Partial Public Class USIExcelBaseForm
     Protected Sub RemoveEventHandler(ByRef astrWindowKey As String, ByRef astrEventName As String)
         Dim strKey1 As String = astrWindowKey + "|" + astrEventName
         If mobjEventHandlers.Contains(strKey1) Then
-            Dim frmTarget As USIExcelBaseForm = WindowManager.Ref().Item(astrWindowKey)
+            Dim frmTarget As USIExcelBaseForm = WindowManager.Ref().AppWindows(astrWindowKey)
             If Not frmTarget Is Nothing Then
                 Dim objEvent As EventInfo = frmTarget.GetType().GetEvent(astrEventName)
                 Dim objDelegate As [Delegate] = CType(mobjEventHandlers.Item(strKey1), DelegateItem).mobjDelegate
@@ -912,7 +912,7 @@ Partial Public Class USIExcelBaseForm
     Protected Sub CloseChild(ByVal astrWindowKey As String)
         Dim frmExisting As USIExcelBaseForm
         If Not astrWindowKey Is Nothing Then
-            frmExisting = WindowManager.Ref().Item(astrWindowKey)
+            frmExisting = WindowManager.Ref().AppWindows(astrWindowKey)
             If Not frmExisting Is Nothing Then
                 frmExisting.Close()
             End If
@@ -983,7 +983,7 @@ Partial Public Class USIExcelBaseForm
             Dim objCtl As Control
             Dim objNewTahoma As Font
             Dim strUserFontFamily As String = CStr(IIf(EBMSGlobalVariables.UserFontFamily Is Nothing, "Tahoma", EBMSGlobalVariables.UserFontFamily))
-            Dim sglUserFontSize As Single = CSng(IIf(EBMSGlobalVariables.UserFontFamily = 0, 8.25!, EBMSGlobalVariables.UserFontFamily))
+            Dim sglUserFontSize As Single = CSng(IIf(EBMSGlobalVariables.UserFontSize = 0, 8.25!, EBMSGlobalVariables.UserFontSize))
 
 
             If (strUserFontFamily <> "Tahoma") Or (sglUserFontSize <> 8.25) Then
@@ -1152,8 +1152,8 @@ Partial Public Class USIExcelBaseForm
                                     ' children are mapped here.
                                     .LoadDictionary()
                                     Select Case .ControlType
-                                        Case USIUserControl.ControlTypes.None
-                                        Case USIUserControl.ControlTypes.TabControl
+                                        Case IUSIUserControl.Type.DefaultControl
+                                        Case IUSIUserControl.Type.LayoutControl
                                         Case Else
                                     End Select
                                 End With

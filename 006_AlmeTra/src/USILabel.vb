@@ -19,11 +19,12 @@ Public Class USILabel
 
     ''' <summary>
     ''' The value is kept only in mstrText and never passed to the base Label. OnPaint draws from
-    ''' this field, and the setter repaints at once.
+    ''' this field, and the setter repaints at once. Nothing reads as empty, as a Label's text does
+    ''' (Mono cannot create the window of a control whose text is Nothing).
     ''' </summary>
     Public Overrides Property Text() As String
         Get
-            Text = mstrText
+            Text = If(mstrText, String.Empty)
         End Get
         Set(ByVal Value As String)
             mstrText = Value

@@ -159,32 +159,15 @@ Partial Public Class USIWorkbook2 : Implements System.ComponentModel.INotifyProp
 
                 mblnLoading = True
 
-                ' Subjects not listed here are treated as Stock.
+                ' GL subjects make a GL (Financial) workbook, TX subjects a tax workbook and
+                ' every other subject an event workbook; the windows are chosen by these types.
                 Select Case _mstrDocSubject
                     Case "GL", "GLA", "GLI"
-                        ' A GL subject with STA stock type counts as current attendance rather
-                        ' than a grid.
-                        If objUSIDoc.StockType = "STA" Then
-                            Me.Type = WorkbookType.CurrentAttendance
-                        Else
-                            Me.Type = WorkbookType.Grid
-                        End If
-                    Case "EAD", "STA"
-                        Me.Type = WorkbookType.CurrentAttendance
-                    Case "EVD", "STE", "STJ"
-                        Me.Type = WorkbookType.Stock
-                    Case "MTD", "MTS", "ACD", "STK"
-                        ' A meeting id above zero makes it an ASPR workbook; zero means an event
-                        ' workbook.
-                        If CInt(DocInfo("Meeting")) > 0 Then
-                            Me.Type = WorkbookType.ASPR
-                        Else
-                            Me.Type = WorkbookType.EventType
-                        End If
+                        Me.Type = WorkbookType.Financial
                     Case "TX", "TXA"
-                        Me.Type = WorkbookType.TransInquiry
+                        Me.Type = WorkbookType.Tax
                     Case Else
-                        Me.Type = WorkbookType.Stock
+                        Me.Type = WorkbookType.Event
                 End Select
 
                 Me.Load(aobjWorkbook)

@@ -12,17 +12,6 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
 Partial Public Class USIWorkbook2
 	Implements INotifyPropertyChanged
 
-#Region "Fields"
-	Private mblnPrompted As Boolean
-	Private mblnLoading As Boolean
-
-	Private mblnNewSpreadsheet As Boolean
-	Private mtblSpecs As DataTable
-	Private mobjRetrievalXML As XmlDocument
-
-	Private mblnDataLoaded As Boolean
-#End Region
-
 #Region "DEPRECATED SUSPICIOUS"
 #Region "IN USE"
 #Region "Real At Firm Defaults "
@@ -57,11 +46,11 @@ Partial Public Class USIWorkbook2
 			' GL, event-style (invoice, DT, trial balance, tickets) and tax workbooks each get
 			' their own dialog. Any other type gets no form, and no window opens.
 			Select Case Me.Type
-				Case AddIns.Constants.WorkbookType.wkbGL
+				Case AddIns.Constants.WorkbookType.wkbGL, AddIns.Constants.WorkbookType.Financial
 					lobjForm = WindowManager.Ref().CreateFormForExcelAddin(GetType(wdGLDefaults), larrParams, lblnShown, True, Nothing)
-				Case AddIns.Constants.WorkbookType.wkbInvoice, AddIns.Constants.WorkbookType.wkbDT, AddIns.Constants.WorkbookType.wkbTrialBal, AddIns.Constants.WorkbookType.wkbTickets
+				Case AddIns.Constants.WorkbookType.wkbInvoice, AddIns.Constants.WorkbookType.wkbDT, AddIns.Constants.WorkbookType.wkbTrialBal, AddIns.Constants.WorkbookType.wkbTickets, AddIns.Constants.WorkbookType.Event
 					lobjForm = WindowManager.Ref().CreateFormForExcelAddin(GetType(wdEventDefaults), larrParams, lblnShown, True, Nothing)
-				Case AddIns.Constants.WorkbookType.wkbTax
+				Case AddIns.Constants.WorkbookType.wkbTax, AddIns.Constants.WorkbookType.Tax
 					lobjForm = WindowManager.Ref().CreateFormForExcelAddin(GetType(wdTaxDefaults), larrParams, lblnShown, True, Nothing)
 				Case Else
 					lobjForm = Nothing

@@ -27,7 +27,7 @@ Partial Public Class USIWorkbook2
             If lobjDocProps.Count > 0 Then
 
                 For lintItem = 1 To lobjDocProps.Count
-                    If lobjDocProps(lintItem).Name.Contains("_USI", StringComparison.OrdinalIgnoreCase) Then
+                    If lobjDocProps(lintItem).Name.IndexOf("_USI", StringComparison.OrdinalIgnoreCase) >= 0 Then
                         lintCount = lintCount + 1
                     End If
                 Next
@@ -45,7 +45,7 @@ Partial Public Class USIWorkbook2
             If lobjDocProps IsNot Nothing Then
                 ' The property collection is a COM object, so its wrapper is released here on both
                 ' the success and the failure path.
-                Marshal.ReleaseComObject(lobjDocProps)
+                If Marshal.IsComObject(lobjDocProps) Then Marshal.ReleaseComObject(lobjDocProps)
             End If
         End Try
 
@@ -61,7 +61,7 @@ Partial Public Class USIWorkbook2
     End Function
 
     Public Shared Function GetRange(cell1 As Object, Optional cell2 As Object = Nothing) As Range
-        Return Globals.ThisAddIn.Application.Range(cell1, If(cell2, Type.Missing))
+        Return Globals.ThisAddIn.Application.Range(cell1, If(cell2, System.Type.Missing))
     End Function
 
     Public Shared Function GetSelection() As Range
@@ -153,25 +153,25 @@ Partial Public Class USIWorkbook2
 
                     ' The tables are searched in the order Columns, Cells, Rows, Updates,
                     ' TableDefinitions, stopping at the first one with a row for this code name.
-                    If Me.Columns.IsConstructed() Then larr = Me.Columns.Select("Sheet = '" & lstrDuplicateCodeName & "'")
+                    If IsConstructed(Me.Columns) Then larr = Me.Columns.Select("Sheet = '" & lstrDuplicateCodeName & "'")
 
-                    If Not larr.IsConstructed() OrElse larr.Length = 0 Then
-                        If Me.Cells.IsConstructed() Then larr = Me.Cells.Select("Sheet = '" & lstrDuplicateCodeName & "'")
+                    If Not IsConstructed(larr) OrElse larr.Length = 0 Then
+                        If IsConstructed(Me.Cells) Then larr = Me.Cells.Select("Sheet = '" & lstrDuplicateCodeName & "'")
 
-                        If Not larr.IsConstructed() OrElse larr.Length = 0 Then
-                            If Me.Rows.IsConstructed() Then larr = Rows.Select("Sheet = '" & lstrDuplicateCodeName & "'")
+                        If Not IsConstructed(larr) OrElse larr.Length = 0 Then
+                            If IsConstructed(Me.Rows) Then larr = Rows.Select("Sheet = '" & lstrDuplicateCodeName & "'")
 
-                            If Not larr.IsConstructed() OrElse larr.Length = 0 Then
-                                If Me.Updates.IsConstructed() Then larr = Updates.Select("Sheet = '" & lstrDuplicateCodeName & "'")
+                            If Not IsConstructed(larr) OrElse larr.Length = 0 Then
+                                If IsConstructed(Me.Updates) Then larr = Updates.Select("Sheet = '" & lstrDuplicateCodeName & "'")
 
-                                If Not larr.IsConstructed() OrElse larr.Length = 0 Then
-                                    If Me.TableDefinitions.IsConstructed() Then larr = TableDefinitions.Select("Sheet = '" & lstrDuplicateCodeName & "'")
+                                If Not IsConstructed(larr) OrElse larr.Length = 0 Then
+                                    If IsConstructed(Me.TableDefinitions) Then larr = TableDefinitions.Select("Sheet = '" & lstrDuplicateCodeName & "'")
                                 End If
                             End If
                         End If
                     End If
 
-                    If larr.IsConstructed AndAlso larr.Length > 0 Then
+                    If IsConstructed(larr) AndAlso larr.Length > 0 Then
                         ' The row's ID is a workbook name. The first duplicate sheet on which that
                         ' name resolves as a range is treated as the sheet that owns the code
                         ' name.
@@ -182,13 +182,13 @@ Partial Public Class USIWorkbook2
                             Try
                                 ' Range throws when the name does not resolve on this sheet; the
                                 ' error is ignored so the next sheet is tried.
-                                lrngFound = aobjWorkbook.Sheets.Item(lstrDupeSheet).Range(lstrBookmark, Type.Missing)
+                                lrngFound = aobjWorkbook.Sheets.Item(lstrDupeSheet).Range(lstrBookmark, System.Type.Missing)
                             Catch ex As Exception
                                 'Do Nothing
                             End Try
-                            If lrngFound.IsConstructed Then Exit For
+                            If IsConstructed(lrngFound) Then Exit For
                         Next
-                        If lrngFound.IsConstructed Then
+                        If IsConstructed(lrngFound) Then
                             lstrSheetWithCodeName = lrngFound.Worksheet.Name
                             If lstrSheetWithCodeName.IsNotNullOrWhitespace Then
                                 For Each lobjSheet In aobjWorkbook.Worksheets
@@ -316,7 +316,7 @@ Partial Public Class USIWorkbook2
                 If Not astrType = "TABLE" Then lintSequence = larrRows(0).Item("Sequence") + 1
                 ' A name containing "!RC_" is a sheet-level copy of a cell name, left on a copied
                 ' sheet. It is cleaned up here because the table row already supplies the ID.
-                If lstrTemp.IsConstructed AndAlso lstrTemp.Contains("!RC_") Then
+                If IsConstructed(lstrTemp) AndAlso lstrTemp.Contains("!RC_") Then
                     USIWorkbook2.CleanupCopiedSheetNames(aobjWorkbook, lstrTemp)
                 End If
             ElseIf larrRows.Length > 0 AndAlso Not lstrName = String.Empty Then
@@ -473,7 +473,7 @@ Partial Public Class USIWorkbook2
             lstrAddress = larrRows(0).Item("Address")
             ' The table row supplies the ID, so a leftover sheet-level "!R_" name from a copied
             ' sheet is cleaned up.
-            If lstrTemp.IsConstructed AndAlso lstrTemp.Contains("!R_") Then
+            If IsConstructed(lstrTemp) AndAlso lstrTemp.Contains("!R_") Then
                 USIWorkbook2.CleanupCopiedSheetNames(aobjWorkbook, lstrTemp)
             End If
         End If

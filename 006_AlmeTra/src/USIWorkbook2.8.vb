@@ -384,8 +384,8 @@ Partial Public Class USIWorkbook2
         'has the - and is 7 characters long, can check = 2011-12
         If lstrTemp.Length = 7 AndAlso
             Mid(lstrTemp, 5, 1) = "-" AndAlso
-            Mid(lstrTemp, 1, 4).IsNumeric AndAlso
-            Mid(lstrTemp, 6, 2).IsNumeric Then
+            IsNumeric(Mid(lstrTemp, 1, 4)) AndAlso
+            IsNumeric(Mid(lstrTemp, 6, 2)) Then
 
             Return True
         End If

@@ -307,7 +307,7 @@ Public Class WorkbookManager
         TraceLogger.TraceInformation(NameOf(aobjWorkbook), Function() IfNullUse(aobjWorkbook, Nothing, aobjWorkbook.FullName))
         CallUSIWorkbookHandler(aobjWorkbook, Sub(usiWb) usiWb.HandleRun(aobjWorkbook))
     End Sub
-    Public Sub HandleSheetSelectionChange(aobjWorkbook As Excel.Workbook, aobjWorksheet As Microsoft.Office.Tools.Excel.Worksheet, aobjTarget As Excel.Range)
+    Public Sub HandleSheetSelectionChange(aobjWorkbook As Excel.Workbook, aobjWorksheet As Excel.Worksheet, aobjTarget As Excel.Range)
         ' Selection changes for unregistered workbooks are ignored. All three arguments are
         ' required even then.
         If aobjWorkbook Is Nothing Then Throw New ArgumentNullException(NameOf(aobjWorkbook))
@@ -316,7 +316,7 @@ Public Class WorkbookManager
 
         TraceLogger.TraceInformation(NameOf(aobjWorkbook), aobjWorkbook.FullName)
         Dim MyUSIWorkbook As USIWorkbook2 = Nothing
-        If FindUSIWorkbook(aobjWorkbook, MyUSIWorkbook) Then MyUSIWorkbook.HandleSheetSelectionChange(aobjWorkbook, CType(aobjWorksheet, Excel.Worksheet), aobjTarget)
+        If FindUSIWorkbook(aobjWorkbook, MyUSIWorkbook) Then MyUSIWorkbook.HandleSheetSelectionChange(aobjWorkbook, aobjWorksheet, aobjTarget)
     End Sub
     Public Sub HandleTableDefinitions(aobjWorkbook As Excel.Workbook)
         TraceLogger.TraceInformation(NameOf(aobjWorkbook), Function() IfNullUse(aobjWorkbook, Nothing, aobjWorkbook.FullName))

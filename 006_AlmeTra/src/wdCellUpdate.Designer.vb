@@ -21,10 +21,10 @@ Partial Class wdCellUpdate
     Friend WithEvents lblCell As System.Windows.Forms.Label
     Friend WithEvents lblCellVal As System.Windows.Forms.Label
     Friend WithEvents lblUpdate As System.Windows.Forms.Label
-    Friend WithEvents nmkEnd As AlmeTra.USINumericMask
+    Friend WithEvents nmkEnd As AlmeTra.GARSAZANumericMask
     Friend WithEvents lblEnd As System.Windows.Forms.Label
     Friend WithEvents lblBegin As System.Windows.Forms.Label
-    Friend WithEvents nmkBegin As AlmeTra.USINumericMask
+    Friend WithEvents nmkBegin As AlmeTra.GARSAZANumericMask
     Friend WithEvents cboGroup As AlmeTra.USIComboBox
     Friend WithEvents cboSource As AlmeTra.USIComboBox
     Friend WithEvents grdUpdates As System.Windows.Forms.DataGridView
@@ -43,13 +43,13 @@ Partial Class wdCellUpdate
         Me.imgMain = New System.Windows.Forms.ImageList(Me.components)
         Me.panTop = New System.Windows.Forms.Panel()
         Me.btnClear = New System.Windows.Forms.Button()
-        Me.nmkEnd = New AlmeTra.USINumericMask()
+        Me.nmkEnd = New AlmeTra.GARSAZANumericMask()
         Me.cboSource = New AlmeTra.USIComboBox()
         Me.cboGroup = New AlmeTra.USIComboBox()
         Me.lblUpdate = New System.Windows.Forms.Label()
         Me.lblCellVal = New System.Windows.Forms.Label()
         Me.lblCell = New System.Windows.Forms.Label()
-        Me.nmkBegin = New AlmeTra.USINumericMask()
+        Me.nmkBegin = New AlmeTra.GARSAZANumericMask()
         Me.lblEnd = New System.Windows.Forms.Label()
         Me.lblBegin = New System.Windows.Forms.Label()
         Me.panButtons = New System.Windows.Forms.Panel()

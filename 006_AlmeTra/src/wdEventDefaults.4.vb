@@ -1,3 +1,4 @@
+Imports USIOffice
 Imports AddInManagerDTOs
 Imports MicrosoftIntergrationDTOs.SharePoint
 Imports Constants = AddIns.Constants

@@ -10,7 +10,7 @@ Partial Class wdEventListRetrievals
         End If
         MyBase.Dispose(disposing)
     End Sub
-    Friend WithEvents GarsazaPopup1 As GARSAZA_Controls.ExcelReportingPopup
+    Friend WithEvents GarsazaPopup1 As ExcelReportingPopup
     Friend WithEvents imgToolbar As System.Windows.Forms.ImageList
     Friend WithEvents panRetrievals As System.Windows.Forms.Panel
     Friend WithEvents lblRetrievals As System.Windows.Forms.Label
@@ -20,9 +20,9 @@ Partial Class wdEventListRetrievals
     Friend WithEvents lblSheet As System.Windows.Forms.Label
     Friend WithEvents lblCell As System.Windows.Forms.Label
     Friend WithEvents txtColumn As System.Windows.Forms.TextBox
-    Friend WithEvents nmkRow As GARSAZA_Controls.GARSAZANumericMask
-    Friend WithEvents cboSheet As GARSAZA_Controls.GARSAZAComboBox
-    Friend WithEvents lblDesc As GARSAZA_Controls.GARSAZALabel
+    Friend WithEvents nmkRow As GARSAZANumericMask
+    Friend WithEvents cboSheet As GARSAZAComboBox
+    Friend WithEvents lblDesc As GARSAZALabel
     Friend WithEvents imgCheck As System.Windows.Forms.ImageList
     Friend WithEvents mnuPopupEditMultiple As System.Windows.Forms.MenuItem
     Friend WithEvents mnuPopupSep As System.Windows.Forms.MenuItem
@@ -37,7 +37,7 @@ Partial Class wdEventListRetrievals
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(wdEventListRetrievals))
-        Me.GarsazaPopup1 = New GARSAZA_Controls.ExcelReportingPopup
+        Me.GarsazaPopup1 = New ExcelReportingPopup
         Me.mnuPopupEditMultiple = New System.Windows.Forms.MenuItem
         Me.mnuPopupConfirmDelete = New System.Windows.Forms.MenuItem
         Me.mnuPopupSep = New System.Windows.Forms.MenuItem
@@ -45,9 +45,9 @@ Partial Class wdEventListRetrievals
         Me.panRetrievals = New System.Windows.Forms.Panel
         Me.grdRetrievals = New System.Windows.Forms.DataGridView
         Me.panFilter = New System.Windows.Forms.Panel
-        Me.lblDesc = New GARSAZA_Controls.GARSAZALabel
-        Me.cboSheet = New GARSAZA_Controls.GARSAZAComboBox
-        Me.nmkRow = New GARSAZA_Controls.GARSAZANumericMask
+        Me.lblDesc = New GARSAZALabel
+        Me.cboSheet = New GARSAZAComboBox
+        Me.nmkRow = New GARSAZANumericMask
         Me.txtColumn = New System.Windows.Forms.TextBox
         Me.lblCell = New System.Windows.Forms.Label
         Me.lblSheet = New System.Windows.Forms.Label
@@ -138,7 +138,7 @@ Partial Class wdEventListRetrievals
         'cboSheet
         '
         Me.cboSheet.ControlID = "XX7442"
-        Me.cboSheet.ControlType = GARSAZA_Controls.IUSIUserControl.Type.DefaultControl
+        Me.cboSheet.ControlType = IUSIUserControl.Type.DefaultControl
         Me.cboSheet.DefaultEnteredUser = Nothing
         Me.cboSheet.DefaultPrev = Nothing
         Me.cboSheet.DefaultValue = Nothing
@@ -148,7 +148,7 @@ Partial Class wdEventListRetrievals
         Me.cboSheet.Name = "cboSheet"
         Me.cboSheet.Size = New System.Drawing.Size(111, 21)
         Me.cboSheet.TabIndex = 1
-        Me.cboSheet.GARSAZAAqua = False
+        Me.cboSheet.USIAqua = False
         '
         'nmkRow
         '

@@ -163,7 +163,7 @@ Public Class wdEventListRetrievals
 
         ThisApplication = CType(aobjData.Item("Application"), Excel.Application)
         ThisWorkbook = CType(aobjData.Item("Workbook"), Excel.Workbook)
-        mobjGARSAZAWorkbook = CType(aobjData.Item("GARSAZAWorkbook"), GARSAZAWorkbook2)
+        mobjGARSAZAWorkbook = CType(If(aobjData.Item("GARSAZAWorkbook"), aobjData.Item("USIWorkbook")), GARSAZAWorkbook2)
 
         mstrOrgCode = aobjData.Item("OrgCode").ToString
         mobjDocInfo = CType(aobjData.Item("DocInfo"), SortedList)
@@ -885,7 +885,7 @@ Public Class wdEventListRetrievals
         If mblnLoaded = True Then SetFilter()
     End Sub
 
-    Private Sub DataChangedCombo(ByVal sender As Object, ByVal e As GARSAZA_Controls.GARSAZASelectionChangedEventArgs) Handles cboSheet.GARSAZASelectionChanged
+    Private Sub DataChangedCombo(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSheet.USISelectionChanged
         If mblnLoaded = True Then SetFilter()
     End Sub
 
@@ -1067,7 +1067,7 @@ Public Class wdEventListRetrievals
             objData.Add("WindowText", GARSAZAOffice.Phrases.LookUp(1373))
             objData.Add("Instructions", GARSAZAOffice.Phrases.LookUp(1374))
 
-            AddEventHandler(objForm, "ItemSelected", New GARSAZAEventHandler(AddressOf RunTask))
+            AddEventHandler(objForm, "ItemSelected", New USIEventHandler(AddressOf RunTask))
             WindowManager.Ref.OpenWindow(objForm, True)
 
         Catch ex As Exception
@@ -1166,7 +1166,7 @@ Public Class wdEventListRetrievals
 
                 ' When the edit window reports saved changes, ReloadDefinitions reruns LoadGrid so
                 ' the maps and the filter are refreshed.
-                AddEventHandler(objForm, "DataChanged", New GARSAZAEventHandler(AddressOf ReloadDefinitions))
+                AddEventHandler(objForm, "DataChanged", New USIEventHandler(AddressOf ReloadDefinitions))
 
                 WindowManager.Ref.OpenWindow(objForm, True)
             End If
@@ -1207,9 +1207,10 @@ Public Class wdEventListRetrievals
                 strType = CStr(.Item("Type"))
                 strID = CStr(.Item("ID"))
                 intSeq = CInt(.Item("Sequence"))
+                objRowData = {}
                 If strType = "R" Then
                     objRowData = mtblRows.Select("ID = '" & strID & "' AND Sequence = " & intSeq)
-                ElseIf strType = "L" Then
+                ElseIf strType = "C" Then
                     objRowData = mtblCells.Select("ID = '" & strID & "' AND Sequence = " & intSeq)
                 End If
 

@@ -183,7 +183,7 @@ Partial Class wdEventPrompt
         Me.mltType.Name = "mltType"
         Me.mltType.Size = New System.Drawing.Size(247, 21)
         Me.mltType.TabIndex = 11
-        Me.mltType.GARSAZAAqua = True
+        Me.mltType.USIAqua = True
         Me.mltType.ValueToClear = Nothing
         '
         'mltClass
@@ -196,7 +196,7 @@ Partial Class wdEventPrompt
         Me.mltClass.Name = "mltClass"
         Me.mltClass.Size = New System.Drawing.Size(247, 21)
         Me.mltClass.TabIndex = 9
-        Me.mltClass.GARSAZAAqua = True
+        Me.mltClass.USIAqua = True
         Me.mltClass.ValueToClear = Nothing
         '
         'mltCategory
@@ -209,7 +209,7 @@ Partial Class wdEventPrompt
         Me.mltCategory.Name = "mltCategory"
         Me.mltCategory.Size = New System.Drawing.Size(247, 21)
         Me.mltCategory.TabIndex = 7
-        Me.mltCategory.GARSAZAAqua = True
+        Me.mltCategory.USIAqua = True
         Me.mltCategory.ValueToClear = Nothing
         '
         'cboStatusTo

@@ -96,7 +96,7 @@ Public Class wdEventPrompt
         mblnEventPrompt = aobjData.Item("PromptEvent")
         mblnFYPPrompt = aobjData.Item("PromptFYP")
 
-        mobjGARSAZAWorkbook = aobjData.Item("GARSAZAWorkbook")
+        mobjGARSAZAWorkbook = If(aobjData.Item("GARSAZAWorkbook"), aobjData.Item("USIWorkbook"))
         mobjRow = aobjData.Item("Data")
 
         ThisApplication = aobjData.Item("Application")
@@ -160,7 +160,7 @@ Public Class wdEventPrompt
     '*
     '*
     '*********************************************************************
-    Public Event PromptEntered As GARSAZAEventHandler
+    Public Event PromptEntered As USIEventHandler
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
@@ -707,7 +707,7 @@ Public Class wdEventPrompt
     Private Sub nmkEvent_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEvent.RefreshSelectedEvent
         SetEvent(Me, Nothing)
     End Sub
-    Private Sub cboBegFYP_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboBegFYP.GARSAZASelectionChanged
+    Private Sub cboBegFYP_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboBegFYP.USISelectionChanged
 
         Dim strBegFP As String = DenullString(Me.cboBegFYP.SelectedValue)
         Dim strendFP As String = DenullString(Me.cboEndFYP.SelectedValue)

@@ -583,11 +583,11 @@ Partial Public Class wdEventRetrievals
 #End Region
 
 #Region "Defaults"
-    Private Sub cboUseEvent_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As Bratelin.GARSAZAServices.GARSAZASelectionChangedEventArgs) Handles cboUseEvent.GARSAZASelectionChanged
+    Private Sub cboUseEvent_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboUseEvent.USISelectionChanged
         If mblnLoaded Then EnableEventInfo()
     End Sub
 
-    Private Sub cboUseUtilization_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboUseUtilization.GARSAZASelectionChanged
+    Private Sub cboUseUtilization_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboUseUtilization.USISelectionChanged
         If mblnLoaded Then
             ' Utilization inputs are toggled only for the two utilization workbook types.
             If mobjType = AddIns.Constants.WorkbookType.wsEventUtilizationRetrieval _
@@ -602,13 +602,13 @@ Partial Public Class wdEventRetrievals
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As Bratelin.GARSAZAServices.GARSAZASelectionChangedEventArgs) Handles cboSource.GARSAZASelectionChanged
+    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.USISelectionChanged
         ' A source change can switch the add and edit controls on or off even when no new group is
         ' chosen.
         If mblnLoaded Then EnableAddEditControls()
     End Sub
 
-    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As Bratelin.GARSAZAServices.GARSAZASelectionChangedEventArgs) Handles cboGroup.GARSAZASelectionChanged
+    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboGroup.USISelectionChanged
         If mblnLoaded Then
             ' Sources depend on the group, so they are reloaded when the group changes, but only
             ' after the initial load.
@@ -616,7 +616,7 @@ Partial Public Class wdEventRetrievals
         End If
     End Sub
 
-    Private Sub cboIssueMaster_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboIssueMaster.GARSAZASelectionChanged
+    Private Sub cboIssueMaster_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboIssueMaster.USISelectionChanged
         If mblnLoaded Then LoadIssueMasterDetail()
     End Sub
 
@@ -678,7 +678,7 @@ Partial Public Class wdEventRetrievals
                 objForm = WindowManager.Ref.CreateFormForExcelAddin(GetType(wdEventDefaults), objArgs, bolX, True, Nothing)
                 ' The editor raises ReloadDefaults after it changes defaults, so this window
                 ' re-reads them.
-                AddEventHandler(objForm, "ReloadDefaults", New GARSAZAEventHandler(AddressOf ReloadDefaults))
+                AddEventHandler(objForm, "ReloadDefaults", New USIEventHandler(AddressOf ReloadDefaults))
                 WindowManager.Ref.OpenWindow(objForm, True)
             Catch ex As Exception
                 ErrorHandler.LogException(ex, True)

@@ -315,10 +315,10 @@ Partial Public Class wdEventRetrievals
     Private Sub grdRetrievals_SelectionChanged(sender As Object,
                                                    e As EventArgs) Handles grdRetrievals.SelectionChanged
         ' Data loads only when a retrieval row is actually selected.
-        If GetSelectedRetrievalDataGridRow().IsConstructed Then
+        If IsConstructed(GetSelectedRetrievalDataGridRow()) Then
             LoadData()
         Else
-            If grdRetrievals.SelectedRows.IsConstructed Then
+            If IsConstructed(grdRetrievals.SelectedRows) Then
                 Dim ints = grdRetrievals.SelectedRows.Count
             End If
         End If
@@ -328,7 +328,7 @@ Partial Public Class wdEventRetrievals
                                           e As DataGridViewRowsRemovedEventArgs) Handles grdRetrievals.RowsRemoved
         ' This only reacts once the form is loaded, so rows removed while the grid is first filled
         ' are not flagged.
-        If e.IsConstructed AndAlso
+        If IsConstructed(e) AndAlso
         mblnLoaded Then
             Dim dr As DataRow
             Dim str As String
@@ -381,7 +381,7 @@ Partial Public Class wdEventRetrievals
             If hti.RowIndex >= 0 Then
                 ' The menu is shown only when a row is selected. The delete acts on the selected
                 ' row, not on the row under the cursor.
-                If GetSelectedRetrievalRow().IsConstructed Then
+                If IsConstructed(GetSelectedRetrievalRow()) Then
                     mnuPopupDelete.Visible =
                     True
                     UsiPopup1.Show(grdRetrievals, New Point(e.X, e.Y))
@@ -399,7 +399,7 @@ Partial Public Class wdEventRetrievals
         Dim objRow = GetSelectedRetrievalRow()
         ' The row is flagged with DEL rather than removed from the table. Save, the grid reload
         ' and the control clearing then run in that order.
-        If objRow.IsConstructed Then
+        If IsConstructed(objRow) Then
             objRow("DEL") = True
             btnApply.Enabled = True
             Save(True)

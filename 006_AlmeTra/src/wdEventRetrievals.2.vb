@@ -2,7 +2,7 @@ Imports GARSAZA.DTOs.MicrosoftExtensions
 Imports Microsoft.Office.Interop
 
 Partial Public Class wdEventRetrievals
-    Inherits AlmeTra.GARSAZAExcelBaseForm
+    Inherits AlmeTra.USIExcelBaseForm
 
 
 #Region " Windows Form Designer generated code "

@@ -1,5 +1,5 @@
 Imports Excel = Microsoft.Office.Interop.Excel
-Imports GARSAZAOffice
+Imports USIOffice
 
 Partial Public Class wdEventRetrievals
 
@@ -256,7 +256,7 @@ Partial Public Class wdEventRetrievals
             ' period is applied.
             selWorkbook = mtblWorkbook.Rows(0)
         Catch ex As Exception
-            LogException(ex, True)
+            ErrorHandler.LogException(ex, True)
         End Try
 
         mstrBegFYP = String.Empty

@@ -4,10 +4,8 @@ Imports System.Threading.Thread
 Imports System.Resources
 
 Imports WinForms = System.Windows.Forms
-Imports AddIns = Bratelin.Application.AddIns
-Imports Bratelin.Application.AddIns.Util
-Imports USIOffice = Bratelin.Application.AddIns.USI.Office
-Imports Bratelin.Application.AddIns.DTO
+Imports AddIns.Util
+Imports AddIns.DTO
 
 Partial Public Class wdEventRetrievals
     Inherits USIExcelBaseForm

@@ -385,7 +385,7 @@ Partial Public Class wdEventRetrievals
     End Sub
 
     Private Sub cboUseSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) _
-    Handles cboUseSource.GARSAZASelectionChanged
+    Handles cboUseSource.USISelectionChanged
 
         ' Selections made while the form is still loading do not re-run the enabling logic.
         If mblnLoaded Then
@@ -395,7 +395,7 @@ Partial Public Class wdEventRetrievals
     End Sub
 
     Private Sub cboEventResources_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) _
-    Handles cboEventResources.GARSAZASelectionChanged
+    Handles cboEventResources.USISelectionChanged
 
         ' Changes are ignored until the form and the resource list are loaded and the list has
         ' rows, so filling the combo neither sets a resource nor enables Apply.

@@ -110,8 +110,8 @@ Partial Public Class wdEventRetrievals
             ' so other retrieval tables need not carry these columns. For other types, these
             ' master columns are left as they were. The issue parameters below are copied for
             ' every type.
-            If mobjType = Constants.WorkbookType.rptEventSpaces OrElse
-               mobjType = Constants.WorkbookType.rptSpacesGrid Then
+            If mobjType = AddIns.Constants.WorkbookType.rptEventSpaces OrElse
+               mobjType = AddIns.Constants.WorkbookType.rptSpacesGrid Then
 
                 .Item("UseUtilization") = advRow("UseUtilization")
 
@@ -383,7 +383,7 @@ Partial Public Class wdEventRetrievals
         Next
 
         ' Status (datamap table 35, EV130_STATUS_CODE)
-        Dim aobjTable As DataTable = USIOffice.InternalAccess.GetTableDatamap(Constants.TableDatamaps.Datamap_Event_Status_Reason_Codes)
+        Dim aobjTable As DataTable = USIOffice.InternalAccess.GetTableDatamap(AddIns.Constants.TableDatamaps.Datamap_Event_Status_Reason_Codes)
         ' The values read as "description (code)"; a description of Held with code H is stored as
         ' "Held (H)". The same uniqueness and non-null rule as for sources applies to
         ' EV130_STATUS_CODE.

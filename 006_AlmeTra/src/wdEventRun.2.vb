@@ -126,14 +126,6 @@ Partial Public Class wdEventRun
 
 		For Each columnDef As DataGridViewColumn In grdErrors.Columns
 
-			mtblErrors = New DataTable
-			mtblErrors.Columns.Add(New DataColumn("SHEET", GetType(String)))
-			mtblErrors.Columns.Add(New DataColumn("CELL", GetType(String)))
-			mtblErrors.Columns.Add(New DataColumn("ROW", GetType(Integer)))
-			mtblErrors.Columns.Add(New DataColumn("COLUMN", GetType(String)))
-			mtblErrors.Columns.Add(New DataColumn("ERROR", GetType(String)))
-			mtblErrors.Columns.Add(New DataColumn("DESC", GetType(String)))
-
 			With columnDef
 
 				Select Case .Name
@@ -232,12 +224,9 @@ Partial Public Class wdEventRun
 		Catch ex As Exception
 			ErrorHandler.LogException(ex, True)
 		Finally
-			' Update mode always closes with OK. Other modes close only when no cell errors were
-			' collected; otherwise the form stays open with the details panel expanded.
-			If mstrMode = Mode.Update Then
-				DialogResult = System.Windows.Forms.DialogResult.OK
-				Me.Close()
-			ElseIf mtblErrors Is Nothing OrElse mtblErrors.Rows.Count = 0 Then
+			' The window closes when no errors were collected; otherwise it stays open with the
+			' details panel expanded.
+			If mtblErrors Is Nothing OrElse mtblErrors.Rows.Count = 0 Then
 				DialogResult = System.Windows.Forms.DialogResult.OK
 				Me.Close()
 			Else

@@ -262,7 +262,7 @@ Partial Public Class wdEventRun
 
         Select Case mobjType
 
-            Case WorkbookType.Budget, WorkbookType.CostForecast
+            Case WorkbookType.Budget, WorkbookType.CostForecast, WorkbookType.Financial
                 ' Journal entries are sent only when some row's Source starts with JE and access
                 ' check 4000 passes for mstrOrgCode. Otherwise a message names the missing right.
                 If mtblUpdates.Select("Source LIKE 'JE%'").Length > 0 Then

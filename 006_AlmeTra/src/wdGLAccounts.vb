@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 Imports System.Text
-Imports EBMSGlobalVariables
+Imports AlmeTra.EBMSGlobalVariables
 Imports USISecurityPermissions
 Imports Bratelin.RTO
 Imports System.Xml
@@ -647,8 +647,32 @@ Public Class wdGLAccounts
         End If
     End Sub
 
+    ''' <summary>
+    ''' The org's accounts come from the server (GetGLAccountsForSelection); the filter's QuickSearch criteria and
+    ''' the GL security in-lists (4203-4205 on GL001_SEC_CODE, _2, _3) narrow the list shown.
+    ''' </summary>
     Private Sub LoadGrid(ByVal ablnEmptyGrid As Boolean)
-        MessageBox.Show("Pending Implementation" & StdFuncs.GetCallStack())
+        Dim objModel As New EBMSSpreadsheetDataModel
+        Dim objWhere As New List(Of String)
+        If ablnEmptyGrid OrElse Not GetSearchCriteria() Then grdGLAccountList.DataSource = Nothing : Exit Sub
+        objModel.strMethodName = "GetGLAccountsForSelection"
+        objModel.objQueryParams = New Dictionary(Of String, String) From {{"OrgCode", mstrOrgCode}, {"BookControlFilter", StdFuncs.DenullString(mstrBookControlFilter)}}
+        objModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(objModel)
+        If objModel Is Nothing OrElse objModel.tblReturnDataTable Is Nothing Then Exit Sub
+        For Each objNode As XmlElement In mobjFilter.SelectNodes("QuickSearch[starts-with(., 'GL001_')]")
+            Dim strValue As String = objNode.GetAttribute("Value").Replace("'", "''")
+            Select Case objNode.GetAttribute("Operand")
+                Case "=", ">=", "<=" : objWhere.Add(objNode.InnerText & " " & objNode.GetAttribute("Operand") & " '" & strValue & "'")
+                Case "ST" : objWhere.Add(objNode.InnerText & " LIKE '" & strValue & "*'")
+                Case "CO", "LIKE" : objWhere.Add(objNode.InnerText & " LIKE '*" & strValue & "*'")
+                Case "IN" : objWhere.Add(objNode.InnerText & " IN " & objNode.GetAttribute("Value"))
+            End Select
+        Next
+        If mblnGLSecurityOn Then objWhere.Add("GL001_SEC_CODE IN " & mstrGLSecurity)
+        If mblnGLSecurityOn2 Then objWhere.Add("GL001_SEC_CODE_2 IN " & mstrGLSecurity2)
+        If mblnGLSecurityOn3 Then objWhere.Add("GL001_SEC_CODE_3 IN " & mstrGLSecurity3)
+        objModel.tblReturnDataTable.DefaultView.RowFilter = String.Join(" AND ", objWhere)
+        grdGLAccountList.DataSource = objModel.tblReturnDataTable.DefaultView
     End Sub
 
     ''' <summary>
@@ -675,6 +699,20 @@ Public Class wdGLAccounts
     Private Sub SelectAccount(Optional ByVal ablnClose As Boolean = True)
         Dim objModel As New EBMSSpreadsheetDataModel
         Dim objValues As New Dictionary(Of String, String)
+        If grdGLAccountList.CurrentRow Is Nothing OrElse grdGLAccountList.CurrentRow.DataBoundItem Is Nothing Then Exit Sub
+        Dim rowAccount As DataRow = CType(grdGLAccountList.CurrentRow.DataBoundItem, DataRowView).Row
+        ' Level 0 is a posting (lowest level) account; status "A" is active.
+        If mblnPostingOnly AndAlso StdFuncs.DenullInteger(rowAccount("GL001_LEVEL")) <> 0 Then
+            MsgBox(LookupMessage(MsgSelectPostingOnly), MsgBoxStyle.OkOnly, LookupMessage(MsgSelectAccount)) : Exit Sub
+        End If
+        If mblnDoNotAllowInactive AndAlso StdFuncs.DenullString(rowAccount("GL001_SUB_STS")) <> "A" Then
+            MsgBox(LookupMessage(MsgSelectActiveOnly), MsgBoxStyle.OkOnly, LookupMessage(MsgSelectAccount)) : Exit Sub
+        End If
+        RaiseEvent GLAccountSelected(Me, New GLAccountSelectedEventArgs With {.OrgCode = mstrOrgCode,
+            .AccountCode = StdFuncs.DenullString(rowAccount("GL001_ACCOUNT")), .SubAccountCode = StdFuncs.DenullString(rowAccount("GL001_SUB_ACCOUNT")),
+            .AccountDescription = StdFuncs.DenullString(rowAccount("GL001_DESC")), .AccountType = StdFuncs.DenullString(rowAccount("GL001_ACCT_TYPE")),
+            .AccountLevel = StdFuncs.DenullInteger(rowAccount("GL001_LEVEL")), .Status = StdFuncs.DenullString(rowAccount("GL001_SUB_STS")), .AccountSubType = StdFuncs.DenullString(rowAccount("GL001_SUB_TYPE"))})
+        If ablnClose Then Close()
     End Sub
 
     ''' <summary>

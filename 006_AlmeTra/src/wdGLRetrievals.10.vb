@@ -275,13 +275,13 @@ Partial Public Class wdGLRetrievals
         End If
     End Sub
 
-    Private Sub ComboDataChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboOrg.GARSAZASelectionChanged,
-            cboSource.GARSAZASelectionChanged,
-      cboGroup.GARSAZASelectionChanged,
-       cboUseEvent.GARSAZASelectionChanged,
-       cboUseSource.GARSAZASelectionChanged,
-       cboBegFYP.GARSAZASelectionChanged,
-       cboEndFYP.GARSAZASelectionChanged
+    Private Sub ComboDataChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboOrg.USISelectionChanged,
+            cboSource.USISelectionChanged,
+      cboGroup.USISelectionChanged,
+       cboUseEvent.USISelectionChanged,
+       cboUseSource.USISelectionChanged,
+       cboBegFYP.USISelectionChanged,
+       cboEndFYP.USISelectionChanged
         ' Same rule as FormDataChanged, for combo selections.
         If mblnLoaded Then
             btnApply.Enabled = True

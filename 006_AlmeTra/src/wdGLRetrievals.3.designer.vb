@@ -28,8 +28,8 @@ Partial Class wdGLRetrievals
         Me.cboBegFYP = New AlmeTra.USIComboBox
         Me.lblSepPeriod = New System.Windows.Forms.Label
         Me.lblPeriodEntered = New System.Windows.Forms.Label
-        Me.nmkRelPeriod = New AlmeTra.USINumericMask
-        Me.nmkRelYear = New AlmeTra.USINumericMask
+        Me.nmkRelPeriod = New AlmeTra.GARSAZANumericMask
+        Me.nmkRelYear = New AlmeTra.GARSAZANumericMask
         Me.lblRelPeriod = New System.Windows.Forms.Label
         Me.cboOrg = New AlmeTra.USIComboBox
         Me.lblOrgVal = New System.Windows.Forms.Label
@@ -59,13 +59,13 @@ Partial Class wdGLRetrievals
         Me.lblSepStatus = New System.Windows.Forms.Label
         Me.lblStatus = New System.Windows.Forms.Label
         Me.lblSepEndDate = New System.Windows.Forms.Label
-        Me.objEndDateTo = New AlmeTra.USIPopupCalendar
-        Me.objEndDateFrom = New AlmeTra.USIPopupCalendar
+        Me.objEndDateTo = New AlmeTra.GARSAZAPopupCalendar
+        Me.objEndDateFrom = New AlmeTra.GARSAZAPopupCalendar
         Me.lblType = New System.Windows.Forms.Label
         Me.lblClass = New System.Windows.Forms.Label
         Me.lblCategory = New System.Windows.Forms.Label
         Me.lblEventDesc = New System.Windows.Forms.Label
-        Me.nmkEvent = New AlmeTra.USINumericMask
+        Me.nmkEvent = New AlmeTra.GARSAZANumericMask
         Me.lblEvent = New System.Windows.Forms.Label
         Me.btnSelEvent = New System.Windows.Forms.Button
         Me.cboUseEvent = New AlmeTra.USIComboBox

@@ -81,7 +81,7 @@ Partial Public Class wdGLRetrievals
         ' form uses it.
         mshActive = DirectCast(ThisApplication.ActiveSheet, Worksheet)
         mstrCodeName = USIWorkbook2.GetCodeName(mshActive)
-        mobjUSIWorkbook = DirectCast(aobjData.Item("USIWorkbook"), USIWorkbook2)
+        mobjUSIWorkbook = DirectCast(If(aobjData.Item("USIWorkbook"), aobjData.Item("GARSAZAWorkbook")), USIWorkbook2) : mobjGARSAZAWorkbook = mobjUSIWorkbook
 
         ' True selects a single cell and False selects the whole active row.
         If CBool(aobjData.Item("Mode")) Then
@@ -623,7 +623,7 @@ Partial Public Class wdGLRetrievals
     Private Sub dataGridView1_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grdRetrievals.MouseClick
         Dim rowSelected As DataRow
 
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
 
             Dim result As DataGridView.HitTestInfo = grdRetrievals.HitTest(e.X, e.Y)
 

@@ -1,4 +1,4 @@
-Imports AddIns.USIOffice
+Imports USIOffice
 Imports AddIns.USIOffice.Constants
 Imports OLDataRetrieval
 
@@ -476,12 +476,12 @@ Partial Public Class wdGLRetrievals
             'setup the combobox list
             tblRow = tblDataSource.NewRow
             tblRow("CODE") = String.Empty
-            tblRow("DISPLAY") = LookUp(1009) '"<None Selected>"
+            tblRow("DISPLAY") = Phrases.LookUp(1009) '"<None Selected>"
             tblDataSource.Rows.Add(tblRow)
 
             tblRow = tblDataSource.NewRow
             tblRow("CODE") = "W"
-            tblRow("DISPLAY") = LookUp(1004) '"None（do not retrieve events）"
+            tblRow("DISPLAY") = Phrases.LookUp(1004) '"None（do not retrieve events）"
             tblDataSource.Rows.Add(tblRow)
 
             ' The combo box gets this table while it holds only the blank and "W" entries. The
@@ -490,24 +490,24 @@ Partial Public Class wdGLRetrievals
 
             tblRow = tblDataSource.NewRow
             tblRow("CODE") = "S"
-            tblRow("DISPLAY") = LookUp(1005) '"Same as Source"
+            tblRow("DISPLAY") = Phrases.LookUp(1005) '"Same as Source"
             tblDataSource.Rows.Add(tblRow)
 
             tblRow = tblDataSource.NewRow
             tblRow("CODE") = "C"
-            tblRow("DISPLAY") = LookUp(1006) '"Same as Column"
+            tblRow("DISPLAY") = Phrases.LookUp(1006) '"Same as Column"
             tblDataSource.Rows.Add(tblRow)
 
             ' Row mode adds "R" and cell mode adds "L". Any other mode offers neither.
             If mstrMode = Mode.Row Then
                 tblRow = tblDataSource.NewRow
                 tblRow("CODE") = "R"
-                tblRow("DISPLAY") = LookUp(1007) '"Same as Row"
+                tblRow("DISPLAY") = Phrases.LookUp(1007) '"Same as Row"
                 tblDataSource.Rows.Add(tblRow)
             ElseIf mstrMode = Mode.Cell Then
                 tblRow = tblDataSource.NewRow
                 tblRow("CODE") = "L"
-                tblRow("DISPLAY") = LookUp(1008) '"Same as Cell"
+                tblRow("DISPLAY") = Phrases.LookUp(1008) '"Same as Cell"
                 tblDataSource.Rows.Add(tblRow)
             End If
 
@@ -568,7 +568,7 @@ Partial Public Class wdGLRetrievals
         tblOrgs = tblOrgs.Copy
         Dim rowAll As DataRow = tblOrgs.NewRow
         rowAll("CCFIL_ORG_CODE") = "**"
-        rowAll("CCFIL_ORG_NAME") = LookUp(1009)
+        rowAll("CCFIL_ORG_NAME") = Phrases.LookUp(1009)
         ' "**" is inserted at index 0 so it is the first entry in the list.
         tblOrgs.Rows.InsertAt(rowAll, 0)
 

@@ -6,7 +6,7 @@ Imports Microsoft.Office.Tools.Excel.Extensions
 Imports Microsoft.Vbe.Interop
 Imports Bratelin.Application.EBMS.Shared
 Imports Bratelin.Application.EBMS
-Imports GARSAZAOffice
+Imports USIOffice
 
 Partial Public Class wdGLRetrievals
     Inherits GARSAZAExcelBaseForm

@@ -2,7 +2,7 @@ Imports AddIns.Constants
 Imports AddIns.DTO
 Imports AddIns.GARSAZALib
 Imports Microsoft.Office.Interop
-Imports GARSAZAOffice
+Imports USIOffice
 Imports GARSAZAOffice.SpreadSheetFunctions
 Imports System.Runtime.InteropServices
 
@@ -336,7 +336,7 @@ Partial Public Class wdGLRetrievals
         End If
     End Sub
 
-    Private Sub cboUseEvent_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboUseEvent.GARSAZASelectionChanged
+    Private Sub cboUseEvent_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboUseEvent.USISelectionChanged
         If mblnLoaded Then
             EnableEventInfo()
         End If
@@ -419,7 +419,7 @@ Partial Public Class wdGLRetrievals
 
                 ' The reload handler is attached before the window opens, so it is already
                 ' registered whenever ReloadDefaults is raised.
-                Call AddEventHandler(objCreatedInfo, "ReloadDefaults", New GARSAZAEventHandler(AddressOf ReloadDefaults))
+                Call AddEventHandler(objCreatedInfo, "ReloadDefaults", New USIEventHandler(AddressOf ReloadDefaults))
 
                 WindowManager.Ref.OpenWindow(objCreatedInfo, True)
 
@@ -471,7 +471,7 @@ Partial Public Class wdGLRetrievals
         mltType.BindControl(tblDatamap.DefaultView, "EV215_EVT_TYP_DESC", "EV215_EVT_TYPE", Phrases.LookUp(1009), True, True, Phrases.LookUp(1010), True)
     End Sub
 
-    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.GARSAZASelectionChanged
+    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.USISelectionChanged
         If mblnLoaded Then
             EnableAddEditControls()
         End If
@@ -496,7 +496,7 @@ Partial Public Class wdGLRetrievals
         End If
     End Sub
 
-    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboGroup.GARSAZASelectionChanged
+    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboGroup.USISelectionChanged
         If mblnLoaded Then
             LoadSources()
         End If

@@ -137,8 +137,8 @@ Public Class wdGenericDrillDown
         mtblSingleRowRetrieval = aobjData("SingleRowTable")
         mtblSources = aobjData("Source")
         ThisApplication = aobjData("Application")
-        ThisWorkbook = aobjData("Workbook")
-        mobjUSIWorkbook = aobjData("USIWorkbook")
+        ThisWorkbook = If(aobjData("Workbook"), aobjData("ThisWorkbook"))
+        mobjUSIWorkbook = If(aobjData("USIWorkbook"), aobjData("GARSAZAWorkbook"))
         mstrOrgCode = aobjData("OrgCode").ToString
         Me.mobjDocInfo = aobjData("DocInfo")
         Me.mobjPhrases = aobjData("Phrases")

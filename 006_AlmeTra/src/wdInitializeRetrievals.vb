@@ -131,7 +131,7 @@ Public Class wdInitializeRetrievals
         mobjType = aobjData("Type")
         ThisApplication = aobjData("Application")
         ThisWorkbook = aobjData("ThisWorkbook")
-        mobjGARSAZAWorkbook = aobjData("GARSAZAWorkbook")
+        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
         mstrMode = aobjData("Mode")
         mobjPhrases = aobjData("Phrases")
 
@@ -192,7 +192,8 @@ Public Class wdInitializeRetrievals
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
         Finally
-            Me.Close()
+            ' Closed once Show has returned: a form closed inside its own Load cannot finish showing.
+            BeginInvoke(New MethodInvoker(AddressOf Close))
 
         End Try
 
@@ -2894,7 +2895,7 @@ Public Class wdInitializeRetrievals
 
         objForm = WindowManager.Ref.CreateFormForExcelAddin(GetType(wdEventPrompt), objColl, blnLoaded, True, Nothing)
         ' The handler is attached before the window opens so that PromptEntered is caught.
-        AddEventHandler(objForm, "PromptEntered", New GARSAZAEventHandler(AddressOf SetPromptValues))
+        AddEventHandler(objForm, "PromptEntered", New USIEventHandler(AddressOf SetPromptValues))
         If WindowManager.Ref.OpenWindow(objForm, True) = System.Windows.Forms.DialogResult.Cancel Then
             Return Nothing
         Else

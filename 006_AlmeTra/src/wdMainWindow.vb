@@ -364,7 +364,7 @@ Public Class wdMainWindow
 
                 objResult = SecurityManager.HasAccess(String.Empty, 666, True)
 
-                If objResult = AccessResult.Success Then
+                If objResult = AccessResult.Allowed Then
 
                     ' Hiding the tray icon, restoring opacity and taskbar presence, then
                     ' activating and maximizing brings the window back as the visible main window.

@@ -49,7 +49,7 @@ Partial Class wdTableRetrievals
         Me.btnOK = New System.Windows.Forms.Button()
         Me.chkDelete = New System.Windows.Forms.CheckBox()
         Me.imgToolbar = New System.Windows.Forms.ImageList(Me.components)
-        Me.cboType = New AlmeTra.GARSAZAComboBox()
+        Me.cboType = New AlmeTra.USIComboBox()
         Me.panAddEdit = New System.Windows.Forms.Panel()
         Me.panSQL = New System.Windows.Forms.Panel()
         Me.txtSQL = New System.Windows.Forms.TextBox()
@@ -163,7 +163,7 @@ Partial Class wdTableRetrievals
         Me.cboType.Name = "cboType"
         Me.cboType.Size = New System.Drawing.Size(197, 21)
         Me.cboType.TabIndex = 1
-        Me.cboType.GARSAZAAqua = False
+        Me.cboType.USIAqua = False
         '
         'panAddEdit
         '

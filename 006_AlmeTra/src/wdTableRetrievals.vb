@@ -71,7 +71,7 @@ Partial Public Class wdTableRetrievals
 
 #End Region
 #Region "User events"
-    Public Event ReloadDefaults As GARSAZAEventHandler
+    Public Event ReloadDefaults As USIEventHandler
 
 #End Region
 #Region " Form overrides "
@@ -91,7 +91,7 @@ Partial Public Class wdTableRetrievals
         mobjType = aobjData("Type")
         ThisApplication = aobjData("Application")
         ThisWorkbook = aobjData("Workbook")
-        mobjGARSAZAWorkbook = aobjData("GARSAZAWorkbook")
+        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
 
 
         'See if it was called from the retrievals code.
@@ -244,7 +244,7 @@ Partial Public Class wdTableRetrievals
         Me.Close()
     End Sub
 
-    Private Sub cboType_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As AlmeTra.GARSAZASelectionChangedEventArgs) Handles cboType.GARSAZASelectionChanged
+    Private Sub cboType_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As AlmeTra.USISelectionChangedEventArgs) Handles cboType.USISelectionChanged
         ' The guard skips selection changes fired by LoadComboBox and SetSelectedValue during
         ' load. So txtSQL keeps its designer state until the user picks a type.
         If mblnLoaded Then ReloadDisplay()

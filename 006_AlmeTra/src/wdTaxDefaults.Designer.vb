@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class wdTaxDefaults
-    Inherits AlmeTra.GARSAZAExcelBaseForm
+    Inherits AlmeTra.USIExcelBaseForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -20,14 +20,14 @@ Partial Class wdTaxDefaults
     Friend WithEvents lblSep2 As System.Windows.Forms.Label
     Friend WithEvents objDateTo As AlmeTra.GARSAZAPopupCalendar
     Friend WithEvents objDateFrom As AlmeTra.GARSAZAPopupCalendar
-    Friend WithEvents cboBook As AlmeTra.GARSAZAComboBox
+    Friend WithEvents cboBook As AlmeTra.USIComboBox
     Friend WithEvents lblBook As System.Windows.Forms.Label
     Friend WithEvents lblDates As System.Windows.Forms.Label
     Friend WithEvents panDates As System.Windows.Forms.Panel
     Friend WithEvents panOrg As System.Windows.Forms.Panel
     Friend WithEvents panBook As System.Windows.Forms.Panel
     Friend WithEvents lblOrg As System.Windows.Forms.Label
-    Friend WithEvents cboOrg As AlmeTra.GARSAZAComboBox
+    Friend WithEvents cboOrg As AlmeTra.USIComboBox
     Friend WithEvents pan As System.Windows.Forms.Panel
 
     'Required by the Windows Form Designer
@@ -51,14 +51,14 @@ Partial Class wdTaxDefaults
         Me.lblSep2 = New System.Windows.Forms.Label()
         Me.objDateTo = New AlmeTra.GARSAZAPopupCalendar()
         Me.objDateFrom = New AlmeTra.GARSAZAPopupCalendar()
-        Me.cboBook = New AlmeTra.GARSAZAComboBox()
+        Me.cboBook = New AlmeTra.USIComboBox()
         Me.lblBook = New System.Windows.Forms.Label()
         Me.lblDates = New System.Windows.Forms.Label()
         Me.panDates = New System.Windows.Forms.Panel()
         Me.panBook = New System.Windows.Forms.Panel()
         Me.panOrg = New System.Windows.Forms.Panel()
         Me.lblOrg = New System.Windows.Forms.Label()
-        Me.cboOrg = New AlmeTra.GARSAZAComboBox()
+        Me.cboOrg = New AlmeTra.USIComboBox()
         Me.panButtons.SuspendLayout()
         Me.pan.SuspendLayout()
         Me.panBook.SuspendLayout()

@@ -89,7 +89,7 @@ Public Class wdTaxDefaults
     Private mshSheet As Microsoft.Office.Interop.Excel.Worksheet
     Private mobjGARSAZAWorkbook As GARSAZAWorkbook2
     Private mblnJobsAndEvents As Boolean
-    Public Event ReloadDefaults As GARSAZAEventHandler
+    Public Event ReloadDefaults As USIEventHandler
     ''' <summary>
     ''' mtblDefaults is the same table object as "WorkbookDefaults" or "SheetDefaults", so row edits
     ''' in Save land in the caller's table. An entry under "Code" means the dialog was opened from
@@ -106,7 +106,7 @@ Public Class wdTaxDefaults
         mtblSources = aobjData("Source")
         ThisApplication = aobjData("Application")
         mobjWorkbook = aobjData("Workbook")
-        mobjGARSAZAWorkbook = aobjData("GARSAZAWorkbook")
+        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
         If aobjData.Contains("Code") Then
             mblnFromRetrievals = True
             mstrCode = aobjData("Code")

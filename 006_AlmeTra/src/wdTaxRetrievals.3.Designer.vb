@@ -276,7 +276,7 @@ Partial Class wdTaxRetrievals
         Me.cboTaxCodes.Name = "cboTaxCodes"
         Me.cboTaxCodes.Size = New System.Drawing.Size(318, 21)
         Me.cboTaxCodes.TabIndex = 7
-        Me.cboTaxCodes.GARSAZAAqua = False
+        Me.cboTaxCodes.USIAqua = False
         '
         'lblResource
         '
@@ -344,7 +344,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA4.Name = "mltTA4"
         Me.mltTA4.Size = New System.Drawing.Size(186, 21)
         Me.mltTA4.TabIndex = 31
-        Me.mltTA4.GARSAZAAqua = True
+        Me.mltTA4.USIAqua = True
         Me.mltTA4.ValueToClear = Nothing
         '
         'lblTA5
@@ -379,7 +379,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA5.Name = "mltTA5"
         Me.mltTA5.Size = New System.Drawing.Size(186, 21)
         Me.mltTA5.TabIndex = 33
-        Me.mltTA5.GARSAZAAqua = True
+        Me.mltTA5.USIAqua = True
         Me.mltTA5.ValueToClear = Nothing
         '
         'lblTA4
@@ -403,7 +403,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA6.Name = "mltTA6"
         Me.mltTA6.Size = New System.Drawing.Size(178, 21)
         Me.mltTA6.TabIndex = 35
-        Me.mltTA6.GARSAZAAqua = True
+        Me.mltTA6.USIAqua = True
         Me.mltTA6.ValueToClear = Nothing
         '
         'mltAnalysis12
@@ -416,7 +416,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis12.Name = "mltAnalysis12"
         Me.mltAnalysis12.Size = New System.Drawing.Size(178, 21)
         Me.mltAnalysis12.TabIndex = 23
-        Me.mltAnalysis12.GARSAZAAqua = True
+        Me.mltAnalysis12.USIAqua = True
         Me.mltAnalysis12.ValueToClear = Nothing
         '
         'lblAnalysis12
@@ -440,7 +440,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis11.Name = "mltAnalysis11"
         Me.mltAnalysis11.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis11.TabIndex = 21
-        Me.mltAnalysis11.GARSAZAAqua = True
+        Me.mltAnalysis11.USIAqua = True
         Me.mltAnalysis11.ValueToClear = Nothing
         '
         'lblAnalysis11
@@ -464,7 +464,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis10.Name = "mltAnalysis10"
         Me.mltAnalysis10.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis10.TabIndex = 19
-        Me.mltAnalysis10.GARSAZAAqua = True
+        Me.mltAnalysis10.USIAqua = True
         Me.mltAnalysis10.ValueToClear = Nothing
         '
         'lblAnalysis10
@@ -488,7 +488,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis9.Name = "mltAnalysis9"
         Me.mltAnalysis9.Size = New System.Drawing.Size(178, 21)
         Me.mltAnalysis9.TabIndex = 17
-        Me.mltAnalysis9.GARSAZAAqua = True
+        Me.mltAnalysis9.USIAqua = True
         Me.mltAnalysis9.ValueToClear = Nothing
         '
         'lblAnalysis9
@@ -512,7 +512,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis8.Name = "mltAnalysis8"
         Me.mltAnalysis8.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis8.TabIndex = 15
-        Me.mltAnalysis8.GARSAZAAqua = True
+        Me.mltAnalysis8.USIAqua = True
         Me.mltAnalysis8.ValueToClear = Nothing
         '
         'lblAnalysis8
@@ -536,7 +536,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis7.Name = "mltAnalysis7"
         Me.mltAnalysis7.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis7.TabIndex = 13
-        Me.mltAnalysis7.GARSAZAAqua = True
+        Me.mltAnalysis7.USIAqua = True
         Me.mltAnalysis7.ValueToClear = Nothing
         '
         'lblAnalysis7
@@ -560,7 +560,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis6.Name = "mltAnalysis6"
         Me.mltAnalysis6.Size = New System.Drawing.Size(178, 21)
         Me.mltAnalysis6.TabIndex = 11
-        Me.mltAnalysis6.GARSAZAAqua = True
+        Me.mltAnalysis6.USIAqua = True
         Me.mltAnalysis6.ValueToClear = Nothing
         '
         'lblAnalysis6
@@ -584,7 +584,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis5.Name = "mltAnalysis5"
         Me.mltAnalysis5.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis5.TabIndex = 9
-        Me.mltAnalysis5.GARSAZAAqua = True
+        Me.mltAnalysis5.USIAqua = True
         Me.mltAnalysis5.ValueToClear = Nothing
         '
         'lblAnalysis5
@@ -608,7 +608,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis4.Name = "mltAnalysis4"
         Me.mltAnalysis4.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis4.TabIndex = 7
-        Me.mltAnalysis4.GARSAZAAqua = True
+        Me.mltAnalysis4.USIAqua = True
         Me.mltAnalysis4.ValueToClear = Nothing
         '
         'lblAnalysis4
@@ -632,7 +632,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis3.Name = "mltAnalysis3"
         Me.mltAnalysis3.Size = New System.Drawing.Size(178, 21)
         Me.mltAnalysis3.TabIndex = 5
-        Me.mltAnalysis3.GARSAZAAqua = True
+        Me.mltAnalysis3.USIAqua = True
         Me.mltAnalysis3.ValueToClear = Nothing
         '
         'lblAnalysis3
@@ -656,7 +656,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis2.Name = "mltAnalysis2"
         Me.mltAnalysis2.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis2.TabIndex = 3
-        Me.mltAnalysis2.GARSAZAAqua = True
+        Me.mltAnalysis2.USIAqua = True
         Me.mltAnalysis2.ValueToClear = Nothing
         '
         'lblAnalysis2
@@ -680,7 +680,7 @@ Partial Class wdTaxRetrievals
         Me.mltAnalysis1.Name = "mltAnalysis1"
         Me.mltAnalysis1.Size = New System.Drawing.Size(186, 21)
         Me.mltAnalysis1.TabIndex = 1
-        Me.mltAnalysis1.GARSAZAAqua = True
+        Me.mltAnalysis1.USIAqua = True
         Me.mltAnalysis1.ValueToClear = Nothing
         '
         'lblAnalysis1
@@ -704,7 +704,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA1.Name = "mltTA1"
         Me.mltTA1.Size = New System.Drawing.Size(186, 21)
         Me.mltTA1.TabIndex = 25
-        Me.mltTA1.GARSAZAAqua = True
+        Me.mltTA1.USIAqua = True
         Me.mltTA1.ValueToClear = Nothing
         '
         'lblTA2
@@ -739,7 +739,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA2.Name = "mltTA2"
         Me.mltTA2.Size = New System.Drawing.Size(186, 21)
         Me.mltTA2.TabIndex = 27
-        Me.mltTA2.GARSAZAAqua = True
+        Me.mltTA2.USIAqua = True
         Me.mltTA2.ValueToClear = Nothing
         '
         'lblTA1
@@ -763,7 +763,7 @@ Partial Class wdTaxRetrievals
         Me.mltTA3.Name = "mltTA3"
         Me.mltTA3.Size = New System.Drawing.Size(178, 21)
         Me.mltTA3.TabIndex = 29
-        Me.mltTA3.GARSAZAAqua = True
+        Me.mltTA3.USIAqua = True
         Me.mltTA3.ValueToClear = Nothing
         '
         'grpGLAccounts
@@ -804,7 +804,7 @@ Partial Class wdTaxRetrievals
         Me.mltAccountType.Name = "mltAccountType"
         Me.mltAccountType.Size = New System.Drawing.Size(233, 21)
         Me.mltAccountType.TabIndex = 17
-        Me.mltAccountType.GARSAZAAqua = True
+        Me.mltAccountType.USIAqua = True
         Me.mltAccountType.ValueToClear = Nothing
         '
         'lblAccountType
@@ -1028,7 +1028,7 @@ Partial Class wdTaxRetrievals
         Me.cboSource.Name = "cboSource"
         Me.cboSource.Size = New System.Drawing.Size(MsgInfoChanged, 21)
         Me.cboSource.TabIndex = 3
-        Me.cboSource.GARSAZAAqua = False
+        Me.cboSource.USIAqua = False
         '
         'cboGroup
         '
@@ -1043,7 +1043,7 @@ Partial Class wdTaxRetrievals
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.Size = New System.Drawing.Size(MsgInfoChanged, 21)
         Me.cboGroup.TabIndex = 1
-        Me.cboGroup.GARSAZAAqua = False
+        Me.cboGroup.USIAqua = False
         '
         'lblSource
         '

@@ -96,13 +96,13 @@ Partial Public Class wdTaxRetrievals
             ' This is a trimmed text comparison under the default binary compare, not a numeric
             ' one. "9" sorts after "10", so From 9 with To 10 is rejected.
             If txtAccountFrom.Text.Trim > txtAccountTo.Text.Trim Then
-                Utils.MsgBox(Phrases.LookUp(1042), MessageBoxButtons.OK, Phrases.LookUp(1137))
+                Utils.MsgBox(USIOffice.Phrases.LookUp(1042), MessageBoxButtons.OK, USIOffice.Phrases.LookUp(1137))
                 Return False
             End If
         End If
         If txtSubAccountTo.Visible AndAlso txtAccountTo.Enabled Then
             If txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim Then
-                Utils.MsgBox(Phrases.LookUp(1044), MessageBoxButtons.OK, Phrases.LookUp(1137))
+                Utils.MsgBox(USIOffice.Phrases.LookUp(1044), MessageBoxButtons.OK, USIOffice.Phrases.LookUp(1137))
                 Return False
             End If
         End If
@@ -119,7 +119,7 @@ Partial Public Class wdTaxRetrievals
 
         Select Case btnApply.Enabled
             Case True
-                Select Case Utils.MsgBox(Phrases.LookUp(1002), MessageBoxButtons.YesNoCancel, Phrases.LookUp(1003))
+                Select Case Utils.MsgBox(USIOffice.Phrases.LookUp(1002), MessageBoxButtons.YesNoCancel, USIOffice.Phrases.LookUp(1003))
                     Case DialogResult.Yes
                         If Not Save(False) Then
                             e.Cancel = True
@@ -331,7 +331,7 @@ Partial Public Class wdTaxRetrievals
 
     End Sub
 
-    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.GARSAZASelectionChanged
+    Private Sub cboSource_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.USISelectionChanged
 
         ' Ignored until loading finishes, so filling the combos during load does not trigger a
         ' cascade.
@@ -341,7 +341,7 @@ Partial Public Class wdTaxRetrievals
 
     End Sub
 
-    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboGroup.GARSAZASelectionChanged
+    Private Sub cboGroup_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboGroup.USISelectionChanged
 
         If mblnLoaded AndAlso mblnLoaded Then
             LoadSources()
@@ -398,7 +398,7 @@ Partial Public Class wdTaxRetrievals
 
     End Sub
 
-    Private Sub ComboDataChanged(ByVal sender As System.Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.GARSAZASelectionChanged, cboGroup.GARSAZASelectionChanged, cboTaxCodes.GARSAZASelectionChanged
+    Private Sub ComboDataChanged(ByVal sender As System.Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboSource.USISelectionChanged, cboGroup.USISelectionChanged, cboTaxCodes.USISelectionChanged
 
         If mblnLoaded Then
             btnApply.Enabled = True
@@ -438,7 +438,7 @@ Partial Public Class wdTaxRetrievals
 
     End Sub
 
-    Private Sub cboTaxCodes_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboTaxCodes.GARSAZASelectionChanged
+    Private Sub cboTaxCodes_GARSAZASelectionChanged(ByVal sender As Object, ByVal e As GARSAZASelectionChangedEventArgs) Handles cboTaxCodes.USISelectionChanged
 
         If mblnLoaded Then
             EnableNoTaxCheckbox()

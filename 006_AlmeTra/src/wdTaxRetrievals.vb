@@ -163,7 +163,7 @@ Partial Public Class wdTaxRetrievals
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnApply As System.Windows.Forms.Button
-    Friend WithEvents UsiPopup1 As ExcelReportingPopup
+    Friend WithEvents GarsazaPopup1 As ExcelReportingPopup
     Friend WithEvents imgToolbar As System.Windows.Forms.ImageList
     Friend WithEvents imgCheck As System.Windows.Forms.ImageList
     Friend WithEvents panContainer As System.Windows.Forms.Panel

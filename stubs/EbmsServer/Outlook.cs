@@ -34,8 +34,9 @@ namespace EbmsServer
 
             Actions["CancelOutlookAppointment"] = (org, p) => Exec("UPDATE EV200 SET EV200_EVT_STATUS = '90' WHERE EV200_ORG_CODE = @p0 AND EV200_EVT_ID = @p1", org, P(p, "EventID")) > 0
                 ? "" : "Event " + P(p, "EventID") + " was not found in organization " + org + ".";
-            Actions["CancelMeetingInBratelin"] = (org, p) => Exec("UPDATE EV200 SET EV200_EVT_STATUS = '90' WHERE EV200_APPT_ID = @p0 AND @p0 <> ''", P(p, "ApptID")) > 0
-                ? "" : "No event is linked to this meeting.";
+            // The client sends only the meeting's global appointment id: the appointment posted under it (and any event saved with it) is cancelled.
+            Actions["CancelMeetingInBratelin"] = (org, p) => Exec("UPDATE OUTLOOK_APPTS SET STATUS = 'C' WHERE APPT_ID = @p0 AND @p0 <> ''", P(p, "ApptID"))
+                + Exec("UPDATE EV200 SET EV200_EVT_STATUS = '90' WHERE EV200_APPT_ID = @p0 AND @p0 <> ''", P(p, "ApptID")) > 0 ? "" : "No appointment is linked to this meeting.";
             Actions["SaveOutlookMeetingRequest"] = SaveMeeting;
             Actions["SaveAppointmentRequest"] = (org, p) =>
             {
@@ -45,7 +46,7 @@ namespace EbmsServer
                     P(p, "AllDayEvent") == "True" || P(p, "AllDayEvent") == "1", P(p, "Attendees"));
                 return "";
             };
-            Actions["GetPostToMeetingsInfo"] = (org, p) => new[] { Search(org, 190, null),
+            Actions["GetPostToMeetingsInfo"] = (org, p) => new[] { Search(org, 1335, null),
                 Search(org, 3, new JArray(new JObject { ["Name"] = "EmailAddress", ["Value"] = P(p, "EmailAddress") })) };
         }
 
@@ -88,21 +89,25 @@ namespace EbmsServer
             return id.ToString();
         }
 
-        /// <summary>Times: one slot a day from start to end at the appointment's time of day, with the events already booked in the spaces then.</summary>
+        /// <summary>Times: the window's half-hour slots (UTC, in step with the appointment's start) of the appointment's length, with the events
+        /// already booked in the spaces then (events keep the server's clock, America/Chicago).</summary>
         static DataTable SuggestedTimes(string org, string spaces, DateTime from, DateTime to, DateTime apptStart, DateTime apptEnd)
         {
             var t = new DataTable("Times");
             t.Columns.Add("Start", typeof(string)); t.Columns.Add("End", typeof(string)); t.Columns.Add("Count", typeof(int));
             t.Columns.Add("Conflict", typeof(int)); t.Columns.Add("ConflictSpaces", typeof(string));
-            var length = apptEnd - apptStart;
-            for (var day = from.Date; day <= to.Date && t.Rows.Count < 60; day = day.AddDays(1))
+            TimeSpan length = apptEnd - apptStart, step = TimeSpan.FromMinutes(30);
+            var zone = TimeZoneInfo.FindSystemTimeZoneById("America/Chicago");
+            Func<DateTime, string> server = d => TimeZoneInfo.ConvertTimeFromUtc(DateTime.SpecifyKind(d, DateTimeKind.Utc), zone).ToString("yyyy-MM-dd HH:mm:ss");
+            var s = apptStart.ToUniversalTime();
+            while (s - step >= from) s -= step;
+            for (; s < from; s += step) { }
+            for (; s + length <= to && t.Rows.Count < 48; s += step)
             {
-                var s = day + apptStart.TimeOfDay; var e = s + length;
-                if (s < from) continue;
                 var booked = Query("SELECT DISTINCT EV200_SPACE FROM EV200 WHERE EV200_ORG_CODE = @p0 AND EV200_EVT_STATUS <> '90' AND (',' || @p1 || ',') LIKE ('%,' || EV200_SPACE || ',%') " +
                     "AND datetime(EV200_EVT_START_DATE, '+' || substr(EV200_START_TIME,1,2) || ' hours', '+' || substr(EV200_START_TIME,4,2) || ' minutes') < @p3 " +
-                    "AND datetime(EV200_EVT_END_DATE, '+' || substr(EV200_END_TIME,1,2) || ' hours', '+' || substr(EV200_END_TIME,4,2) || ' minutes') > @p2", org, spaces, s, e);
-                t.Rows.Add(TimeInfo(s), TimeInfo(e), booked.Rows.Count, booked.Rows.Count, string.Join(",", booked.Rows.Cast<DataRow>().Select(x => x[0])));
+                    "AND datetime(EV200_EVT_END_DATE, '+' || substr(EV200_END_TIME,1,2) || ' hours', '+' || substr(EV200_END_TIME,4,2) || ' minutes') > @p2", org, spaces, server(s), server(s + length));
+                t.Rows.Add(TimeInfo(s), TimeInfo(s + length), booked.Rows.Count, booked.Rows.Count, string.Join(",", booked.Rows.Cast<DataRow>().Select(x => x[0])));
             }
             return t;
         }

@@ -118,12 +118,13 @@ namespace EbmsServer
         {
             var columns = new List<KeyValuePair<string, string>>();
             foreach (var c in (like as JObject)?["Columns"] ?? new JArray()) columns.Add(new KeyValuePair<string, string>((string)c["Name"], (string)c["Type"]));
-            foreach (var p in rows.SelectMany(r => r.Properties()).Where(p => p.Value.Type != JTokenType.Null))
-                if (!columns.Any(c => c.Key == p.Name))
-                    columns.Add(new KeyValuePair<string, string>(p.Name, p.Name == "Value" ? "System.Object" : p.Value.Type == JTokenType.Integer ? (Math.Abs((long)p.Value) > int.MaxValue ? "System.Int64" : "System.Int32")
-                        : p.Value.Type == JTokenType.Float ? "System.Decimal" : p.Value.Type == JTokenType.Boolean ? "System.Boolean" : "System.String"));
-            foreach (var p in rows.SelectMany(r => r.Properties()).Where(p => !columns.Any(c => c.Key == p.Name)).ToList())
-                columns.Add(new KeyValuePair<string, string>(p.Name, "System.String"));
+            // The rows' columns in their order, each typed by its first non-null value.
+            foreach (var n in rows.SelectMany(r => r.Properties()).Select(p => p.Name).Distinct().Where(n => !columns.Any(c => c.Key == n)).ToList())
+            {
+                var v = rows.Select(r => r[n]).FirstOrDefault(x => x != null && x.Type != JTokenType.Null);
+                columns.Add(new KeyValuePair<string, string>(n, n == "Value" ? "System.Object" : v == null ? "System.String" : v.Type == JTokenType.Integer ? (Math.Abs((long)v) > int.MaxValue ? "System.Int64" : "System.Int32")
+                    : v.Type == JTokenType.Float ? "System.Decimal" : v.Type == JTokenType.Boolean ? "System.Boolean" : v.Type == JTokenType.Date ? "System.DateTime" : "System.String"));
+            }
             return new JObject { ["TableName"] = (string)(like as JObject)?["TableName"] ?? name,
                 ["Columns"] = new JArray(columns.Select(c => new JObject { ["Name"] = c.Key, ["Type"] = c.Value })),
                 ["Rows"] = new JArray(rows.Select(r => new JArray(columns.Select(c => r[c.Key] ?? JValue.CreateNull())))) };

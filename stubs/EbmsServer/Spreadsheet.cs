@@ -148,8 +148,9 @@ namespace EbmsServer
                 Org(m), Qp(m, "strAccount"), Qp(m, "strSubAccount"));
             Methods["GetGL004AccountTypes"] = m => Ret(m, "SELECT GL004_ACCT_TYPE, GL004_DESC FROM GL004 ORDER BY 1");
             Methods["GetGLControlDataReader"] = m => Ret(m, "SELECT * FROM GL000 WHERE GL000_ORG_CODE = @p0", Org(m));
-            Methods["GetTotalGLAccountAnalysisOrgCount"] = m => Ret(m, "SELECT 'GL001_ACCT_ANALYSIS_' strPrefix, printf('%02d', NBR) strSuffix, COUNT(*) objValue FROM GL_ANALYSIS " +
-                "WHERE IS_TRANS = 0 AND (@p0 = '' OR ORG_CODE = @p0) GROUP BY NBR", Org(m));
+            // One row for each of the 12 account analysis codes (GL131/01 ... GL142/12), also those with no values.
+            Methods["GetTotalGLAccountAnalysisOrgCount"] = m => Ret(m, "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 12) SELECT 'GL' || (130 + i) strPrefix, " +
+                "printf('%02d', i) strSuffix, (SELECT COUNT(*) FROM GL_ANALYSIS WHERE IS_TRANS = 0 AND NBR = i AND (@p0 = '' OR ORG_CODE = @p0)) objValue FROM n", Org(m));
             Methods["GetTotalGL15AccountTransAnalysisOrgCount"] = m => Ret(m, "SELECT NBR AS \"Index\", COUNT(*) AS Count FROM GL_ANALYSIS WHERE IS_TRANS = 1 AND (@p0 = '' OR ORG_CODE = @p0) GROUP BY NBR", Org(m));
             Methods["GetTransAnalysisCodeMultiOrgTable"] = m => Ret(m, "SELECT DISTINCT CODE, DISPLAY FROM GL_ANALYSIS WHERE NBR = @p0 AND IS_TRANS = @p1 AND (@p2 = 'True' OR ORG_CODE = @p3) ORDER BY CODE",
                 Int(Qp(m, "aintAnalysisNumber")), Qp(m, "isTrans") == "True" ? 1 : 0, Qp(m, "ablnMultiOrg"), Org(m));
@@ -249,8 +250,22 @@ namespace EbmsServer
         static void Retrieve(JObject m)
         {
             var rows = RowsOf(m["tblInputDataTable"]);
+            // The tax lines behind a cell, in the columns of the add-in's TaxDrillDown table (wdTaxDetail).
             var tax = new DataTable("TaxDrillDown");
-            foreach (var c in new[] { "Sheet", "Row", "Column", "TaxCode", "Rate", "TaxableAmount", "TaxAmount" }) tax.Columns.Add(c, c == "Rate" || c.EndsWith("Amount") ? typeof(decimal) : typeof(string));
+            foreach (var c in new[] { "ID", "Sheet", "Row", "Column", "Sequence", "SubSequence", "Org", "TransSource", "TaxType", "TaxCode", "ResDesc", "TransSeq", "TaxableAmount",
+                "TaxAmount", "TaxIncAmount", "JENbr", "JESource", "JEFYP" })
+                tax.Columns.Add(c, c.EndsWith("Amount") ? typeof(decimal) : new[] { "Row", "Column", "Sequence", "SubSequence", "TransSeq" }.Contains(c) ? typeof(int) : typeof(string));
+            Action<JObject, string, DataTable> taxLines = (r, org, invoices) =>
+            {
+                foreach (DataRow i in invoices.Rows)
+                    foreach (DataRow t in Query("SELECT EV373_TAX_RES_TYPE, EV373_TAX_RES_CODE, EV373_RATE, EV370_CODE_DESC FROM EV373 LEFT JOIN EV370 ON EV370_ORG_CODE = EV373_ORG_CODE " +
+                        "AND EV370_NEW_RES_TYPE = EV373_TAX_RES_TYPE AND EV370_RES_CODE = EV373_TAX_RES_CODE WHERE EV373_ORG_CODE = @p0 ORDER BY 2", org).Rows)
+                    {
+                        decimal taxable = Convert.ToDecimal(i[1]), amount = Math.Round(taxable * Convert.ToDecimal(t[2]) / 100m, 2);
+                        tax.Rows.Add(r["ID"]?.ToString(), r["Sheet"]?.ToString(), (int?)r["Row"], (int?)r["Column"], (int?)r["Sequence"], (int?)r["SubSequence"], org, "AR", t[0], t[1], t[3],
+                            Convert.ToInt32(i[0]), taxable, amount, taxable + amount, "", "", "");
+                    }
+            };
             foreach (var r in rows)
             {
                 string org, beg, end; int evt;
@@ -276,15 +291,20 @@ namespace EbmsServer
                         value = Scalar("SELECT TOTAL(AR030_AMT) FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1", org, evt);
                         if (source == "TX010")
                         {
-                            var taxable = Convert.ToDecimal(value);
-                            value = 0m;
-                            foreach (DataRow t in Query("SELECT EV373_TAX_RES_CODE, EV373_RATE FROM EV373 WHERE EV373_ORG_CODE = @p0", org).Rows)
-                            {
-                                var amount = Math.Round(taxable * Convert.ToDecimal(t[1]) / 100m, 2);
-                                tax.Rows.Add(r["Sheet"]?.ToString(), r["Row"]?.ToString(), r["Column"]?.ToString(), t[0], t[1], taxable, amount);
-                                value = (decimal)value + amount;
-                            }
+                            var before = tax.Rows.Count;
+                            taxLines(r, org, Query("SELECT 0, TOTAL(AR030_AMT) FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1", org, evt));
+                            value = tax.Rows.Cast<DataRow>().Skip(before).Sum(t => (decimal)t["TaxAmount"]);
                         }
+                        break;
+                    case "AR810": case "AR820": case "AR830":
+                        // Receivables tax (810), taxable amount (820) and amount with tax (830) of the invoices dated in the cell's range.
+                        Func<string, string> day = n => r[n] == null || r[n].Type == JTokenType.Null ? "" : DateText(r[n].Type == JTokenType.Date ? ((DateTime)r[n]).ToString("s") : r[n].ToString());
+                        var first = tax.Rows.Count;
+                        taxLines(r, org, Query("SELECT AR030_INVOICE, AR030_AMT FROM AR030 WHERE AR030_ORG_CODE = @p0 AND (@p1 = '' OR @p1 LIKE '1900%' OR AR030_INVOICE_DATE >= @p1) " +
+                            "AND (@p2 = '' OR @p2 LIKE '1900%' OR AR030_INVOICE_DATE <= @p2) ORDER BY 1", org, day("BegDate"), day("EndDate")));
+                        var lines = tax.Rows.Cast<DataRow>().Skip(first).ToList();
+                        decimal taxed = lines.GroupBy(t => t["TransSeq"]).Sum(g => (decimal)g.First()["TaxableAmount"]), taxes = lines.Sum(t => (decimal)t["TaxAmount"]);
+                        value = source == "AR810" ? taxes : source == "AR820" ? taxed : taxed + taxes;
                         break;
                     case "EV020":
                         value = Scalar("SELECT COUNT(*) FROM EV700 WHERE EV700_ORG_CODE = @p0 AND EV700_EVT_ID = @p1", org, evt);
@@ -315,7 +335,11 @@ namespace EbmsServer
             {
                 var gl = GLCriteria(r, org, args, "GL010_ACCOUNT", "GL010_SUB_ACCOUNT");
                 args.Add(beg); args.Add(end);
-                Ret(m, "SELECT GL010_ORG_CODE, GL010_BOOK, GL010_FYP, GL010_ACCOUNT, GL010_SUB_ACCOUNT, a.GL001_DESC, GL010_PTD_AMT, GL010_BUD_AMT, GL010_QTY FROM GL010 " +
+                // The columns wdGenericDrillDown shows: period and year-to-date actual and budget (no revisions here).
+                const string ytd = "(SELECT TOTAL({0}) FROM GL010 y WHERE y.GL010_ORG_CODE = GL010.GL010_ORG_CODE AND y.GL010_BOOK = GL010.GL010_BOOK AND y.GL010_ACCOUNT = GL010.GL010_ACCOUNT " +
+                    "AND y.GL010_SUB_ACCOUNT = GL010.GL010_SUB_ACCOUNT AND y.GL010_FYP BETWEEN substr(GL010.GL010_FYP, 1, 4) || '01' AND GL010.GL010_FYP)";
+                Ret(m, "SELECT GL010_ORG_CODE, GL010_BOOK, GL010_FYP, GL010_ACCOUNT, GL010_SUB_ACCOUNT GL010_ACCOUNT_SUB, a.GL001_DESC, GL010_PTD_AMT GL010_PTD, " + string.Format(ytd, "y.GL010_PTD_AMT") +
+                    " GL010_YTD, GL010_BUD_AMT GL010_BUD_PTD, " + string.Format(ytd, "y.GL010_BUD_AMT") + " GL010_BUD_YTD, 0 GL010_REV_PTD, 0 GL010_REV_YTD, GL010_QTY FROM GL010 " +
                     "LEFT JOIN GL001 a ON a.GL001_ORG_CODE = GL010_ORG_CODE AND a.GL001_ACCOUNT = GL010_ACCOUNT AND a.GL001_SUB_ACCOUNT = GL010_SUB_ACCOUNT" +
                     gl + " AND GL010_FYP BETWEEN @p" + (args.Count - 2) + " AND @p" + (args.Count - 1) + " ORDER BY GL010_FYP, GL010_ACCOUNT", args.ToArray());
             }
@@ -323,7 +347,10 @@ namespace EbmsServer
             {
                 var je = GLCriteria(r, org, args, "GL101_ACCOUNT", "GL101_SUB_ACCOUNT");
                 args.Add(Int(beg)); args.Add(Int(end));
-                Ret(m, "SELECT * FROM GL101" + je + " AND GL101_FISCAL_YR * 100 + GL101_FISCAL_PERIOD BETWEEN @p" + (args.Count - 2) + " AND @p" + (args.Count - 1) + " ORDER BY GL101_ENTRY_NBR, GL101_LINE", args.ToArray());
+                Ret(m, "SELECT GL101.*, printf('%04d%02d', GL101_FISCAL_YR, GL101_FISCAL_PERIOD) GL101_FYP, GL101_LINE GL101_SEQ, GL101_EVT_ID GL101_EVENT_ID, 0 GL101_ORDER_NBR, " +
+                    "e.EV200_ACCT_CODE GL101_ACCT_CODE, a.GL001_DESC, e.EV200_EVT_DESC, c.EV870_NAME FROM GL101 LEFT JOIN GL001 a ON a.GL001_ORG_CODE = GL101_ORG_CODE AND a.GL001_ACCOUNT = GL101_ACCOUNT " +
+                    "AND a.GL001_SUB_ACCOUNT = GL101_SUB_ACCOUNT LEFT JOIN EV200 e ON e.EV200_ORG_CODE = GL101_ORG_CODE AND e.EV200_EVT_ID = GL101_EVT_ID LEFT JOIN EV870 c ON c.EV870_ACCT_CODE = e.EV200_ACCT_CODE" +
+                    je + " AND GL101_FISCAL_YR * 100 + GL101_FISCAL_PERIOD BETWEEN @p" + (args.Count - 2) + " AND @p" + (args.Count - 1) + " ORDER BY GL101_ENTRY_NBR, GL101_LINE", args.ToArray());
             }
             else Ret(m, "SELECT * FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1 ORDER BY AR030_INVOICE", org, evt);
         }

@@ -307,7 +307,6 @@ namespace AddIns.Constants
         ORGANIZATION,
         Offset,
         PAYROLL,
-        Payroll,
         Pickup,
         RateStructure,
         Report,

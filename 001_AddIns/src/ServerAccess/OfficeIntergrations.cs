@@ -220,9 +220,12 @@ namespace AddIns.ServerAccess
         {
             var key = string.Format("{0}|{1}", (int)datamapId, orgCode);
             DataTable table;
-            if (!AddInManager.Cache.TryGetValue(key, out table))
-                AddInManager.Cache[key] = table = Send<DataTable>(ServerCall.SearchObject(orgCode, (Objects)(int)datamapId, new List<int>(), new List<SearchParameter>()));
-            return new DataView(table, filter ?? string.Empty, string.Empty, DataViewRowState.CurrentRows).ToTable();
+            lock (AddInManager.Cache) // Outlook's panes load the same datamap on a worker and on the UI thread at once
+            {
+                if (!AddInManager.Cache.TryGetValue(key, out table))
+                    AddInManager.Cache[key] = table = Send<DataTable>(ServerCall.SearchObject(orgCode, (Objects)(int)datamapId, new List<int>(), new List<SearchParameter>()));
+                return new DataView(table, filter ?? string.Empty, string.Empty, DataViewRowState.CurrentRows).ToTable();
+            }
         }
 
         public Dictionary<string, string> GetUSIDefinedDatamaps(string orgCode, USIDefinedDatamaps datamapId)

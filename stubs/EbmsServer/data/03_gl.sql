@@ -22,13 +22,13 @@ CREATE TABLE GL001 (GL001_ORG_CODE TEXT, GL001_ACCOUNT TEXT, GL001_SUB_ACCOUNT T
  GL001_ACCT_ANALYSIS_06 TEXT, GL001_ACCT_ANALYSIS_07 TEXT, GL001_ACCT_ANALYSIS_08 TEXT, GL001_ACCT_ANALYSIS_09 TEXT, GL001_ACCT_ANALYSIS_10 TEXT,
  GL001_ACCT_ANALYSIS_11 TEXT, GL001_ACCT_ANALYSIS_12 TEXT, GL001_MAIN_ACCOUNT TEXT, GL001_BOOK TEXT);
 INSERT INTO GL001 VALUES
- ('01','1000','000','Cash','A','A','','','A','P',1,'N','1000-000','N','AD','','','','','','','','','','','1000','ACT'),
- ('01','4000','100','Space rental revenue','R','A','','','A','P',1,'Y','4000-100','N','EV','','','','','','','','','','','4000','ACT'),
- ('01','4000','200','Catering revenue','R','B','','','A','P',1,'Y','4000-200','S','EV','','','','','','','','','','','4000','ACT'),
- ('01','5000','100','Event labour','E','B','','','A','P',1,'N','5000-100','N','EV','','','','','','','','','','','5000','ACT'),
- ('01','2100','000','Sales tax payable','L','A','','','A','P',1,'N','2100-000','N','AD','','','','','','','','','','','2100','ACT'),
- ('02','1000','000','Cash','A','A','','','A','P',1,'N','1000-000','E','','','','','','','','','','','','1000','ACT'),
- ('02','4000','100','Ticket revenue','R','A','','','A','P',1,'Y','4000-100','E','','','','','','','','','','','','4000','ACT');
+ ('01','1000','000','Cash','A','A','','','A','P',0,'N','1000-000','N','AD','','','','','','','','','','','1000','ACT'),
+ ('01','4000','100','Space rental revenue','R','A','','','A','P',0,'Y','4000-100','N','EV','','','','','','','','','','','4000','ACT'),
+ ('01','4000','200','Catering revenue','R','B','','','A','P',0,'Y','4000-200','S','EV','','','','','','','','','','','4000','ACT'),
+ ('01','5000','100','Event labour','E','B','','','A','P',0,'N','5000-100','N','EV','','','','','','','','','','','5000','ACT'),
+ ('01','2100','000','Sales tax payable','L','A','','','A','P',0,'N','2100-000','N','AD','','','','','','','','','','','2100','ACT'),
+ ('02','1000','000','Cash','A','A','','','A','P',0,'N','1000-000','E','','','','','','','','','','','','1000','ACT'),
+ ('02','4000','100','Ticket revenue','R','A','','','A','P',0,'Y','4000-100','E','','','','','','','','','','','','4000','ACT');
 CREATE TABLE GL_BOOKS (ORG_CODE TEXT, BOOK_CONTROL_CODE TEXT, BOOK_CONTROL_DISPLAY TEXT, STATUS TEXT);
 INSERT INTO GL_BOOKS VALUES ('01','ACT','Actual','A'), ('01','BUD','Budget','A'), ('01','OLD','Old budget','I'), ('02','ACT','Actual','A');
 CREATE TABLE AR004 (AR004_ORG_CODE TEXT, AR004_SEC_CODE TEXT, AR004_DESC TEXT, AR004_STATUS TEXT);
@@ -83,7 +83,8 @@ CREATE TABLE EV741 (EV741_SOURCE TEXT PRIMARY KEY, EV741_DESC TEXT, EV741_SEL TE
 INSERT INTO EV741 VALUES ('GL010','GL actual, period to date','GL','GL',1,'Y','A','N','I'), ('GL020','GL actual, year to date','GL','GL',2,'Y','A','N','I'),
  ('GL030','GL budget','GL','GL',3,'Y','A','N','I'), ('JE010','Journal entry detail','GL','GL',4,'Y','A','N','I'),
  ('EV010','Event invoiced revenue','EV','EV',5,'Y','A','N','I'), ('EV020','Event function count','EV','EV',6,'Y','A','N','I'),
- ('TX010','Tax on invoiced revenue','TX','TX',7,'Y','A','N','I'), ('JE100','Journal entry line','GL','GLBJE1',8,'N','I','Y','A'),
+ ('TX010','Tax on invoiced revenue','TX','TX',7,'Y','A','N','I'), ('AR810','Receivables sales tax','TX','TX',11,'Y','A','N','I'),
+ ('AR820','Receivables taxable amount','TX','TX',12,'Y','A','N','I'), ('JE100','Journal entry line','GL','GLBJE1',8,'N','I','Y','A'),
  ('JE112','Journal entry batch line','GL','GLBJE0',9,'N','I','Y','A'), ('MT100','Meeting economic impact','EV','MT0100',10,'N','I','Y','A');
 
 -- Security: masters (MM900), rights by role (MM910) and detail rights (MM911). Role 1 may do everything; role 2 has no journal entries.
@@ -111,15 +112,32 @@ INSERT INTO COLUMN_MASTER VALUES ('GL001','GL001_ACCOUNT','Account','S'), ('GL00
 CREATE TABLE EV740 (EV740_SPEC_KEY INTEGER PRIMARY KEY AUTOINCREMENT, EV740_ORG_CODE TEXT, EV740_SPEC_DESC TEXT, EV740_SPEC_TYPE TEXT, EV740_USER_ID TEXT,
  EV740_SETTINGS TEXT, EV740_DOC_SEQ INTEGER, EV740_DOC_CLASS TEXT, EV740_VERSION_SEQ INTEGER, EV740_VERSION_CONTROL TEXT);
 INSERT INTO EV740 VALUES (1,'01','Event analysis','EVA','JSMITH',
- '<Workbook TYPE="EVA"><Defaults><Org>01</Org><Event>1001</Event></Defaults><Worksheet ID="Sheet1"><Defaults/><Columns><Column ID="C_2" Address="$B$1"><Defaults/></Column></Columns>' ||
- '<Rows><Row ID="R_2" Address="$A$2"><Sequence ID="1"><Defaults><Source>EV010</Source><Title>Invoiced revenue</Title></Defaults></Sequence></Row>' ||
- '<Row ID="R_3" Address="$A$3"><Sequence ID="1"><Defaults><Source>EV020</Source><Title>Functions</Title></Defaults></Sequence></Row></Rows><Cells/></Worksheet></Workbook>',103,'8',1,'N'),
+ '<Workbook TYPE="EVA"><Defaults><Org>01</Org><Event>1001</Event></Defaults><Worksheet ID="Sheet1"><Defaults/><Columns><Column ID="C_2" Address="$B:$B"><Defaults><ContainsRowDesc>false</ContainsRowDesc></Defaults></Column></Columns>' ||
+ '<Rows><Row ID="R_2" Address="$2:$2"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>EV010</Source><Title>Invoiced revenue</Title></Defaults></Sequence></Row>' ||
+ '<Row ID="R_3" Address="$3:$3"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>EV020</Source><Title>Functions</Title></Defaults></Sequence></Row></Rows><Cells/></Worksheet></Workbook>',103,'8',1,'N'),
  (2,'01','GL trial balance','GL','JSMITH',
  '<Workbook TYPE="GL"><Defaults><Org>01</Org><Book>ACT</Book><BegFYP>' || strftime('%Y','now') || '01</BegFYP><EndFYP>' || strftime('%Y%m','now') || '</EndFYP></Defaults>' ||
- '<Worksheet ID="Sheet1"><Defaults/><Columns><Column ID="C_2" Address="$B$1"><Defaults/></Column></Columns><Rows>' ||
- '<Row ID="R_2" Address="$A$2"><Sequence ID="1"><Defaults><Source>GL010</Source><BegAcct>4000</BegAcct><EndAcct>4000</EndAcct><Multiplier>-1</Multiplier></Defaults></Sequence></Row>' ||
- '<Row ID="R_3" Address="$A$3"><Sequence ID="1"><Defaults><Source>GL010</Source><BegAcct>5000</BegAcct><EndAcct>5000</EndAcct></Defaults></Sequence></Row></Rows><Cells/>' ||
- '</Worksheet></Workbook>',104,'8',1,'N');
+ '<Worksheet ID="Sheet1"><Defaults/><Columns><Column ID="C_2" Address="$B:$B"><Defaults><ContainsRowDesc>false</ContainsRowDesc></Defaults></Column></Columns><Rows>' ||
+ '<Row ID="R_2" Address="$2:$2"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>GL010</Source><BegAcct>4000</BegAcct><EndAcct>4000</EndAcct><Multiplier>-1</Multiplier></Defaults></Sequence></Row>' ||
+ '<Row ID="R_3" Address="$3:$3"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>GL010</Source><BegAcct>5000</BegAcct><EndAcct>5000</EndAcct></Defaults></Sequence></Row></Rows><Cells/>' ||
+ '</Worksheet></Workbook>',104,'8',1,'N'),
+ -- 80000106: a journal entry upload (header B1:B6, lines in rows 9-10: account, sub-account, amount); 80000107: the meeting's economic impact.
+ (3,'01','GL journal upload','GL','JSMITH','<Workbook TYPE="GL"><Defaults><Org>01</Org></Defaults><Worksheet ID="Sheet1"><Defaults/><Columns/><Rows/><Cells>' ||
+ '<Cell ID="RC_1" Address="$B$1"><Sequence ID="1"><Updates><Source>JE100</Source><FirstRow>1</FirstRow><LastRow>1</LastRow></Updates></Sequence></Cell><Cell ID="RC_2" Address="$B$2"><Sequence ID="1"><Updates><Source>JE111</Source><FirstRow>2</FirstRow><LastRow>2</LastRow></Updates></Sequence></Cell><Cell ID="RC_3" Address="$B$3"><Sequence ID="1"><Updates><Source>JE103</Source><FirstRow>3</FirstRow><LastRow>3</LastRow></Updates></Sequence></Cell><Cell ID="RC_4" Address="$B$4"><Sequence ID="1"><Updates><Source>JE104</Source><FirstRow>4</FirstRow><LastRow>4</LastRow></Updates></Sequence></Cell><Cell ID="RC_5" Address="$B$5"><Sequence ID="1"><Updates><Source>JE109</Source><FirstRow>5</FirstRow><LastRow>5</LastRow></Updates></Sequence></Cell><Cell ID="RC_6" Address="$B$6"><Sequence ID="1"><Updates><Source>JE110</Source><FirstRow>6</FirstRow><LastRow>6</LastRow></Updates></Sequence></Cell><Cell ID="RC_7" Address="$A$9"><Sequence ID="1"><Updates><Source>JE105</Source><FirstRow>9</FirstRow><LastRow>10</LastRow></Updates></Sequence></Cell><Cell ID="RC_8" Address="$B$9"><Sequence ID="1"><Updates><Source>JE106</Source><FirstRow>9</FirstRow><LastRow>10</LastRow></Updates></Sequence></Cell><Cell ID="RC_9" Address="$C$9"><Sequence ID="1"><Updates><Source>JE010</Source><FirstRow>9</FirstRow><LastRow>10</LastRow></Updates></Sequence></Cell>' ||
+ '</Cells></Worksheet></Workbook>',106,'8',1,'N'),
+ (4,'01','Meeting economic impact','EVA','JSMITH','<Workbook TYPE="EVA"><Defaults><Org>01</Org></Defaults><Worksheet ID="Sheet1"><Defaults/><Columns/><Rows/><Cells>' ||
+ '<Cell ID="RC_1" Address="$B$2"><Sequence ID="1"><Updates><Source>MT330</Source></Updates></Sequence></Cell><Cell ID="RC_2" Address="$B$3"><Sequence ID="1"><Updates><Source>MT335</Source></Updates></Sequence></Cell></Cells></Worksheet></Workbook>',107,'8',1,'N'),
+ -- 80000108: receivables sales tax and taxable amount of this year's invoices (cells B2, B3).
+ (5,'01','Receivables tax','TX','JSMITH','<Workbook TYPE="TX"><Defaults><Org>01</Org><BegDate>' || strftime('%Y','now') || '-01-01T00:00:00</BegDate><EndDate>' ||
+ strftime('%Y','now') || '-12-31T00:00:00</EndDate></Defaults><Worksheet ID="Sheet1"><Defaults><Org>01</Org></Defaults><Columns/><Rows/><Cells>' ||
+ '<Cell ID="RC_1" Address="$B$2"><Sequence ID="1"><Defaults><Source>AR810</Source></Defaults></Sequence></Cell><Cell ID="RC_2" Address="$B$3"><Sequence ID="1"><Defaults>' ||
+ '<Source>AR820</Source></Defaults></Sequence></Cell></Cells></Worksheet></Workbook>',108,'8',1,'N'),
+ -- 80000109: the GL rows of 80000104 with the periods asked at each run (BegFYP P).
+ (6,'01','GL trial balance, periods asked','GL','JSMITH','<Workbook TYPE="GL"><Defaults><Org>01</Org><Book>ACT</Book><BegFYP>P</BegFYP></Defaults>' ||
+ '<Worksheet ID="Sheet1"><Defaults/><Columns><Column ID="C_2" Address="$B:$B"><Defaults><ContainsRowDesc>false</ContainsRowDesc></Defaults></Column></Columns><Rows>' ||
+ '<Row ID="R_2" Address="$2:$2"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>GL010</Source><BegAcct>4000</BegAcct><EndAcct>4000</EndAcct><Multiplier>-1</Multiplier></Defaults></Sequence></Row>' ||
+ '<Row ID="R_3" Address="$3:$3"><Sequence ID="1"><Defaults><UseSource>R</UseSource><Source>GL010</Source><BegAcct>5000</BegAcct><EndAcct>5000</EndAcct></Defaults></Sequence></Row></Rows><Cells/>' ||
+ '</Worksheet></Workbook>',109,'8',1,'N');
 
 CREATE VIEW V_GL_BOOKS AS SELECT AR004_SEC_CODE, AR004_DESC, AR004_STATUS, AR004_STATUS COMP_AR004_STATUS, AR004_ORG_CODE FROM AR004;
 CREATE VIEW V_GL_MAIN AS SELECT MAIN_ACCOUNT, DESCRIPTION, STATUS, STATUS COMP_STATUS, ORG_CODE FROM GL_MAIN;

@@ -7,9 +7,13 @@ CREATE TABLE MM420 (MM420_DOC_SEQ INTEGER, MM420_DOC_CLASS TEXT, MM420_ORG_CODE 
 INSERT INTO MM420 VALUES
  (101,'S','01','S0000101.docx','Event confirmation letter','STE','CO','JSMITH','',0,0,'',0,0,0,0,1,'','N',''),
  (102,'E','01','E0000102.xlsx','Expo budget workbook','EVD','CO','JSMITH','',1001,0,'A000100',0,0,0,0,1,'','N',''),
- (103,'8','01','80000103.xlsx','Event analysis spreadsheet','EVA','CO','JSMITH','',1001,0,'A000100',0,0,0,1,1,'','N',''),
+ (103,'8','01','80000103.xlsx','Event analysis spreadsheet','EVA','CO','JSMITH','',1001,0,'A000100',0,0,0,1,1,'','Y',''),
  (104,'8','01','80000104.xlsx','GL trial balance spreadsheet','GL','CO','JSMITH','',0,0,'',0,0,0,2,1,'','N',''),
- (105,'S','02','S0000105.docx','Arena welcome letter','STE','CI','','',0,0,'',0,0,0,0,1,'','N','');
+ (105,'S','02','S0000105.docx','Arena welcome letter','STE','CI','','',0,0,'',0,0,0,0,1,'','N',''),
+ (106,'8','01','80000106.xlsx','GL journal upload spreadsheet','GL','CO','JSMITH','',0,0,'',0,0,0,3,1,'','N',''),
+ (107,'8','01','80000107.xlsx','Meeting economic impact spreadsheet','EVA','CO','JSMITH','',0,0,'A000200',801,0,0,4,1,'','N',''),
+ (108,'8','01','80000108.xlsx','Receivables tax spreadsheet','TX','CO','JSMITH','',0,0,'',0,0,0,5,1,'','N',''),
+ (109,'8','01','80000109.xlsx','GL trial balance, periods asked','GL','CO','JSMITH','',0,0,'',0,0,0,6,1,'','N','');
 
 -- E-mails filed from Outlook (ImportEmailAndAttachments) and their attachments.
 CREATE TABLE MM430 (MM430_SEQ INTEGER PRIMARY KEY AUTOINCREMENT, MM430_ORG_CODE TEXT, MM430_SUBJECT TEXT, MM430_RECORD_KEY TEXT, MM430_EMAIL_SUBJECT TEXT,

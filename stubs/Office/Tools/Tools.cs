@@ -124,7 +124,8 @@ namespace Microsoft.Office.Tools
         Form form;
         bool visible;
         MsoCTPDockPosition dock = MsoCTPDockPosition.msoCTPDockPositionRight;
-        internal CustomTaskPane(UserControl control, string title, object window) { Control = control; Title = title; this.window = window; Width = control.Width; Height = control.Height; }
+        /// <summary>As in Office, the pane's control gets its window when the pane is added, shown or not.</summary>
+        internal CustomTaskPane(UserControl control, string title, object window) { Control = control; Title = title; this.window = window; Width = control.Width; Height = control.Height; control.CreateControl(); var _ = control.Handle; }
         public UserControl Control { get; }
         public string Title { get; }
         /// <summary>Nothing once the document window it belongs to has closed.</summary>
