@@ -71,8 +71,13 @@ Public Class HostFixture
 
 End Class
 
+<CollectionDefinition("Host")>
+Public Class HostCollection
+    Implements ICollectionFixture(Of HostFixture)
+End Class
+
+<Collection("Host")>
 Public Class HostTests
-    Implements IClassFixture(Of HostFixture)
 
     Private ReadOnly mobjHost As HostFixture
 
