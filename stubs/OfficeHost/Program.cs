@@ -9,7 +9,8 @@ A command that opens a modal window returns at once, so the next commands can fi
   click <controlId>                 click a ribbon control (onAction, toggle, or the designer control's Click)
   choose <dropDownId> <label>       pick an item of a designer ribbon drop-down
   forms                             open forms and their named controls
-  set <form> <control> <value>      type or pick a value in a control (text box, combo, check box, date, number …)
+  set <form> <control> <value>      type or pick a value in a control (text box, combo, check box, date, number …);
+                                    <control> is a name, a caption, or #Type[n] (the n-th control of that type)
   press <form> <control>            click a button, check box or menu item (by name or caption)
   row <form> <grid> <index> [double]  select (or double-click) a grid row
   grid <form> <grid>                print a grid's rows
@@ -263,7 +264,13 @@ static class Program
         var all = All(f).ToList();
         return (object)all.FirstOrDefault(c => Eq(c.Name, name)) ?? (object)all.FirstOrDefault(c => (c is ButtonBase || c is Label) && Eq(c.Text, name))
             ?? all.OfType<ToolStrip>().SelectMany(t => Items(t.Items)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
-            ?? throw new ArgumentException($"no control {name} on {f.Name}");
+            ?? (object)ByType(all, name) ?? throw new ArgumentException($"no control {name} on {f.Name}");
+    }
+    // "#ComboBox2": the second ComboBox of the form, for dialogs whose controls have no names (the file dialogs)
+    static Control ByType(List<Control> all, string name)
+    {
+        var m = Regex.Match(name, @"^#(\w+?)(\d*)$");
+        return m.Success ? all.Where(c => c.GetType().Name == m.Groups[1].Value).ElementAtOrDefault(m.Groups[2].Value == "" ? 0 : int.Parse(m.Groups[2].Value) - 1) : null;
     }
     static IEnumerable<ToolStripItem> Items(ToolStripItemCollection items) => items.Cast<ToolStripItem>().SelectMany(i => new[] { i }.Concat(i is ToolStripDropDownItem d ? Items(d.DropDownItems) : Enumerable.Empty<ToolStripItem>()));
     static void Protected(object target, string method, params object[] args)
@@ -291,7 +298,7 @@ static class Program
         foreach (var f in Forms())
         {
             Console.WriteLine($"  form {f.Name} \"{f.Text}\" ({f.GetType().Name}){(f.Modal ? " modal" : "")}{(f.Visible ? "" : " hidden")}");
-            void Walk(Control p, string indent) { foreach (Control c in p.Controls) { if (!string.IsNullOrEmpty(c.Name)) Console.WriteLine(indent + Describe(c)); if (!(c is DataGridView)) Walk(c, indent + "  "); } }
+            void Walk(Control p, string indent) { foreach (Control c in p.Controls) { if (!string.IsNullOrEmpty(c.Name) || c is ButtonBase) Console.WriteLine(indent + Describe(c)); if (!(c is DataGridView)) Walk(c, indent + "  "); } }
             Walk(f, "    ");
             foreach (var t in All(f).OfType<ToolStrip>()) foreach (var i in Items(t.Items).Where(i => !string.IsNullOrEmpty(i.Name))) Console.WriteLine($"    {i.Name} {i.GetType().Name} \"{i.Text}\"{(i.Enabled ? "" : " [disabled]")}");
         }

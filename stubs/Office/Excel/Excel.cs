@@ -411,7 +411,7 @@ namespace Microsoft.Office.Interop.Excel
             get {
             var key = Index ?? IndexLocal;
             if (key is string s) return Items.FirstOrDefault(n => string.Equals(n.Name, s, StringComparison.OrdinalIgnoreCase)) ?? throw new COMException("Invalid procedure call or argument", unchecked((int)0x800A03EC));
-            if (key != null) return Items[Convert.ToInt32(key) - 1];
+            if (key != null) { int i = Convert.ToInt32(key); if (i < 1 || i > Items.Count) throw new COMException("Invalid procedure call or argument", unchecked((int)0x800A03EC)); return Items[i - 1]; }
             var r = Convert.ToString(RefersTo);
             return Items.FirstOrDefault(n => n.RefersTo == r) ?? throw new COMException("Invalid procedure call or argument", unchecked((int)0x800A03EC)); }
         }
