@@ -98,6 +98,7 @@ namespace AddIns.Windows
             Body.Controls.Add(authType);
             HandleCreated += (s, e) => authType.SelectedItem = settings.AuthType;
             status = AddLabel(string.Empty);
+            status.Name = "labelStatus";
             CancelButton = AddButton(Phrase(SharedPhrase.Cancel), () => { DialogResult = DialogResult.Cancel; });
             AcceptButton = AddButton(SharedPhrases.Save, () => { Apply(); settings.Save(); DialogResult = DialogResult.OK; });
             AddButton(SharedPhrases.TestConnection, () => { valid = null; IsValidConnection(); });
