@@ -39,7 +39,7 @@ Public Class AccountDataCustomization
                 Case "cACCOUNT_NAME"
                     colColumn.HeaderText = Phrases.LookUp(Phrase.Account)
                     colColumn.MinimumWidth = 200
-                    colColumn.Width = 150
+                    colColumn.Width = 200
                 Case "ADDRESS"
                     colColumn.HeaderText = Phrases.LookUp(LongPhrases.PrimaryAddress)
                     ' Fill takes whatever width remains after the fixed columns.

@@ -11,6 +11,9 @@ Partial Friend NotInheritable Class Globals
     ''' before Ribbons is first read.
     ''' </summary>
     Private Shared _factory As Microsoft.Office.Tools.Outlook.Factory
+    Private Shared _ThisAddIn As ThisAddIn
+    Private Shared _ThisRibbonCollection As ThisRibbonCollection
+    Private Shared _ThisFormRegionCollection As ThisFormRegionCollection
 
     Private Sub New()
     End Sub
@@ -68,4 +71,22 @@ Partial Friend NotInheritable Class Globals
         End Get
     End Property
 
+End Class
+
+<System.Diagnostics.DebuggerNonUserCode()>
+Friend NotInheritable Class ThisRibbonCollection
+    Inherits Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
+
+    Friend Sub New(ByVal factory As Microsoft.Office.Tools.Ribbon.RibbonFactory)
+        MyBase.New(factory)
+    End Sub
+End Class
+
+<System.Diagnostics.DebuggerNonUserCode()>
+Friend NotInheritable Class ThisFormRegionCollection
+    Inherits Microsoft.Office.Tools.Outlook.FormRegionCollectionBase
+
+    Friend Sub New(ByVal list As System.Collections.Generic.IList(Of Microsoft.Office.Tools.Outlook.IFormRegion))
+        MyBase.New(list)
+    End Sub
 End Class

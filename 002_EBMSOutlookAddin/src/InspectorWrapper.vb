@@ -66,6 +66,20 @@ Partial Public Class InspectorWrapper
         UnWrapInspector()
     End Sub
 
+    Private Sub mobjInspectorEvents_Close() Handles mobjInspectorEvents.Close
+        OnInspectorClose()
+    End Sub
+
+    ''' <summary>
+    ''' Drops this wrapper from the add-in and lets the meeting's original values go.
+    ''' </summary>
+    Private Sub UnWrapInspector()
+        Globals.ThisAddIn.InspectorWrappers.Remove(mobjInspector)
+        If Meeting IsNot Nothing Then Meeting.Dispose()
+        Meeting = Nothing
+        mobjInspectorEvents = Nothing
+    End Sub
+
     Private Sub WrapInspector(ByVal Inspector As Outlook.Inspector)
 
         ' Returning here leaves nothing wrapped: no meeting events are hooked and no panes are

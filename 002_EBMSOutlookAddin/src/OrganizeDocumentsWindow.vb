@@ -21,6 +21,22 @@ Public Class OrganizeDocumentsWindow
     Public Property Sequence As String
     Public Property EmailCount As Integer
 
+    ''' <summary>
+    ''' The headings offered are those of the document's subject; the header tells how many
+    ''' documents are being added.
+    ''' </summary>
+    Public Sub New(aobjDocument As USIEmailDocument, aintCount As Integer)
+        InitializeComponent()
+        mstrDocSubject = aobjDocument.Subject
+        EmailCount = aintCount
+        lblHeader.Text = $"{USIOutlook.Phrases.LookUp(276)} {aintCount} {USIOutlook.Phrases.LookUp(If(aintCount = 1, 278, 277))} {USIOutlook.Phrases.LookUp(279)}"
+        lblHeading.Text = USIOutlook.Phrases.LookUp(312)
+        lblSensitivity.Text = USIOutlook.Phrases.LookUp(313)
+        lblSequence.Text = USIOutlook.Phrases.LookUp(314)
+        lblSubHeading.Text = USIOutlook.Phrases.LookUp(315)
+        Text = USIOutlook.Phrases.LookUp(316)
+    End Sub
+
 #Region "Event Handlers"
 
     Private Sub buttonCancel_Click(sender As Object, e As EventArgs) Handles buttonCancel.Click

@@ -204,17 +204,17 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
         ' For Exchange senders, SenderEmailAddress holds an Exchange address rather than SMTP, so
         ' it is resolved through the MAPI address book. If resolution fails, the display name is
         ' returned. If the namespace cannot be obtained, the result stays empty.
-        If IsSenderInExchange(aobjEmailItem) AndAlso IsConstructed(Application) Then
+        If IsSenderInExchange(aobjEmailItem) AndAlso ClassModule.IsConstructed(Application) Then
             'Sender is in exchange.
             objNamespace = Application.GetNamespace("MAPI")
-            If IsConstructed(objNamespace) Then
+            If ClassModule.IsConstructed(objNamespace) Then
                 objRecipient = objNamespace.CreateRecipient(aobjEmailItem.SenderEmailAddress)
                 If objRecipient Is Nothing Then objRecipient = objNamespace.CreateRecipient(aobjEmailItem.SenderName)
-                If IsConstructed(objRecipient) AndAlso objRecipient.Resolve() AndAlso IsConstructed(objRecipient.AddressEntry) Then
+                If ClassModule.IsConstructed(objRecipient) AndAlso objRecipient.Resolve() AndAlso ClassModule.IsConstructed(objRecipient.AddressEntry) Then
                     Select Case objRecipient.AddressEntry.DisplayType
                         Case Outlook.OlDisplayType.olDistList, Outlook.OlDisplayType.olPrivateDistList
                             objDistributionList = objRecipient.AddressEntry.GetExchangeDistributionList()
-                            If IsConstructed(objDistributionList) Then
+                            If ClassModule.IsConstructed(objDistributionList) Then
                                 strSMTPAddress = objDistributionList.PrimarySmtpAddress
                             Else
                                 strSMTPAddress = aobjEmailItem.SenderName
@@ -222,7 +222,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
 
                         Case Outlook.OlDisplayType.olUser, Outlook.OlDisplayType.olRemoteUser
                             objExchangeUser = objRecipient.AddressEntry.GetExchangeUser()
-                            If IsConstructed(objExchangeUser) Then
+                            If ClassModule.IsConstructed(objExchangeUser) Then
                                 strSMTPAddress = objExchangeUser.PrimarySmtpAddress
                             Else
                                 strSMTPAddress = aobjEmailItem.SenderName
@@ -259,11 +259,11 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
                 If aobjRecipient.AddressEntry.DisplayType = Outlook.OlDisplayType.olDistList Then
                     objDistributionList = aobjRecipient.AddressEntry.GetExchangeDistributionList()
 
-                    If IsConstructed(objDistributionList) Then _
+                    If ClassModule.IsConstructed(objDistributionList) Then _
                        strSMTP = objDistributionList.PrimarySmtpAddress
                 Else
                     objExchangeUser = aobjRecipient.AddressEntry.GetExchangeUser()
-                    If IsConstructed(objExchangeUser) Then _
+                    If ClassModule.IsConstructed(objExchangeUser) Then _
                        strSMTP = objExchangeUser.PrimarySmtpAddress
                 End If
             End If
@@ -642,7 +642,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
             Dim objMeetingItem As Outlook.MeetingItem
 
             objMailItem = TryCast(aobjSelectionItem, Outlook.MailItem)
-            If IsConstructed(objMailItem) Then
+            If ClassModule.IsConstructed(objMailItem) Then
                 Me.AttachmentItems = objMailItem.Attachments
                 Me.Recipients = objMailItem.Recipients
                 Me.SenderEmailAddress = objMailItem.SenderEmailAddress
@@ -656,7 +656,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
                 Me.SenderEmailType = objMailItem.SenderEmailType
             Else
                 objMeetingItem = TryCast(aobjSelectionItem, Outlook.MeetingItem)
-                If IsConstructed(objMeetingItem) Then
+                If ClassModule.IsConstructed(objMeetingItem) Then
                     Me.AttachmentItems = objMeetingItem.Attachments
                     Me.Recipients = objMeetingItem.Recipients
                     Me.SenderEmailAddress = objMeetingItem.SenderEmailAddress
@@ -796,7 +796,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
                     End If
                 End If
 
-            Catch ex As System.Web.Services.Protocols.SoapException When IsConstructed(ex.Detail.SelectSingleNode("ClientErrorMessage"))
+            Catch ex As System.Web.Services.Protocols.SoapException When ClassModule.IsConstructed(ex.Detail.SelectSingleNode("ClientErrorMessage"))
                 If objSendingToEbms IsNot Nothing Then objSendingToEbms.StopCopyToThread(False, "")
                 System.Windows.Forms.Cursor.Current = Cursors.Default
                 OutlookErrorHandler.DisplayWebServiceErrorDetails(ex)

@@ -822,9 +822,9 @@ Public Class OutlookSettings
     If Not Me.disposedValue Then
       ' Releases the Outlook COM references held by this instance so Outlook can let them go.
       ' Each is set to Nothing after release so it is not used again.
-      System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.mobjStorage)
+      If System.Runtime.InteropServices.Marshal.IsComObject(Me.mobjStorage) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.mobjStorage)
       Me.mobjStorage = Nothing
-      System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.mobjMAPIFolder)
+      If System.Runtime.InteropServices.Marshal.IsComObject(Me.mobjMAPIFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Me.mobjMAPIFolder)
       Me.mobjMAPIFolder = Nothing
     End If
     Me.disposedValue = True

@@ -21,7 +21,7 @@ Public Class ScreenShotUtil
 		' Reusing a shot number overwrites the earlier file and lists its path twice. The Exists
 		' check then skips the second delete.
 		Dim strName = "Screenshot" & aintshot & ".png"
-		Dim strTempName = My.Computer.FileSystem.SpecialDirectories.Temp & "\" & strName
+		Dim strTempName = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, strName)
 
 		' capture entire screen 
 		objGraphic.CopyFromScreen(aobjScreen.Bounds.X, aobjScreen.Bounds.Y, 0, 0, aobjScreen.Bounds.Size, CopyPixelOperation.SourceCopy)

@@ -7,9 +7,9 @@ Public Class SearchAccountsWindow
     Inherits BaseSelectionWindow
     Implements IUSISelection
 
-    Public Property ContactCode() As String Implements IUSISelection.ContactCode
-    Public Property AccountCode() As String Implements IUSISelection.AccountCode
-    Public Property SelectedView() As DataView Implements IUSISelection.SelectedView
+    Public Property ContactCode() As String
+    Public Property AccountCode() As String
+    Public Property SelectedView() As DataView
 
     Private Property tblAccounts As DataTable
 
@@ -37,7 +37,7 @@ Public Class SearchAccountsWindow
 
             tblAccounts = ServiceProxy.GetAccountsByName(Settings.OrgCode, FirstName, LastName, CompanyName)
 
-        Catch soapex As SoapException When IsConstructed(soapex.Detail.SelectSingleNode("ClientErrorMessage"))
+        Catch soapex As SoapException When ClassModule.IsConstructed(soapex.Detail.SelectSingleNode("ClientErrorMessage"))
             OutlookErrorHandler.DisplayWebServiceErrorDetails(soapex)
         Catch ex As Exception
             OutlookErrorHandler.HandleException(ex)

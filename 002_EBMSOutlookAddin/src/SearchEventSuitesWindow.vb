@@ -22,7 +22,7 @@ Public Class SearchEventSuitesWindow
         ' Add any initialization after the InitializeComponent() call.
 
         'Initialize Component Text
-        btnRefresh.Text = GARSAZAOutlook.Phrases.LookUp(182)
+        btnOK.Text = GARSAZAOutlook.Phrases.LookUp(182)
         btnCancel.Text = GARSAZAOutlook.Phrases.LookUp(183)
         btnRefresh.Text = GARSAZAOutlook.Phrases.LookUp(269)
         lblEventID.Text = GARSAZAOutlook.Phrases.LookUp(257)

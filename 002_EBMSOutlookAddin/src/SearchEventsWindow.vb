@@ -48,7 +48,7 @@ Public Class SearchEventsWindow
         OnOkClose()
     End Sub
 
-    Public Sub SetSelection()
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
 
         Dim vntEventID As Object
 

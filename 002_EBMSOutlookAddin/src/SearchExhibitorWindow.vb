@@ -31,7 +31,7 @@ Public Class SearchExhibitorWindow
         OnOkClose()
     End Sub
 
-    Public Sub SetSelection()
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
         ' Expects a selected row; OnSelection checks this first. With MultiSelect off, at most one
         ' row is selected.
         ExhibitorID = CType(grdExhibitor.SelectedRows.Item(0).Cells.Item("EV290_EXHIBITOR_ID").Value, Integer)

@@ -51,7 +51,7 @@ Public Class SearchJobsWindow : Inherits BaseSelectionWindow : Implements IUSISe
     ''' <summary>
     ''' Precondition: a row is selected; with MultiSelect off there is at most one.
     ''' </summary>
-    Public Sub SetSelection() Implements IUSISelection.SelectedObject
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
         Me.JobId = DenullInteger(Me.grdJobs.SelectedRows(0).Cells("EV200_EVT_ID").Value, False)
     End Sub
 

@@ -38,7 +38,7 @@ Public Class SearchMeetingsWindow
     '
   End Sub
   '
-  Public Sub SetSelection()
+  Public Sub SetSelection() Implements IUSISelection.SetSelection
     '
     MeetingSequence = DenullInteger(grdMeetings.SelectedRows.Item(0).Cells("CM961_SEQ_NBR").Value)
     AcctCode = DenullString(grdMeetings.SelectedRows.Item(0).Cells("COMP_CM961_EXT_ACCT_CODE").Value)

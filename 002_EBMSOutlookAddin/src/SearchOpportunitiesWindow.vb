@@ -56,7 +56,7 @@ Public Class SearchOpportunitiesWindow
 
   End Sub
 
-  Public Sub SetSelection()
+  Public Sub SetSelection() Implements IUSISelection.SetSelection
 
     ' A null in either cell makes the conversion throw. OnSelection's row check is the only guard
     ' against an empty selection.

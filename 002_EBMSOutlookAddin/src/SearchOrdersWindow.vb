@@ -45,7 +45,7 @@ Public Class SearchOrdersWindow
         End If
     End Sub
 
-    Public Sub SetSelection()
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
         OrderNumber = StdFuncs.DenullInteger(grdOrders.SelectedRows.Item(0).Cells("ER100_ORD_NBR").Value)
         AcctCode = StdFuncs.DenullString(grdOrders.SelectedRows.Item(0).Cells("COMP_ER100_ORD_ACCT").Value)
         ' The type cell holds the description that GetOrderTypes put there, so it is mapped back

@@ -40,7 +40,7 @@ Public Class SearchPurchaseOrdersWindow
         OnOkClose()
     End Sub
 
-    Public Sub SetSelection()
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
         ' Callers must ensure a row is selected, as OnSelection does. The value may be null, so it
         ' passes through DenullInteger.
         Dim valPurchaseOrderNbr = grdPurchaseOrders.SelectedRows(0).Cells("PO100_PO_REQ").Value

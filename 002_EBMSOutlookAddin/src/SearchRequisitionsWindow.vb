@@ -46,7 +46,7 @@ Public Class SearchRequisitionsWindow
 		OnOkClose()
 	End Sub
 
-	Public Sub SetSelection()
+	Public Sub SetSelection() Implements IUSISelection.SetSelection
 		' Assumes a selected row. OnSelection checks this before calling.
 		Dim objReqNbr = grdRequisitions.SelectedRows(0).Cells("PO300_PO_REQ").Value
 		RequisitionNbr = DenullInteger(objReqNbr, False)

@@ -7,20 +7,20 @@ Public Class SearchSpacesWindow : Inherits BaseSelectionWindow : Implements IUSI
 
 	Public Sub New()
 		InitializeComponent()
-		buttonOK.Text = USIOutlook.Phrases.LookUp(Phrases.OK)
-		buttonCancel.Text = USIOutlook.Phrases.LookUp(Phrases.Cancel)
-		buttonRefresh.Text = USIOutlook.Phrases.LookUp(Phrases.Refresh)
-		lblSpaceDesc.Text = USIOutlook.Phrases.LookUp(Phrases.Description)
-		lblSpaceCode.Text = USIOutlook.Phrases.LookUp(Phrases.Code)
-		lblSpaceType.Text = USIOutlook.Phrases.LookUp(Phrases.TypeCode)
-		lblHeader.Text = USIOutlook.Phrases.LookUp(Phrases.SearchSpace)
-		Me.Text = USIOutlook.Phrases.LookUp(Phrases.SearchSpaceTitle)
+		buttonOK.Text = USIOutlook.Phrases.LookUp(Phrase.OK)
+		buttonCancel.Text = USIOutlook.Phrases.LookUp(Phrase.Cancel)
+		buttonRefresh.Text = USIOutlook.Phrases.LookUp(Phrase.Refresh)
+		lblSpaceDesc.Text = USIOutlook.Phrases.LookUp(Phrase.Description)
+		lblSpaceCode.Text = USIOutlook.Phrases.LookUp(Phrase.Code)
+		lblSpaceType.Text = USIOutlook.Phrases.LookUp(Phrase.TypeCode)
+		lblHeader.Text = USIOutlook.Phrases.LookUp(Phrase.SearchSpace)
+		Me.Text = USIOutlook.Phrases.LookUp(Phrase.SearchSpaceTitle)
 	End Sub
 
 	Public Sub OnSelection() Implements IUSISelection.OnSelection
 		'Make sure user has selected rows
 		If grdSpaces.SelectedRows.Count = 0 Then
-			USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(Phrases.SelectRow), USIOutlook.Phrases.LookUp(Phrases.NothingSelected), MessageBoxIcon.Asterisk)
+			USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(Phrase.SelectRow), USIOutlook.Phrases.LookUp(Phrase.NothingSelected), MessageBoxIcon.Asterisk)
 			Exit Sub
 		End If
 		SetSelection()
@@ -107,19 +107,19 @@ Public Class SearchSpacesWindow : Inherits BaseSelectionWindow : Implements IUSI
 			' Any column not named here is hidden.
 			Select Case column.Name
 				Case "EV800_ABBR_SPC_DESC"
-					column.HeaderText = USIOutlook.Phrases.LookUp(Phrases.AbbvSpace)
+					column.HeaderText = USIOutlook.Phrases.LookUp(Phrase.AbbvSpace)
 					column.MinimumWidth = 150
 					column.Width = 150
 				Case "EV800_SPACE_DESC"
-					column.HeaderText = USIOutlook.Phrases.LookUp(Phrases.Description)
+					column.HeaderText = USIOutlook.Phrases.LookUp(Phrase.Description)
 					column.MinimumWidth = 150
 					column.Width = 150
 				Case "EV800_SPACE_CODE"
-					column.HeaderText = USIOutlook.Phrases.LookUp(Phrases.Code)
+					column.HeaderText = USIOutlook.Phrases.LookUp(Phrase.Code)
 					column.MinimumWidth = 150
 					column.Width = 150
 				Case "EV800_SPACE_TYPE"
-					column.HeaderText = USIOutlook.Phrases.LookUp(Phrases.TypeCode)
+					column.HeaderText = USIOutlook.Phrases.LookUp(Phrase.TypeCode)
 					column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 					column.MinimumWidth = 150
 				Case Else

@@ -179,7 +179,7 @@ Public Class SearchVouchersWindow
         End If
     End Sub
 
-    Public Sub SetSelection()
+    Public Sub SetSelection() Implements IUSISelection.SetSelection
         Voucher = Bratelin.Office.StdFuncs.DenullInteger(grdVouchers.SelectedRows(0).Cells("AP100_VOUCHER").Value, False)
         SupplierAcctCode = Bratelin.Office.StdFuncs.DenullString(grdVouchers.SelectedRows(0).Cells("COMP_AP100_EXT_ACCT_CODE").Value, False)
     End Sub

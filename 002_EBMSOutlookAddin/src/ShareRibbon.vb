@@ -156,11 +156,11 @@ Public Class ShareRibbon
             Case OutlookRibbonID.Mail_Read, OutlookRibbonID.Explorer
                 ' Versions before Outlook2010 get the 2007 markup; Outlook2010 and later get the
                 ' 2010 file.
-                If OfficeVersion < OfficeVersionEnum.Outlook2010 Then xmlString = RibbonFileNames.USIRibbon2007Xml Else xmlString = RibbonFileNames.USIRibbon2010Xml
+                If USIOutlook.OfficeVersion < OfficeVersionEnum.Outlook2010 Then xmlString = RibbonFileNames.USIRibbon2007Xml Else xmlString = RibbonFileNames.USIRibbon2010Xml
             Case OutlookRibbonID.Appointment
                 ' Appointment windows get markup only from Outlook2010 on. On older versions
                 ' xmlString stays empty and nothing is added to appointment windows.
-                If OfficeVersion >= OfficeVersionEnum.Outlook2010 Then xmlString = RibbonFileNames.USIRibbon2010Xml
+                If USIOutlook.OfficeVersion >= OfficeVersionEnum.Outlook2010 Then xmlString = RibbonFileNames.USIRibbon2010Xml
         End Select
         If xmlString.IsNotNullOrWhitespace Then
             ' GetResourceText returns Nothing when the name is not an embedded resource. A renamed

@@ -93,7 +93,7 @@ Public Class SpaceControl
         Dim lobjAppointmentItem As Outlook.AppointmentItem =
             GetAppointmentItem()
 
-        If lobjAppointmentItem IsNot Nothing Then
+        If lobjAppointmentItem IsNot Nothing AndAlso Globals.ThisAddIn.InspectorWrappers.ContainsKey(lobjAppointmentItem.GetInspector) Then
             Dim lobjinspectorWrapper As InspectorWrapper = Globals.ThisAddIn.InspectorWrappers(
                 lobjAppointmentItem.GetInspector)
 

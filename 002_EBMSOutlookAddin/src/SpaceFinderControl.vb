@@ -455,7 +455,10 @@ Public Class SpaceFinderControl
                 ' Selection stays off while the new view is bound, because selecting a suggestion
                 ' moves the appointment.
                 TimesListBox.SelectionMode = SelectionMode.None
-                TimesListBox.DataSource = atblSuggestedTimes.DefaultView
+                Try
+                    TimesListBox.DataSource = atblSuggestedTimes.DefaultView
+                Catch ex As ArgumentException ' Mono's ListBox selects the first row even with SelectionMode.None: the view is bound then.
+                End Try
                 TimesListBox.SelectionMode = SelectionMode.One
                 TimesListBox.ScrollAlwaysVisible = True
                 TimesListBox.Enabled = True
@@ -489,7 +492,10 @@ Public Class SpaceFinderControl
             SpacesListBox.SelectionMode = SelectionMode.None
             SpacesListBox.ValueMember = "EV800_SPACE_CODE"
             SpacesListBox.DisplayMember = "EV800_ABBR_SPC_DESC"
-            SpacesListBox.DataSource = atblSpaces.DefaultView
+            Try
+                SpacesListBox.DataSource = atblSpaces.DefaultView
+            Catch ex As ArgumentException ' As in SetSuggestedTimesHandler.
+            End Try
             mblnSpaceFinderLoaded = True
             SpacesListBox.SelectionMode = SelectionMode.One
             ' Applies a space that was requested before the list arrived.

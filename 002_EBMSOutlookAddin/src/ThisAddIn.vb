@@ -23,6 +23,16 @@ Partial Public Class ThisAddIn
   ''' </summary>
   Private WithEvents StartUpThread As New System.ComponentModel.BackgroundWorker
 
+  ''' <summary>
+  ''' The ribbon Office hands to ShareRibbon.OnLoad, shared so the inspector wrappers can refresh it.
+  ''' </summary>
+  Friend Shared mobjRibbon As Office.IRibbonUI
+
+  Private Enum Bar
+    Add
+    Remove
+  End Enum
+
 #Region " Public Members "
 
   ''' <summary>
@@ -80,7 +90,8 @@ Partial Public Class ThisAddIn
     Dim appointment As Outlook.AppointmentItem = Nothing
     Dim functions As OutlookFunctions = Nothing
 
-    appointment = CType(Item, Outlook.AppointmentItem)
+    appointment = TryCast(Item, Outlook.AppointmentItem)
+    If appointment Is Nothing Then Return
 
     'create meeting wrapper object
     Dim meeting As New MeetingWrapper(appointment)
@@ -121,9 +132,9 @@ Partial Public Class ThisAddIn
         appointment = CType(Item, Outlook.AppointmentItem)
 
         If meeting.CanSaveChanges Then
-          ' Dictionary.Add throws if this appointment is already a key. Entries are added only
-          ' here, when a meeting that can save changes is moved back into the calendar.
-          EBMS_Outlook_Add_in.Globals.ThisAddIn.mobjOriginalValues.Add(appointment, New OriginalValues(appointment))
+          ' The MeetingWrapper above may already have added this appointment's snapshot, so it is
+          ' replaced: a meeting that can save changes is moved back into the calendar.
+          EBMS_Outlook_Add_in.Globals.ThisAddIn.mobjOriginalValues(appointment) = New OriginalValues(appointment)
         Else
           ' If the meeting cannot save changes, it is not allowed back into the calendar. The move
           ' is cancelled and the user is told why.
@@ -136,6 +147,31 @@ Partial Public Class ThisAddIn
         'Destroy objects
         meeting = Nothing
       End If
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' The startup work runs on the UI thread, since it creates controls and uses the object model.
+  ''' Then later inspectors are wrapped, and moves out of the calendar or Deleted Items are checked.
+  ''' </summary>
+  Private Sub ThisAddIn_Startup() Handles Me.Startup
+    StartUpThread_DoWork(StartUpThread, Nothing)
+    If mobjInspectors Is Nothing Then Return
+    AddHandler mobjInspectors.NewInspector, AddressOf OnNewInspector
+    AddHandler mobjCalendar.BeforeItemMove, AddressOf BeforeItemMove
+    AddHandler CType(mobjDeletedItems, Outlook.Folder).BeforeItemMove, AddressOf BeforeItemMove
+  End Sub
+
+  Private Sub ThisAddIn_Shutdown() Handles Me.Shutdown
+    USIOutlook.Shutdown()
+  End Sub
+
+  ''' <summary>
+  ''' Only appointment windows are wrapped: the wrapper follows the meeting open in them.
+  ''' </summary>
+  Private Sub OnNewInspector(Inspector As Outlook.Inspector)
+    If TypeOf Inspector.CurrentItem Is Outlook.AppointmentItem AndAlso Not mobjInspectorWrappers.ContainsKey(Inspector) Then
+      mobjInspectorWrappers.Add(Inspector, New InspectorWrapper(Inspector))
     End If
   End Sub
 
@@ -379,6 +415,29 @@ Partial Public Class ThisAddIn
                         USIOutlook.Settings.CopyToEventSuite,
                         ConvertImage.ImageToIPicture(My.Resources.SendToInvoice),
                         ConvertImage.ImageToIPicture(My.Resources.SendToInvoice))
+  End Sub
+
+  ''' <summary>
+  ''' Attaches or detaches the Click handlers of the buttons the last mail menu got.
+  ''' </summary>
+  Private Sub CommandBarHandlers(aenumBar As Bar)
+    Dim objButtons() As Office.CommandBarButton = {mobjSendToAccount, mobjSendToOpportunity, mobjSendToProjects, mobjSendToMeeting,
+      mobjSendToEvent, mobjSendToJob, mobjSendToOrder, mobjSendToContracts, mobjSendToQuotes, mobjSendToRequisition,
+      mobjSendToPurchaseOrder, mobjSendToExhibitor, mobjSendToVoucher, mobjSendToInvoice, mobjSendToEventSuite}
+    Dim objHandlers() As Office._CommandBarButtonEvents_ClickEventHandler = {AddressOf SendToAccount_Click, AddressOf SendToOpportunity_Click,
+      AddressOf SendToProject_Click, AddressOf SendToMeeting_Click, AddressOf SendToEvent_Click, AddressOf SendToJob_Click,
+      AddressOf SendToOrder_Click, AddressOf SendToContract_Click, AddressOf SendToQuote_Click, AddressOf SendToRequisition_Click,
+      AddressOf SendToPurchaseOrder_Click, AddressOf SendToExhibitor_Click, AddressOf SendToVoucher_Click, AddressOf SendToInvoice_Click,
+      AddressOf SendToEventSuite_Click}
+
+    For i As Integer = 0 To objButtons.Length - 1
+      If objButtons(i) Is Nothing Then Continue For
+      If aenumBar = Bar.Add Then
+        AddHandler objButtons(i).Click, objHandlers(i)
+      Else
+        RemoveHandler objButtons(i).Click, objHandlers(i)
+      End If
+    Next
   End Sub
 
   Private Sub SetSeparatorLine()

@@ -141,7 +141,7 @@ Public Class USIOutlook
             )
 
         ' When the add-in is not constructed, nothing is shown and the call returns silently.
-        If IsConstructed(Globals.ThisAddIn) Then _
+        If ClassModule.IsConstructed(Globals.ThisAddIn) Then _
             AddIns.Windows.WindowManager.ShowMessage(astrTitle, astrMessage, aenumMessageBoxIcon, System.Windows.Forms.MessageBoxButtons.OK)
     End Sub
 
@@ -163,7 +163,7 @@ Public Class USIOutlook
             Optional ByVal aobjMessageBoxButtons As System.Windows.Forms.MessageBoxButtons = System.Windows.Forms.MessageBoxButtons.OK
             ) As System.Windows.Forms.DialogResult
 
-        If IsConstructed(Globals.ThisAddIn) Then
+        If ClassModule.IsConstructed(Globals.ThisAddIn) Then
             ShowMessageDialog = AddIns.Windows.WindowManager.ShowMessage(astrTitle, astrMessage, aenumMessageBoxIcon, aobjMessageBoxButtons)
         Else
             ShowMessageDialog = System.Windows.Forms.DialogResult.None

@@ -2,6 +2,10 @@
  System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "14.0.0.0")> _
 Partial Friend NotInheritable Class Globals
 
+    Private Shared _ThisAddIn As Global.QuavaVik.ThisAddIn
+
+    Private Shared _factory As Global.Microsoft.Office.Tools.Word.ApplicationFactory
+
     Private Shared _ThisRibbonCollection As ThisRibbonCollection
 
     Private Sub New()

@@ -84,7 +84,7 @@ Public Class SelectTemplateWildcards
     ''' </summary>
     Private Function GetIsMouseOverDocument(Window As Window, Doc As Document) As Boolean
         Try
-            If IsConstructed(Of Window)(Window) AndAlso IsConstructed(Of Document)(Doc) Then
+            If ClassModule.IsConstructed(Of Window)(Window) AndAlso ClassModule.IsConstructed(Of Document)(Doc) Then
                 Dim X, Y, Width, Height As Integer
                 Window.GetPoint(X, Y, Width, Height, Doc.Content)
                 Dim rect As New System.Drawing.Rectangle(X, Y, Width, Height)
@@ -126,12 +126,12 @@ Public Class SelectTemplateWildcards
         lblCursor.Text = String.Format("({0}, {1})", cursorPoint.X, cursorPoint.Y)
 
         Dim selectionRange = ActiveWindow.Selection.Range
-        If IsConstructed(Of Range)(selectionRange) Then
+        If ClassModule.IsConstructed(Of Range)(selectionRange) Then
             lblSelectionRange.Text = String.Format("({0}, {1})", selectionRange.Start, selectionRange.End)
         End If
 
         Dim pointRange = TryCast(ActiveWindow.RangeFromPoint(Cursor.Position.X, Cursor.Position.Y), Range)
-        If IsConstructed(Of Range)(pointRange) Then
+        If ClassModule.IsConstructed(Of Range)(pointRange) Then
             lblPointToRange.Text = String.Format("({0}, {1})", pointRange.Start, pointRange.End)
         End If
 
@@ -176,7 +176,7 @@ Public Class SelectTemplateWildcards
                 ManualSetSourceWildCards = True
                 LastInsertedTag = String.Empty
                 Dim templateSource As DTO.MergeTemplateSource = TemplateSources.Where(Function(source) source.ID = intTagSourceID AndAlso source.Type = intTagSourceType).FirstOrDefault()
-                If IsConstructed(templateSource) Then
+                If ClassModule.IsConstructed(templateSource) Then
                     Dim WildCardList As List(Of DTO.MergeTemplateWildCard) = GetWildcards(templateSource, eValueType)
                     Select Case eValueType
                         Case Constants.MergeWildcardSection.Detail
@@ -193,7 +193,7 @@ Public Class SelectTemplateWildcards
                         Dim objFieldList As DTO.MergeTemplateWildCard = WildCardList.Where(Function(objWildCards) ((objWildCards.SourceID = intTagSourceID) AndAlso (objWildCards.ID = intTagID) AndAlso (objWildCards.SourceType = Constants.TemplateSourceType.Subject)) OrElse
                                                                                                                     ((objWildCards.ColumnName = strTagID) AndAlso (objWildCards.SourceType = Constants.TemplateSourceType.EZWriter))).FirstOrDefault()
 
-                        If IsConstructed(objFieldList) Then
+                        If ClassModule.IsConstructed(objFieldList) Then
                             Me.lbWildcards.DataSource = New BindingSource(WildCardList, Nothing)
                             Me.lbWildcards.ValueMember = "ID"
                             Me.lbWildcards.DisplayMember = "Description"
@@ -216,14 +216,14 @@ Public Class SelectTemplateWildcards
 
     Private Sub SelectTemplateWildcards_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The undo proxy is created before the Try, so it exists even when loading fails.
-        UndoRecord = New UndoRecordProxy(OfficeVersion)
+        UndoRecord = New UndoRecordProxy(USIOffice.OfficeVersion)
         Me.BackColor = Color.Transparent
         Try
             SetControlPhrases()
             Dim Document = Globals.ThisAddIn.Application.ActiveDocument
             DocumentInformation = GetDocumentInformation(Document)
             ' A document that is not a merge template gets a warning and a fully disabled pane.
-            If IsConstructed(Of USIDocumentModel)(DocumentInformation) AndAlso (DocumentInformation.IsWordMergeTemplateDocument) Then
+            If ClassModule.IsConstructed(Of USIDocumentModel)(DocumentInformation) AndAlso (DocumentInformation.IsWordMergeTemplateDocument) Then
                 LoadSourcesControls(DocumentInformation)
                 SetupWildcardFormatTypeDropDown()
                 InitializeDiagnostics()
@@ -242,11 +242,11 @@ Public Class SelectTemplateWildcards
 
     Private Sub cbSource_SelectionChanged(sender As Object, e As EventArgs) Handles cbSource.SelectedValueChanged
         Dim objSelectedSource As DTO.MergeTemplateSource = TryCast(cbSource.SelectedItem, DTO.MergeTemplateSource)
-        If IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) Then
+        If ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) Then
             CurrentSource = objSelectedSource.ID
         End If
-        Me.cbTemplateFormatType.Enabled = IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) AndAlso objSelectedSource.Type = Constants.TemplateSourceType.EZWriter
-        If IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) Then
+        Me.cbTemplateFormatType.Enabled = ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) AndAlso objSelectedSource.Type = Constants.TemplateSourceType.EZWriter
+        If ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(objSelectedSource) Then
             Dim SelectedDetailType As Constants.MergeWildcardSection = GetSelectedDetailType(objSelectedSource)
             RunBackgroundWorker_LoadWildcardsControl(DocumentInformation, objSelectedSource, cbSource, SelectedDetailType)
         End If
@@ -296,7 +296,7 @@ Public Class SelectTemplateWildcards
                 Doc = Globals.ThisAddIn.Application.ActiveDocument
                 objSelectedSource = TryCast(cbSource.SelectedValue, DTO.MergeTemplateSource)
                 objSelectedWildcard = GetSelectedWildcard()
-                If IsConstructed(Of DTO.MergeTemplateWildCard)(objSelectedWildcard) Then
+                If ClassModule.IsConstructed(Of DTO.MergeTemplateWildCard)(objSelectedWildcard) Then
                     UndoRecordName = GetCustomUndoRecordName(objSelectedWildcard)
                     UndoName = MethodBase.GetCurrentMethod()
                     ' The locking, the insertion and the unlocking all fall inside this custom
@@ -370,13 +370,13 @@ Public Class SelectTemplateWildcards
     End Sub
 
     Private Sub LoadSourcesControl(ByVal aobjTemplateSources As List(Of DTO.MergeTemplateSource))
-        If IsConstructed(Of List(Of DTO.MergeTemplateSource))(aobjTemplateSources) Then
+        If ClassModule.IsConstructed(Of List(Of DTO.MergeTemplateSource))(aobjTemplateSources) Then
             ' The list is sorted once here. cbSource and SetSelectValuesFromTemplateTag both index
             ' into this same list, so their positions agree.
             TemplateSources = aobjTemplateSources.OrderBy(Function(Template) Template.ToString).ToList()
             cbSource.DataSource = TemplateSources
             Dim Source As DTO.MergeTemplateSource = TemplateSources.FirstOrDefault()
-            Me.cbTemplateFormatType.Enabled = IsConstructed(Of DTO.MergeTemplateSource)(Source) AndAlso Source.Type = Constants.TemplateSourceType.EZWriter
+            Me.cbTemplateFormatType.Enabled = ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(Source) AndAlso Source.Type = Constants.TemplateSourceType.EZWriter
             Dim SelectedDetailType As Constants.MergeWildcardSection = GetSelectedDetailType(Source)
             RunBackgroundWorker_LoadWildcardsControl(DocumentInformation, Source, cbSource, SelectedDetailType)
         Else
@@ -404,7 +404,7 @@ Public Class SelectTemplateWildcards
         If IsConnectionValidated Then
             Dim WildcardList As List(Of DTO.MergeTemplateWildCard) = Nothing
             Try
-                If IsConstructed(Of Interfaces.IServerAccess)(ServiceProxy) Then
+                If ClassModule.IsConstructed(Of Interfaces.IServerAccess)(ServiceProxy) Then
                     Select Case aobjSelectedTemplateSource.Type
                         Case Constants.TemplateSourceType.EZWriter
                             Dim FormatType As String
@@ -457,7 +457,7 @@ Public Class SelectTemplateWildcards
                                                                     wildcard.ColumnName.Contains(filterText, StringComparison.InvariantCultureIgnoreCase)).
                                                    OrderBy(Function(wildcard) wildcard.Description).ToList()
                     End If
-                ElseIf IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) Then
+                ElseIf ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) Then
                     ' The source has no wildcards at all, so a single placeholder entry is shown
                     ' and the panel is disabled.
                     Select Case aobjSelectedTemplateSource.Type
@@ -499,8 +499,8 @@ Public Class SelectTemplateWildcards
                                                          aobjSelectedEZWriterDetailType As Constants.MergeWildcardSection)
         Try
             ' Sources with an ID of zero or less are not loaded, and the list is left as it was.
-            If IsConstructed(Of USIDocumentModel)(aobjDocumentInformation) AndAlso
-                IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) AndAlso
+            If ClassModule.IsConstructed(Of USIDocumentModel)(aobjDocumentInformation) AndAlso
+                ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) AndAlso
                 aobjSelectedTemplateSource.ID > 0 Then
                 ' The list is emptied and disabled first. LoadWildcardsControl enables it again
                 ' unless only a placeholder is shown, and focus then returns to the triggering
@@ -536,7 +536,7 @@ Public Class SelectTemplateWildcards
     End Sub
 
     Private Function GetDocumentInformation(ByVal aobjDoc As Document) As USIDocumentModel
-        If IsConstructed(Of Document)(aobjDoc) Then
+        If ClassModule.IsConstructed(Of Document)(aobjDoc) Then
             Return ServiceProxy.GetUSIDocumentModel(aobjDoc.Name, True)
         End If
         Return Nothing
@@ -557,7 +557,7 @@ Public Class SelectTemplateWildcards
     ''' key resolves to Header.
     ''' </summary>
     Private Function GetSelectedDetailType(aobjSelectedTemplateSource As DTO.MergeTemplateSource) As Constants.MergeWildcardSection
-        If IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) AndAlso aobjSelectedTemplateSource.Type = Constants.TemplateSourceType.EZWriter Then
+        If ClassModule.IsConstructed(Of DTO.MergeTemplateSource)(aobjSelectedTemplateSource) AndAlso aobjSelectedTemplateSource.Type = Constants.TemplateSourceType.EZWriter Then
             Select Case CStr(cbTemplateFormatType.SelectedValue)
                 Case "D"
                     Return Constants.MergeWildcardSection.Detail
@@ -715,9 +715,9 @@ Public Class SelectTemplateWildcards
         Dim Result As InsertWildcardResult = InsertWildcardResult.Unknown
 
         Try
-            If IsConstructed(Of Range)(aobjInsertRange) AndAlso
-                  IsConstructed(Of DTO.MergeTemplateWildCard)(aobjSelectedWildcard) AndAlso
-                  IsConstructed(Of Document)(Doc) Then
+            If ClassModule.IsConstructed(Of Range)(aobjInsertRange) AndAlso
+                  ClassModule.IsConstructed(Of DTO.MergeTemplateWildCard)(aobjSelectedWildcard) AndAlso
+                  ClassModule.IsConstructed(Of Document)(Doc) Then
                 Dim objSelection = Globals.ThisAddIn.Application.Selection
 
                 ' When the insert range start and end are BOTH equal to a

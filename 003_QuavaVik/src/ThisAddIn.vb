@@ -8,6 +8,7 @@ Imports Word = Microsoft.Office.Interop.Word
 #End Region
 
 #Region "Ribbon"
+    Private mobjRibbon As USIRibbon
 
     ''' <summary>
     ''' VSTO calls this before the Startup event, so USIOffice is started here first. If anything
@@ -120,7 +121,7 @@ Imports Word = Microsoft.Office.Interop.Word
         Finally
             ' Finally also runs on the early Exit Sub and Return paths, so the document reference
             ' is released on every path. Doc must not be used after this point.
-            Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
+            If Runtime.InteropServices.Marshal.IsComObject(Doc) Then Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
         End Try
     End Sub
 
@@ -134,7 +135,7 @@ Imports Word = Microsoft.Office.Interop.Word
         Catch ex As Exception
             USIOffice.LogException(ex)
         Finally
-            Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
+            If Runtime.InteropServices.Marshal.IsComObject(Doc) Then Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
         End Try
     End Sub
 
@@ -156,7 +157,7 @@ Imports Word = Microsoft.Office.Interop.Word
         Catch ex As Exception
             USIOffice.LogException(ex)
         Finally
-            Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
+            If Runtime.InteropServices.Marshal.IsComObject(Doc) Then Runtime.InteropServices.Marshal.ReleaseComObject(Doc)
         End Try
     End Sub
 
@@ -217,6 +218,7 @@ Imports Word = Microsoft.Office.Interop.Word
                 ' settings.
                 AddHandler AddCustomTaskPane_SelectTemplateWildcards.DockPositionChanged, AddressOf CustomTaskPane_DockPositionChanged
                 AddHandler AddCustomTaskPane_SelectTemplateWildcards.VisibleChanged, AddressOf CustomTaskPane_VisibleChanged
+                AddHandler Doc.ContentControlOnEnter, AddressOf HandleContentControlClick
             End If
         Catch ex As Exception
             USIOffice.LogException(ex)
@@ -243,9 +245,9 @@ Imports Word = Microsoft.Office.Interop.Word
             Try
                 ints = AddIns.Extensions.CreateList(USIOffice.Phrases.LookUp(176))
                 Dim intI As Integer
-                ' Walks backwards from Count down to 1 (the collection is 1-based) so that
+                ' Walks backwards from Count - 1 down to 0 (the collection is 0-based) so that
                 ' removing a pane does not shift the index of panes not yet visited.
-                For intI = intCount To 1 Step -1
+                For intI = intCount - 1 To 0 Step -1
                     objCTP = CustomTaskPanes.Item(intI)
                     ' Only panes whose title is in ints are touched. The title comes from the same
                     ' phrase lookup used when the pane is created, so the two lookups must stay in

@@ -303,6 +303,8 @@ Public Class USIRibbon
             Select Case strControlID
                 Case ControlNames.btnSaveToBratelinBackstage, ControlNames.btnSaveToBratelinRibbon, ControlNames.btnSaveToBratelinFastButton  'button Office 2010
                     btnSaveToBratelin_Click()
+                Case ControlNames.btnCheckInToBratelinBackstage, ControlNames.btnCheckInToBratelinRibbon
+                    btnCheckInToBratelin_Click()
                 Case ControlNames.btnEditSettingsBackstage, ControlNames.btnEditSettingsRibbon, ControlNames.btnEditSettingsMenu 'button Office 2010
                     btnSettings_Click()
                 Case ControlNames.btnDocumentInformationRibbon
@@ -348,6 +350,20 @@ Public Class USIRibbon
             End If
             ' This runs even when the save was skipped, so the save buttons get re-evaluated
             ' either way.
+            InvalidateSaveToBratelin()
+        Catch ex As Exception
+            USIOffice.LogException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Checks the document in, as the closing window's check-in choice does.
+    ''' </summary>
+    Private Sub btnCheckInToBratelin_Click()
+        Try
+            If GetEnabled() Then
+                AddIns.Util.DocumentUtil.HandleDocumentResult(AddIns.Constants.CloseResult.CheckInToBratelin, Globals.ThisAddIn.Application.ActiveDocument.FullName, WordFunctions.GetDocBytes(Globals.ThisAddIn.Application.ActiveDocument))
+            End If
             InvalidateSaveToBratelin()
         Catch ex As Exception
             USIOffice.LogException(ex)

@@ -209,7 +209,7 @@ Imports Bratelin.Office
 
             End If
 
-            If UndoRecord IsNot Nothing Then Call Marshal.ReleaseComObject(UndoRecord)
+            If Marshal.IsComObject(UndoRecord) Then Call Marshal.ReleaseComObject(UndoRecord)
 
         End If
 

@@ -29,7 +29,7 @@ Public Module HostRun
                                $"{host} ""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, addIn)}"" ""{Path.Combine(dir, "script.txt")}""", dir)
             Dim output = office.StandardOutput.ReadToEnd()
             office.WaitForExit()
-            server.Kill()
+            If Not server.HasExited Then server.Kill()
             Return (output, server.StandardOutput.ReadToEnd())
         Finally
             If Not server.HasExited Then server.Kill()

@@ -89,6 +89,7 @@ Partial Public Class USIExcelBaseForm
         Me.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
+        Me.Menu = Me.mnuBaseMainMenu
         Me.Name = "USIExcelBaseForm"
         Me.ResumeLayout(False)
 

@@ -11,19 +11,19 @@ Partial Public Class USIWorkbook2
   Implements INotifyPropertyChanged
 
   Private Sub LoadSources()
-    ' The data-source code follows the workbook type: GLPO reads GL, Tax_Reporting reads TX, and
+    ' The data-source code follows the workbook type: GLPO (Financial) reads GL, Tax_Reporting (Tax) reads TX, and
     ' every other type reads EV.
-    If Type = AddIns.Constants.WorkbookType.GLPO Then
+    If Type = AddIns.Constants.WorkbookType.GLPO OrElse Type = AddIns.Constants.WorkbookType.Financial Then
       Sources = USIOffice.InternalAccess.GetTableDatamap(AddIns.Constants.TableDatamaps.MRU, OrgCode, "EV741_SEL = 'GL' AND EV741_RETRIEVE = 'Y' AND EV741_RETRIEVE_STS = 'A'")
-    ElseIf Type = AddIns.Constants.WorkbookType.Tax_Reporting Then
+    ElseIf Type = AddIns.Constants.WorkbookType.Tax_Reporting OrElse Type = AddIns.Constants.WorkbookType.Tax Then
       'Load TX accounts only
       Sources = USIOffice.InternalAccess.GetTableDatamap(AddIns.Constants.TableDatamaps.MRU, OrgCode, "EV741_SEL = 'TX' AND EV741_RETRIEVE = 'Y' AND EV741_RETRIEVE_STS = 'A'")
     Else
       Sources = USIOffice.InternalAccess.GetTableDatamap(AddIns.Constants.TableDatamaps.MRU, OrgCode, "EV741_SEL = 'EV' AND EV741_RETRIEVE = 'Y' AND EV741_RETRIEVE_STS = 'A'")
     End If
-    ' GLPO and GLCF both update GL sources, so a GLCF workbook reads EV sources but updates GL
+    ' GLPO (Financial) and GLCF both update GL sources, so a GLCF workbook reads EV sources but updates GL
     ' ones.
-    If Type = AddIns.Constants.WorkbookType.GLPO OrElse
+    If Type = AddIns.Constants.WorkbookType.GLPO OrElse Type = AddIns.Constants.WorkbookType.Financial OrElse
       Type = AddIns.Constants.WorkbookType.GLCF Then
       UpdateSources = USIOffice.InternalAccess.GetTableDatamap(AddIns.Constants.TableDatamaps.MRU, OrgCode, "EV741_SEL = 'GL' AND EV741_UPDATE = 'Y' AND EV741_UPDATE_STS = 'A'")
     Else

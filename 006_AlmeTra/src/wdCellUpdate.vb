@@ -93,6 +93,9 @@ Public Class wdCellUpdate
         mtblUpdateSources = CType(aobjData("UpdateSources"), DataTable)
         mobjDocInfo = CType(aobjData("DocInfo"), SortedList)
         mobjType = CType(aobjData("Type"), AddIns.Constants.WorkbookType)
+        ' GL workbooks update journal entries and event workbooks meetings (as wdEventRun does): their LEGACY types here.
+        If mobjType = AddIns.Constants.WorkbookType.Financial Then mobjType = AddIns.Constants.WorkbookType.JOURNALENTRY
+        If mobjType = AddIns.Constants.WorkbookType.Event Then mobjType = AddIns.Constants.WorkbookType.ORGANIZATION
 
         'Brought here from USIExcelBaseForm to avoid InvalidCast Exception on
         'Workbook and Application interface declaration changes.

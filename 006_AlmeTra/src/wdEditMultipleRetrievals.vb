@@ -472,7 +472,7 @@ Public Class wdEditMultipleRetrievals
         ' Checked before the Try block so that a missing reversal choice returns False and keeps
         ' the dialog open with focus on the combo.
         If chkReverse.Checked Then
-            If CStr(cboReverse.SelectedValue) = String.Empty Then
+            If CStr(cboReverse.SelectedValue).Trim() = String.Empty Then
                 Utils.MsgBox("Select Reversal Value", MessageBoxButtons.OK, USIOffice.Phrases.LookUp(1336))
                 cboReverse.Focus()
                 Return False

@@ -22,10 +22,10 @@ Partial Public Class wdEventDefaults
         ' tabGL and tabUtilization may have been taken out of tabMain. A page outside TabPages is
         ' no longer a child control, so disposing the form would not reach it. Putting both pages
         ' back lets the base disposal release them along with the rest of the control tree.
-        If tabMain.TabPages.Contains(tabGL) = False Then
+        If disposing AndAlso tabMain.TabPages.Contains(tabGL) = False Then
             tabMain.TabPages.Add(tabGL)
         End If
-        If tabMain.TabPages.Contains(tabUtilization) = False Then
+        If disposing AndAlso tabMain.TabPages.Contains(tabUtilization) = False Then
             tabMain.TabPages.Add(tabUtilization)
         End If
         ' This must run after the pages are re-added, because MyBase.Dispose is what walks and

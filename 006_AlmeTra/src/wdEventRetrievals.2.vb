@@ -33,13 +33,13 @@ Partial Public Class wdEventRetrievals
         ' Tab pages taken out of tabMain are no longer its children, so disposing the form would
         ' skip them. Putting each one back lets MyBase.Dispose dispose all three pages with the
         ' rest of the controls.
-        If tabMain.TabPages.Contains(tabGL) = False Then
+        If disposing AndAlso tabMain.TabPages.Contains(tabGL) = False Then
             tabMain.TabPages.Add(tabGL)
         End If
-        If tabMain.TabPages.Contains(tabAnalysis) = False Then
+        If disposing AndAlso tabMain.TabPages.Contains(tabAnalysis) = False Then
             tabMain.TabPages.Add(tabAnalysis)
         End If
-        If tabMain.TabPages.Contains(tabUtilization) = False Then
+        If disposing AndAlso tabMain.TabPages.Contains(tabUtilization) = False Then
             tabMain.TabPages.Add(tabUtilization)
         End If
         ' This must stay last: the base call disposes the child controls, which includes the tab

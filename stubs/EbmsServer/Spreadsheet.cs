@@ -146,6 +146,9 @@ namespace EbmsServer
             Methods["SourceExists"] = m => Ret(m, "SELECT * FROM GL_SOURCES WHERE ORG_CODE = @p0 AND SOURCE = @p1", Org(m), Qp(m, "GLSource"));
             Methods["GLCommonGetAccountRow"] = m => Ret(m, "SELECT * FROM GL001 WHERE GL001_ORG_CODE = @p0 AND GL001_ACCOUNT = @p1 AND (@p2 = '' OR GL001_SUB_ACCOUNT = @p2) ORDER BY GL001_SUB_ACCOUNT",
                 Org(m), Qp(m, "strAccount"), Qp(m, "strSubAccount"));
+            // The account list of wdGLAccounts (it filters, checks level and status itself), of one book when a book control filter is given.
+            Methods["GetGLAccountsForSelection"] = m => Ret(m, "SELECT * FROM GL001 WHERE GL001_ORG_CODE = @p0 AND (@p1 = '' OR GL001_BOOK = @p1) ORDER BY GL001_ACCOUNT, GL001_SUB_ACCOUNT",
+                Org(m), Qp(m, "BookControlFilter"));
             Methods["GetGL004AccountTypes"] = m => Ret(m, "SELECT GL004_ACCT_TYPE, GL004_DESC FROM GL004 ORDER BY 1");
             Methods["GetGLControlDataReader"] = m => Ret(m, "SELECT * FROM GL000 WHERE GL000_ORG_CODE = @p0", Org(m));
             // One row for each of the 12 account analysis codes (GL131/01 ... GL142/12), also those with no values.

@@ -61,7 +61,8 @@ namespace Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
 
     public class USIEmailDocument
     {
-        public string Subject, OrganizationCode, ToAddress, CCAddress, BCCAddres, EmailSubject, FromName, FromEmail, Body, HTMLBody, Sensitivity;
+        public string Subject, OrganizationCode, EmailSubject, FromName, FromEmail, Body, HTMLBody, Sensitivity;
+        public List<string> ToAddress, CCAddress, BCCAddres;
         public SharedConstants.EmailFlag Flag;
         public DateTime Stamp;
         public List<USIAttachmentDocument> Attachments = new List<USIAttachmentDocument>();

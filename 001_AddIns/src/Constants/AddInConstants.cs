@@ -149,14 +149,14 @@ namespace AddIns.Constants
         SaveLocally,
         DontSave,
         Cancel,
-        NoSave,
-        YesSave,
-        Yes,
-        YesAll,
-        SaveAsNew,
-        KeepOpenUnsaved,
-        CheckInAndContinue,
-        CheckOut
+        NoSave = DontSave,
+        YesSave = SaveLocally,
+        Yes = CheckInToBratelin,
+        YesAll = SaveToBratelin,
+        SaveAsNew = Cancel + 1,
+        KeepOpenUnsaved = SaveLocally,
+        CheckInAndContinue = CheckInToBratelin,
+        CheckOut = SaveToBratelin
     }
 
     public enum ControlType

@@ -77,14 +77,14 @@ CREATE TABLE LOOKUPS (KIND TEXT, CODE TEXT, DISPLAY TEXT);
 INSERT INTO LOOKUPS VALUES ('TSMTransType','INV','Invoice'), ('TSMTransType','CRM','Credit memo'), ('TSMTransSource','ORD','Orders'), ('TSMTransSource','BOX','Box office'),
  ('TSMTransTrans','CASH','Cash'), ('TSMTransTrans','CARD','Credit card');
 
--- Spreadsheet sources (EV741, the MRU datamap): what a retrieval or an update cell may use.
+-- Spreadsheet sources (EV741, the MRU datamap): what a retrieval or an update cell may use; EV741_GROUP is the group code of the windows' group list.
 CREATE TABLE EV741 (EV741_SOURCE TEXT PRIMARY KEY, EV741_DESC TEXT, EV741_SEL TEXT, EV741_GROUP TEXT, EV741_DISP_SEQ INTEGER, EV741_RETRIEVE TEXT,
  EV741_RETRIEVE_STS TEXT, EV741_UPDATE TEXT, EV741_UPDATE_STS TEXT);
-INSERT INTO EV741 VALUES ('GL010','GL actual, period to date','GL','GL',1,'Y','A','N','I'), ('GL020','GL actual, year to date','GL','GL',2,'Y','A','N','I'),
- ('GL030','GL budget','GL','GL',3,'Y','A','N','I'), ('JE010','Journal entry detail','GL','GL',4,'Y','A','N','I'),
- ('EV010','Event invoiced revenue','EV','EV',5,'Y','A','N','I'), ('EV020','Event function count','EV','EV',6,'Y','A','N','I'),
- ('TX010','Tax on invoiced revenue','TX','TX',7,'Y','A','N','I'), ('AR810','Receivables sales tax','TX','TX',11,'Y','A','N','I'),
- ('AR820','Receivables taxable amount','TX','TX',12,'Y','A','N','I'), ('JE100','Journal entry line','GL','GLBJE1',8,'N','I','Y','A'),
+INSERT INTO EV741 VALUES ('GL010','GL actual, period to date','GL','GLBAL0',1,'Y','A','N','I'), ('GL020','GL actual, year to date','GL','GLBAL0',2,'Y','A','N','I'),
+ ('GL030','GL budget','GL','GLBUD0',3,'Y','A','N','I'), ('JE010','Journal entry detail','GL','GLBJE0',4,'Y','A','N','I'),
+ ('EV010','Event invoiced revenue','EV','AR0000',5,'Y','A','N','I'), ('EV020','Event function count','EV','EV0100',6,'Y','A','N','I'),
+ ('TX010','Tax on invoiced revenue','TX','TXIV00',7,'Y','A','N','I'), ('AR810','Receivables sales tax','TX','TXAR00',11,'Y','A','N','I'),
+ ('AR820','Receivables taxable amount','TX','TXAR00',12,'Y','A','N','I'), ('JE100','Journal entry line','GL','GLBJE1',8,'N','I','Y','A'),
  ('JE112','Journal entry batch line','GL','GLBJE0',9,'N','I','Y','A'), ('MT100','Meeting economic impact','EV','MT0100',10,'N','I','Y','A');
 
 -- Security: masters (MM900), rights by role (MM910) and detail rights (MM911). Role 1 may do everything; role 2 has no journal entries.
@@ -97,11 +97,12 @@ INSERT INTO MM910 VALUES (1,4000,'A','01'), (1,4000,'A','02'), (1,4203,'A','01')
 CREATE TABLE MM911 (MM406_ROLE_ID INTEGER, MM911_SEC_KEY INTEGER, MM911_VALUE TEXT, MM911_ORG_CODE TEXT, MM911_VIEW_ONLY TEXT, MM911_SEC_VALUE TEXT);
 INSERT INTO MM911 VALUES (1,4203,'A','01','N','A'), (1,4203,'B','01','N','B'), (2,4203,'A','02','Y','A');
 
--- Window settings: the master row of every 006 window (MM482, user '') and the user's saved views.
+-- Window settings: the master row of every 006 window (MM482, user '', its grid under the tag the window reads; a grid with empty Columns
+-- would make the window take the master over the user's saved settings) and the user's saved views.
 CREATE TABLE MM482 (MM482_SEQ_NBR INTEGER PRIMARY KEY AUTOINCREMENT, MM482_WINDOW_ID TEXT, MM482_USER_ID TEXT, MM482_ORG_CODE TEXT, MM482_MENU_CODE TEXT,
  MM482_MENU_LINE_CODE TEXT, MM482_SETTINGS TEXT, MM482_REL_VERSION TEXT, MM481_VIEW_DESC TEXT, MM481_VIEW_DEFAULT TEXT);
 INSERT INTO MM482 (MM482_WINDOW_ID, MM482_USER_ID, MM482_ORG_CODE, MM482_MENU_CODE, MM482_MENU_LINE_CODE, MM482_SETTINGS, MM482_REL_VERSION, MM481_VIEW_DESC, MM481_VIEW_DEFAULT)
- SELECT w.column1, '', '', '', '', '<WindowSettings><Grid Tag="' || w.column1 || '" ID="grdMain"><Columns/><Filter/></Grid><Options/></WindowSettings>', '1.4.4', 'Standard', 'Y'
+ SELECT w.column1, '', '', '', '', '<WindowSettings><Grid Tag="' || (CASE w.column1 WHEN 'GL5390' THEN 'GL001AccountMasterList' ELSE w.column1 END) || '" ID="grdMain"><Columns><Column ID="1"/></Columns><Filter/></Grid><Options/></WindowSettings>', '1.4.4', 'Standard', 'Y'
  FROM (VALUES ('EX6641'),('EX7317'),('EX6438'),('EX6439'),('EX6440'),('EX6341'),('GL7883'),('EX6443'),('EX6442'),('EX6441'),('EX6342'),('GL5390'),
   ('EX6336'),('EX6337'),('EX6338'),('EX6340'),('GL7881'),('GL7885'),('EX9033'),('GL7882'),('ZZ1000'),('OA5972'),('XX5094'),('AA5157')) w;
 CREATE TABLE COLUMN_MASTER (MM480_TABLE TEXT, MM480_COLUMN TEXT, MM480_DESC TEXT, MM480_TYPE TEXT);

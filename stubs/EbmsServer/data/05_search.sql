@@ -4,8 +4,8 @@ INSERT INTO OBJECTS VALUES (3001,'ActiveGLBooks','V_GL_BOOKS','AR004_ORG_CODE'),
  (3004,'ContBookLimitSetupTable','EV375',NULL), (3005,'Datamap_Event_Status_Reason_Codes','V_EV130',NULL), (3006,'EV_Capacity_Setup','EV375',NULL),
  (3007,'EV_Utilization_Functional_Area','EV585',NULL), (3008,'Event','V_EV130',NULL), (3009,'EventTransactionStatusCode','V_EV130',NULL),
  (3010,'FunctionType','EV585',NULL), (3011,'GARSAZABusinessUnits','EV741',NULL), (3012,'GLFunctionAccountDefaults','EV585',NULL),
- (3013,'GLOrdersHeader','EV065',NULL), (3014,'MRU','EV741',NULL), (3015,'MgmtRptClassification','EV060',NULL), (3016,'OnHandModelFilters','EV065',NULL),
- (3017,'REP_CURRENCY','V_CURRENCY','MM022_ORG_CODE'), (3018,'SpaceDepartmentInfo','EV065',NULL);
+ (3013,'GLOrdersHeader','V_EV065',NULL), (3014,'MRU','EV741',NULL), (3015,'MgmtRptClassification','EV060',NULL), (3016,'OnHandModelFilters','V_EV065',NULL),
+ (3017,'REP_CURRENCY','V_CURRENCY','MM022_ORG_CODE'), (3018,'SpaceDepartmentInfo','V_EV065',NULL);
 CREATE TABLE SEARCH_PARAMS (VIEW_NAME TEXT, NAME TEXT, COLUMN_NAME TEXT, OPERATOR TEXT);
 INSERT INTO SEARCH_PARAMS VALUES
  ('V_EVENTS','EventID','EV200_EVT_ID','eq'), ('V_EVENTS','EvtDesc','EV200_EVT_DESC','substringof'), ('V_EVENTS','AcctName','EventAccount_EV870_NAME','substringof'),

@@ -1,0 +1,107 @@
+''' <summary>
+''' Posts an Outlook meeting to Bratelin as an appointment: one of the accounts or contacts the server
+''' suggests for the recipients' addresses, the appointment type (the table GetPostToMeetingsInfo
+''' returns: code, description), the description and a note go to SaveAppointmentRequest with the
+''' meeting's times, busy status, all-day flag and attendees.
+''' </summary>
+<CLSCompliant(False)>
+Public Class PostMeetingWindow
+    Inherits BaseSelectionWindow
+
+    Private ReadOnly mstrGlobalAppointmentID As String
+    Private ReadOnly mdatStartUTC As Date
+    Private ReadOnly mdatEndUTC As Date
+    Private ReadOnly mintBusyStatus As Integer
+    Private ReadOnly mblnAllDayEvent As Boolean
+    Private ReadOnly mstrAttendees As String
+
+    Friend ReadOnly grdAccounts As New DataGridView With {.Name = "grdAccounts", .Location = New Point(8, 28), .Size = New Size(464, 150),
+        .ReadOnly = True, .AllowUserToAddRows = False, .MultiSelect = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect,
+        .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
+    Friend ReadOnly txtDescription As New TextBox With {.Name = "txtDescription", .Location = New Point(130, 188), .Width = 342}
+    Friend ReadOnly cboAppointmentType As New ComboBox With {.Name = "cboAppointmentType", .Location = New Point(130, 216), .Width = 200,
+        .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend ReadOnly txtNote As New TextBox With {.Name = "txtNote", .Location = New Point(130, 244), .Size = New Size(342, 60), .Multiline = True}
+    Friend WithEvents buttonOK As New Button With {.Name = "buttonOK", .Location = New Point(316, 316), .Text = USIOutlook.Phrases.LookUp(182)}
+    Friend WithEvents buttonCancel As New Button With {.Name = "buttonCancel", .Location = New Point(397, 316), .Text = USIOutlook.Phrases.LookUp(183)}
+
+    Public Sub New(astrEmails As String, astrSubject As String, astrGlobalAppointmentID As String, adatStartUTC As Date, adatEndUTC As Date,
+                   aenumBusyStatus As Microsoft.Office.Interop.Outlook.OlBusyStatus, ablnAllDayEvent As Boolean, astrAttendees As String)
+        Dim objAccounts As DataTable = Nothing
+        Dim objTypes As DataTable = USIOutlook.ServiceProxy.GetPostToMeetingsInfo(astrGlobalAppointmentID, USIOutlook.Settings.OrgCode, astrEmails, objAccounts)
+
+        mstrGlobalAppointmentID = astrGlobalAppointmentID
+        mdatStartUTC = adatStartUTC
+        mdatEndUTC = adatEndUTC
+        mintBusyStatus = aenumBusyStatus
+        mblnAllDayEvent = ablnAllDayEvent
+        mstrAttendees = astrAttendees
+
+        Text = USIOutlook.Phrases.LookUp(438)
+        ClientSize = New Size(480, 348)
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        MaximizeBox = False
+        MinimizeBox = False
+        StartPosition = FormStartPosition.CenterScreen
+        Controls.AddRange(New Control() {New Label With {.Text = USIOutlook.Phrases.LookUp(441), .Location = New Point(8, 8), .AutoSize = True}, grdAccounts,
+            New Label With {.Text = USIOutlook.Phrases.LookUp(302), .Location = New Point(8, 191), .AutoSize = True}, txtDescription,
+            New Label With {.Text = USIOutlook.Phrases.LookUp(442), .Location = New Point(8, 219), .AutoSize = True}, cboAppointmentType,
+            New Label With {.Text = USIOutlook.Phrases.LookUp(443), .Location = New Point(8, 247), .AutoSize = True}, txtNote, buttonOK, buttonCancel})
+        AcceptButton = buttonOK
+        CancelButton = buttonCancel
+
+        txtDescription.Text = astrSubject
+        grdAccounts.DataSource = objAccounts
+        If objTypes IsNot Nothing AndAlso objTypes.Columns.Count > 1 Then
+            cboAppointmentType.ValueMember = objTypes.Columns(0).ColumnName
+            cboAppointmentType.DisplayMember = objTypes.Columns(1).ColumnName
+            cboAppointmentType.DataSource = objTypes
+            cboAppointmentType.SelectedIndex = -1
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The grid makes its columns once it shows: only the account and contact names are shown.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        For Each objColumn As DataGridViewColumn In grdAccounts.Columns
+            objColumn.Visible = objColumn.Name = "cACCOUNT_NAME" OrElse objColumn.Name = "cCONTACT_NAME"
+        Next
+    End Sub
+
+    Private Sub buttonOK_Click(sender As Object, e As EventArgs) Handles buttonOK.Click
+        Dim intMessage As Integer
+        Dim strResult As String
+
+        ' Account, description and type are required, in that order.
+        If grdAccounts.SelectedRows.Count = 0 Then
+            intMessage = 444
+        ElseIf txtDescription.Text.Trim = String.Empty Then
+            intMessage = 445
+        ElseIf cboAppointmentType.SelectedValue Is Nothing Then
+            intMessage = 446
+        End If
+        If intMessage <> 0 Then
+            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(intMessage), USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+            Return
+        End If
+
+        Dim objAccount As DataRow = CType(grdAccounts.SelectedRows(0).DataBoundItem, DataRowView).Row
+        ' A blank reply means the appointment was saved; anything else is the server's message.
+        strResult = USIOutlook.ServiceProxy.SaveAppointmentRequest(mstrGlobalAppointmentID, USIOutlook.Settings.OrgCode,
+            StdFuncs.DenullString(objAccount("cACCOUNT_CODE")), StdFuncs.DenullString(objAccount("cCONTACT_CODE")), txtDescription.Text,
+            CInt(cboAppointmentType.SelectedValue), mintBusyStatus, mdatStartUTC.ToServerDateTime(TimeZoneInfo.Utc),
+            mdatEndUTC.ToServerDateTime(TimeZoneInfo.Utc), txtNote.Text, mblnAllDayEvent, mstrAttendees)
+        If strResult.IsNotNullOrWhitespace Then
+            USIOutlook.ShowMessage(strResult, USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+        Else
+            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(447), USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+            OnOkClose()
+        End If
+    End Sub
+
+    Private Sub buttonCancel_Click(sender As Object, e As EventArgs) Handles buttonCancel.Click
+        OnCancel()
+    End Sub
+End Class

@@ -1,0 +1,121 @@
+''' <summary>
+''' Issue 9: a mail selected in the explorer goes, with its attachment, to the record picked in
+''' each target's search window.
+''' </summary>
+<Collection("Outlook")>
+Public Class SendToRecordTests
+    Private ReadOnly Host As OutlookHost
+
+    Public Sub New(aobjHost As OutlookHost)
+        Host = aobjHost
+    End Sub
+
+    <Theory>
+    <InlineData("Accounts", "01", "txtCompanyName", "Contoso", "ACD")>
+    <InlineData("Opportunity", "01", "txtAccount", "Contoso", "ACD")>
+    <InlineData("Projects", "01", "txtProjectDesc", "Hall", "CAM")>
+    <InlineData("Meetings", "01", "", "", "ACD")>
+    <InlineData("Events", "01", "", "", "EVD")>
+    <InlineData("Jobs", "01", "", "", "EVD")>
+    <InlineData("Orders", "01", "txtOrder", "EXPO", "ORD")>
+    <InlineData("Contract", "01", "txtAccountName", "Contoso", "CND")>
+    <InlineData("Quote", "01", "txtAccountName", "Northwind", "QT")>
+    <InlineData("Exhibitor", "01", "txtExhibitor", "Northwind", "EXH")>
+    <InlineData("Requisition", "01", "txtSearch", "LINENS", "REQ")>
+    <InlineData("PurchaseOrder", "01", "txtSearch", "FABRIKAM", "PUR")>
+    <InlineData("Voucher", "01", "", "", "APV")>
+    <InlineData("Invoice", "01", "", "", "INV")>
+    <InlineData("EventSuite", "02", "txbxSuiteDesc", "Suite", "ESD")>
+    Public Sub TheMailGoesToThePickedRecord(astrAction As String, astrOrg As String, astrField As String, astrValue As String, astrSubject As String)
+        Dim aenumAction As OutlookFunctions.Action = [Enum].Parse(GetType(OutlookFunctions.Action), astrAction)
+        Dim objMail As Outlook.MailItem = SelectNewMail("Mail for " & astrAction, astrOrg)
+        Dim strPicked As String = Nothing
+        Dim objError As Exception = Nothing
+
+        ' The suggestion window (no account has this address) leads to the account search.
+        Dim Pick As Action(Of BaseSelectionWindow) =
+            Sub(w)
+                Try
+                    If TypeOf w Is SuggestAccountsWindow Then
+                        OutlookHost.OnDialog(Of SearchAccountsWindow)(Pick)
+                        CType(w.Controls.Find("buttonSearch", True)(0), Button).PerformClick()
+                        Return
+                    End If
+                    If astrField <> "" Then
+                        w.Controls.Find(astrField, True)(0).Text = astrValue
+                        CType(w.Controls.Find(If(aenumAction = OutlookFunctions.Action.EventSuite, "btnRefresh", "buttonRefresh"), True)(0), Button).PerformClick()
+                    End If
+                    Dim grdRecords As DataGridView = FindGrid(w)
+                    strPicked = grdRecords.Rows(0).Cells(0).FormattedValue.ToString()
+                    grdRecords.Rows(0).Selected = True
+                    CType(w.Controls.Find(If(aenumAction = OutlookFunctions.Action.EventSuite, "btnOK", "buttonOK"), True)(0), Button).PerformClick()
+                Catch ex As Exception
+                    objError = ex
+                    w.Close()
+                End Try
+            End Sub
+        OutlookHost.OnDialog(Of BaseSelectionWindow)(Pick)
+        Call New OutlookFunctions(Host.App).Open(aenumAction, OutlookFunctions.Source.ContextMenu)
+
+        Assert.Null(objError)
+        Assert.NotNull(strPicked)
+        Assert.True(Threading.SpinWait.SpinUntil(Function() Host.ServerOutput.Any(Function(l) l.StartsWith($"Filed e-mail '{objMail.Subject}' under {astrSubject} ") AndAlso l.EndsWith("with 1 attachment(s)")), 5000),
+                    String.Join(vbLf, Host.ServerOutput))
+        Assert.Equal("agenda", Text.Encoding.UTF8.GetString(Convert.FromBase64String(Host.LastFiled()("MM431_DATA"))))
+    End Sub
+
+    <Fact>
+    Public Sub TheOrganizePromptsChoicesReachTheDocument()
+        Dim objMail As Outlook.MailItem = SelectNewMail("Mail to organize", "01")
+        Dim objHeading, objSensitivity As Object
+
+        USIOutlook.Settings.OrganizePrompt = True
+        OutlookHost.OnDialog(Of SearchJobsWindow)(Sub(w)
+                                                       w.grdJobs.Rows(0).Selected = True
+                                                       w.buttonOK.PerformClick()
+                                                   End Sub)
+        OutlookHost.OnDialog(Of OrganizeDocumentsWindow)(Sub(w)
+                                                              w.cboHeading.SelectedIndex = w.cboHeading.Items.Count - 1
+                                                              w.cboSensitivity.SelectedIndex = w.cboSensitivity.Items.Count - 1
+                                                              objHeading = w.cboHeading.SelectedValue
+                                                              objSensitivity = w.cboSensitivity.SelectedValue
+                                                              w.buttonOK.PerformClick()
+                                                          End Sub)
+        Call New OutlookFunctions(Host.App).Open(OutlookFunctions.Action.Jobs, OutlookFunctions.Source.ContextMenu)
+        USIOutlook.Settings.OrganizePrompt = False
+
+        Dim objFiled As DataRow = Host.LastFiled()
+        Assert.Equal(objMail.Subject, objFiled("MM430_EMAIL_SUBJECT"))
+        Assert.Equal(CInt(objHeading), CInt(objFiled("MM430_HEADING")))
+        Assert.Equal(CStr(objSensitivity), CStr(objFiled("MM430_SENSITIVITY")))
+    End Sub
+
+    ''' <summary>
+    ''' A received mail with an attachment, the only one selected in the Inbox; the organisation set.
+    ''' </summary>
+    Private Function SelectNewMail(astrSubject As String, astrOrg As String) As Outlook.MailItem
+        Dim strAttachment As String = IO.Path.Combine(IO.Path.GetTempPath(), "agenda.txt")
+        Dim objInbox As Outlook.MAPIFolder = Host.App.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
+        Dim objMail As Outlook.MailItem = objInbox.Items.Add(Outlook.OlItemType.olMailItem)
+
+        USIOutlook.Settings.ChangOrgCode(astrOrg)
+        AddIns.AddInManager.ResetOrg(astrOrg)
+        USIOutlook.Settings.IncludeAttachments = True
+        USIOutlook.Settings.OrganizePrompt = False
+        IO.File.WriteAllText(strAttachment, "agenda")
+        objMail.Subject = astrSubject
+        objMail.SenderEmailAddress = "info@contoso.example"
+        objMail.Attachments.Add(strAttachment)
+        Host.App.ActiveExplorer().CurrentFolder = objInbox
+        Host.App.ActiveExplorer().Selection = New Outlook.Selection With {.Items = New List(Of Object) From {objMail}}
+        Return objMail
+    End Function
+
+    Private Shared Function FindGrid(aobjParent As Control) As DataGridView
+        For Each objControl As Control In aobjParent.Controls
+            Dim grdFound As DataGridView = If(TryCast(objControl, DataGridView), FindGrid(objControl))
+            If grdFound IsNot Nothing Then Return grdFound
+        Next
+        Return Nothing
+    End Function
+End Class
