@@ -49,7 +49,8 @@ namespace AddIns.Tests
 
         public void Dispose()
         {
-            if (!server.HasExited) server.Kill();
+            try { server.Kill(); }
+            catch (InvalidOperationException) { } // it had already ended
             server.Dispose();
         }
     }

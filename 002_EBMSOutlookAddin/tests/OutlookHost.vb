@@ -102,6 +102,9 @@ Public Class OutlookHost
     End Class
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mobjServer.Kill()
+        Try
+            mobjServer.Kill()
+        Catch ex As InvalidOperationException ' it had already ended
+        End Try
     End Sub
 End Class

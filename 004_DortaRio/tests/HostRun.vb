@@ -29,13 +29,21 @@ Public Module HostRun
                                $"{host} ""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, addIn)}"" ""{Path.Combine(dir, "script.txt")}""", dir)
             Dim output = office.StandardOutput.ReadToEnd()
             office.WaitForExit()
-            If Not server.HasExited Then server.Kill()
+            Halt(server)
             Return (output, server.StandardOutput.ReadToEnd())
         Finally
-            If Not server.HasExited Then server.Kill()
+            Halt(server)
             Directory.Delete(dir, True)
         End Try
     End Function
+
+    ''' <summary>Ends a program that may already have ended on its own.</summary>
+    Private Sub Halt(program As Process)
+        Try
+            program.Kill()
+        Catch ex As InvalidOperationException
+        End Try
+    End Sub
 
     Private Function Start(program As String, args As String, dir As String) As Process
         Dim info As New ProcessStartInfo("mono", $"""{program}"" {args}") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = dir}

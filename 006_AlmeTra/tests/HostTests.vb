@@ -65,7 +65,10 @@ Public Class HostFixture
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not mobjServer.HasExited Then mobjServer.Kill()
+        Try
+            mobjServer.Kill()
+        Catch ex As InvalidOperationException ' it had already ended
+        End Try
         Directory.Delete(Folder, True)
     End Sub
 
