@@ -10,32 +10,13 @@ Public Class OutlookHost
     Public ReadOnly App As New Outlook.Application
     Public ReadOnly Appointment As Outlook.AppointmentItem
     Public ReadOnly AddIn As ThisAddIn
-    Public ReadOnly ServerOutput As New Concurrent.ConcurrentQueue(Of String)
-    Private ReadOnly mobjServer As Process
+    Public ReadOnly Server As New StubServer
 
     Public Sub New()
-        Dim strRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strRoot, "stubs"))
-            strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c))
-        Loop
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "ebms002-" & Process.GetCurrentProcess().Id))
-        Dim objPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objPort.Start()
-        Dim intPort As Integer = CType(objPort.LocalEndpoint, Net.IPEndPoint).Port
-        objPort.Stop()
-        Dim strServer As String = Directory.GetFiles(Path.Combine(strRoot, "stubs", "EbmsServer", "bin"), "EbmsServer.exe", SearchOption.AllDirectories).OrderBy(Function(f) File.GetLastWriteTime(f)).Last()
-        mobjServer = Process.Start(New ProcessStartInfo("mono", $"""{strServer}"" {intPort}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        mobjServer.StandardOutput.ReadLine()
-        Call New Threading.Thread(Sub()
-                                      Dim strLine As String = mobjServer.StandardOutput.ReadLine()
-                                      Do Until strLine Is Nothing
-                                          ServerOutput.Enqueue(strLine)
-                                          strLine = mobjServer.StandardOutput.ReadLine()
-                                      Loop
-                                  End Sub) With {.IsBackground = True}.Start()
         Directory.CreateDirectory(AddIns.Constants.Files.USIRoamingAppDataPath)
         File.WriteAllText(Path.Combine(AddIns.Constants.Files.USIRoamingAppDataPath, "Settings3.json"),
-                          $"{{""Website"":""http://127.0.0.1:{intPort}"",""UserID"":""JSMITH"",""Password"":""{AddIns.Extensions.Encrypt("Welcome1", "")}""}}")
+                          $"{{""Website"":""http://127.0.0.1:{Server.Port}"",""UserID"":""JSMITH"",""Password"":""{AddIns.Extensions.Encrypt("Welcome1", "")}""}}")
 
         Appointment = App.CreateItem(Outlook.OlItemType.olAppointmentItem)
         Appointment.Display()
@@ -102,9 +83,6 @@ Public Class OutlookHost
     End Class
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            mobjServer.Kill()
-        Catch ex As InvalidOperationException ' it had already ended
-        End Try
+        Server.Dispose()
     End Sub
 End Class

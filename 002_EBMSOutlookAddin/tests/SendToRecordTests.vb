@@ -59,8 +59,8 @@ Public Class SendToRecordTests
 
         Assert.Null(objError)
         Assert.NotNull(strPicked)
-        Assert.True(Threading.SpinWait.SpinUntil(Function() Host.ServerOutput.Any(Function(l) l.StartsWith($"Filed e-mail '{objMail.Subject}' under {astrSubject} ") AndAlso l.EndsWith("with 1 attachment(s)")), 5000),
-                    String.Join(vbLf, Host.ServerOutput))
+        Assert.True(Threading.SpinWait.SpinUntil(Function() Host.Server.Output.Any(Function(l) l.StartsWith($"Filed e-mail '{objMail.Subject}' under {astrSubject} ") AndAlso l.EndsWith("with 1 attachment(s)")), 5000),
+                    String.Join(vbLf, Host.Server.Output))
         Assert.Equal("agenda", Text.Encoding.UTF8.GetString(Convert.FromBase64String(Host.LastFiled()("MM431_DATA"))))
     End Sub
 

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports AddIns.DTO
 Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations.SharedConstants
@@ -15,28 +13,13 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Class HostFixture
     Implements IDisposable
 
-    Private ReadOnly mobjServer As Process
+    Private ReadOnly mobjServer As New StubServer
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "AlmeTra.Tests." & Guid.NewGuid().ToString("N"))
     Public ReadOnly Application As New Excel.Application
 
     Public Sub New()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
-        Dim ldirRoot As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(ldirRoot.FullName, "stubs", "EbmsServer", "bin"))
-            ldirRoot = ldirRoot.Parent
-        Loop
-        Dim lstrServer As String = Directory.GetFiles(Path.Combine(ldirRoot.FullName, "stubs", "EbmsServer", "bin"), "EbmsServer.exe", SearchOption.AllDirectories).OrderByDescending(Function(f) File.GetLastWriteTime(f)).First()
-        Dim lobjPort As New TcpListener(IPAddress.Loopback, 0)
-        lobjPort.Start()
-        Dim lintPort As Integer = CType(lobjPort.LocalEndpoint, IPEndPoint).Port
-        lobjPort.Stop()
-        Dim lobjListening As New Threading.ManualResetEventSlim
-        mobjServer = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{lstrServer}"" {lintPort}") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
-        AddHandler mobjServer.OutputDataReceived, Sub(s, e) lobjListening.Set()
-        mobjServer.Start()
-        mobjServer.BeginOutputReadLine()
-        lobjListening.Wait(TimeSpan.FromSeconds(30))
-        Call New AddIns.Settings(AddInType.Excel) With {.Website = $"http://127.0.0.1:{lintPort}", .UserID = "JSMITH", .Password = "Welcome1"}.Save()
+        Call New AddIns.Settings(AddInType.Excel) With {.Website = $"http://127.0.0.1:{mobjServer.Port}", .UserID = "JSMITH", .Password = "Welcome1"}.Save()
 
         Dim lobjAddIn As IHostedAddIn = New ThisAddIn(New Microsoft.Office.Tools.Excel.ApplicationFactory(Application), Nothing)
         lobjAddIn.Initialize()
@@ -65,10 +48,7 @@ Public Class HostFixture
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Try
-            mobjServer.Kill()
-        Catch ex As InvalidOperationException ' it had already ended
-        End Try
+        mobjServer.Dispose()
         Directory.Delete(Folder, True)
     End Sub
 
