@@ -156,7 +156,7 @@ static class Program
     {
         try
         {
-            if (app is Excel.Application x) foreach (var wb in x.Workbooks.Items.ToList()) wb.Close();
+            if (app is Excel.Application x) x.Workbooks.Close();
             if (app is Word.Application w) w.QuitWord();
             if (app is Outlook.Application o) o.RaiseQuit();
         }
@@ -433,10 +433,15 @@ static class Program
                 foreach (DocumentProperty p in wb.CustomDocumentProperties) Console.WriteLine($"    {p.Name} = {Show(p.Value)}");
                 foreach (Excel.Worksheet s in wb.Sheets) foreach (Excel.CustomProperty p in s.CustomProperties) Console.WriteLine($"    sheet {s.Name}: {p.Name} = {Show(p.Value)}");
                 break;
-            case "menu": foreach (CommandBarControl c in x.CommandBars[Arg(w, 1)].Controls) Console.WriteLine($"  \"{c.Caption}\" tag={c.Tag}{(c.Visible ? "" : " [hidden]")}{(c.Enabled ? "" : " [disabled]")}"); break;
+            case "menu": PrintMenu(x.CommandBars[Arg(w, 1)]); break;
             case "menuclick": MenuClick(x.CommandBars[Arg(w, 1)], Rest(w, 2)); break;
             default: throw new ArgumentException("unknown command " + w[0]);
         }
+    }
+
+    static void PrintMenu(CommandBar bar)
+    {
+        foreach (CommandBarControl c in bar.Controls) Console.WriteLine($"  \"{c.Caption}\" tag={c.Tag}{(c.Visible ? "" : " [hidden]")}{(c.Enabled ? "" : " [disabled]")}");
     }
 
     static void MenuClick(CommandBar bar, string what)
@@ -532,7 +537,7 @@ static class Program
                 break;
             case "contextmenu":
                 itemMenu = o.RaiseItemContextMenuDisplay(explorer.Selection);
-                foreach (CommandBarControl c in itemMenu.Controls) Console.WriteLine($"  \"{c.Caption}\" tag={c.Tag}{(c.Visible ? "" : " [hidden]")}{(c.Enabled ? "" : " [disabled]")}");
+                PrintMenu(itemMenu);
                 break;
             case "menuclick":
                 var bar = itemMenu ?? throw new InvalidOperationException("no context menu is open (contextmenu)");

@@ -75,7 +75,6 @@ namespace Microsoft.Office.Interop.Excel
         Range Resize(object RowSize = null, object ColumnSize = null);
         Range End(XlDirection Direction);
         Range Find(object What, object After = null, object LookIn = null, object LookAt = null, object SearchOrder = null, XlSearchDirection SearchDirection = XlSearchDirection.xlNext, object MatchCase = null, object MatchByte = null, object SearchFormat = null);
-        Range FindNext(object After = null);
         object AutoFill(Range Destination, XlAutoFillType Type = XlAutoFillType.xlFillDefault);
         Range Range(object Cell1, object Cell2 = null);
     }
@@ -149,7 +148,7 @@ namespace Microsoft.Office.Interop.Excel
                 {
                     foreach (var k in Sheet.Data.Keys.Where(k => a.Contains(k.Item1, k.Item2)).ToList()) Sheet.Data.Remove(k);
                     Sheet.Wb.Saved = false;
-                    if (value == null || a.Size > 100000) continue;
+                    continue;
                 }
                 for (int r = a.R1; r <= a.R2; r++) for (int c = a.C1; c <= a.C2; c++) Sheet.Set(r, c, value);
             }
@@ -225,8 +224,8 @@ namespace Microsoft.Office.Interop.Excel
         internal void CopyTo(RangeObject d)
         {
             var vals = Sheet.Data.Where(k => Areas_[0].Contains(k.Key.Item1, k.Key.Item2)).ToList();
-            if (d.Sheet == Sheet) foreach (var k in Sheet.Data.Keys.Where(k => new Area(d.Row, d.Column, d.Row + A.R2 - A.R1, d.Column + A.C2 - A.C1).Contains(k.Item1, k.Item2)).ToList()) Sheet.Data.Remove(k);
-            else foreach (var k in d.Sheet.Data.Keys.Where(k => new Area(d.Row, d.Column, d.Row + A.R2 - A.R1, d.Column + A.C2 - A.C1).Contains(k.Item1, k.Item2)).ToList()) d.Sheet.Data.Remove(k);
+            var to = new Area(d.Row, d.Column, d.Row + A.R2 - A.R1, d.Column + A.C2 - A.C1);
+            foreach (var k in d.Sheet.Data.Keys.Where(k => to.Contains(k.Item1, k.Item2)).ToList()) d.Sheet.Data.Remove(k);
             foreach (var k in vals) d.Sheet.Set(d.Row + k.Key.Item1 - A.R1, d.Column + k.Key.Item2 - A.C1, k.Value);
         }
         public object PasteSpecial(object Paste = null, object Operation = null, object SkipBlanks = null, object Transpose = null) { Application.Clipboard?.CopyTo(this); return true; }
@@ -296,8 +295,6 @@ namespace Microsoft.Office.Interop.Excel
             if (h == default) h = hits[0];
             return new RangeObject(Sheet, h.Item1, h.Item2, h.Item1, h.Item2);
         }
-        public Range FindNext(object After = null) => Find(lastWhat, After ?? this);
-        string lastWhat = "";
 
         internal RangeObject Intersect(RangeObject o)
         {
@@ -314,8 +311,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public IEnumerator GetEnumerator()
         {
-            if (Kind == RangeKind.Rows) { for (int i = 1; i <= Count; i++) yield return this[i]; yield break; }
-            if (Kind == RangeKind.Columns) { for (int i = 1; i <= Count; i++) yield return this[i]; yield break; }
+            if (Kind != RangeKind.Cells) { for (int i = 1; i <= Count; i++) yield return this[i]; yield break; }
             foreach (var a in Areas_) for (int r = a.R1; r <= a.R2; r++) for (int c = a.C1; c <= a.C2; c++) yield return Cell(r, c);
         }
     }

@@ -95,7 +95,7 @@ namespace Microsoft.Office.Interop.Outlook
             return f;
         }
         public IEnumerable<Folder> AllFolders => folders.Values;
-        public Recipient CreateRecipient(string RecipientName) => new Recipient(RecipientName, RecipientName.Contains("@") ? RecipientName : "");
+        public Recipient CreateRecipient(string RecipientName) => new Recipient(RecipientName);
         public object GetItemFromID(string EntryIDItem, object EntryIDStore = null) => folders.Values.SelectMany(f => f.Items.List).FirstOrDefault(i => i.EntryID == EntryIDItem);
     }
 
@@ -415,13 +415,15 @@ namespace Microsoft.Office.Interop.Outlook
         internal List<Recipient> List = new List<Recipient>();
         public int Count => List.Count;
         public Recipient this[object Index] => List[Convert.ToInt32(Index) - 1];
-        public Recipient Add(string Name) { var r = new Recipient(Name, Name.Contains("@") ? Name : ""); List.Add(r); return r; }
+        public Recipient Add(string Name) { var r = new Recipient(Name); List.Add(r); return r; }
         public void Remove(int Index) => List.RemoveAt(Index - 1);
         public bool ResolveAll() => List.All(r => r.Resolve());
         public IEnumerator GetEnumerator() => List.ToList().GetEnumerator();
     }
     public partial class Recipient
     {
+        /// <summary>A recipient by name, its address the name where the name is one.</summary>
+        internal Recipient(string name) : this(name, name.Contains("@") ? name : "") { }
         internal Recipient(string name, string address) { Name = name; Address = address; AddressEntry = new AddressEntry { Name = name, Address = address }; }
         public string Name { get; set; }
         public string Address { get; set; }
