@@ -400,7 +400,7 @@ Partial Public Class USIWorkbook2 : Implements INotifyPropertyChanged
             objParams.Add("Source", Sources)
             objParams.Add("Application", aobjWorkbook.Application)
             objParams.Add("Workbook", aobjWorkbook)
-            objParams.Add("GARSAZAWorkbook", Me)
+            objParams.Add("USIWorkbook", Me)
             objParams.Add("OrgCode", OrgCode)
             ' True opens the dialog for cell retrievals.
             objParams.Add("Mode", ablnIsCellRetrieval)
@@ -473,7 +473,7 @@ Partial Public Class USIWorkbook2 : Implements INotifyPropertyChanged
             objParams.Add("OrgCode", OrgCode)
             objParams.Add("Application", aobjWorkbook.Application)
             objParams.Add("Workbook", aobjWorkbook)
-            objParams.Add("GARSAZAWorkbook", Me)
+            objParams.Add("USIWorkbook", Me)
             objParams.Add("GLSecurityCodes", mobjGLSecurity)
             objParams.Add("Type", Type)
             objParams.Add("DocInfo", DocInfo)

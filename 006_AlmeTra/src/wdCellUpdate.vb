@@ -101,7 +101,7 @@ Public Class wdCellUpdate
         'Workbook and Application interface declaration changes.
         ThisApplication = CType(aobjData("Application"), Microsoft.Office.Interop.Excel.Application)
         mobjWorkbook = CType(aobjData("Workbook"), Microsoft.Office.Interop.Excel.Workbook)
-        mobjUSIWorkbook = CType(If(aobjData("USIWorkbook"), aobjData("GARSAZAWorkbook")), USIWorkbook2)
+        mobjUSIWorkbook = CType(aobjData("USIWorkbook"), USIWorkbook2)
         mstrWindowID = "EX6641"
 
         ' The active cell and sheet are captured once here, and mstrCodeName drives every sheet

@@ -34,7 +34,7 @@ Partial Public Class wdEventDefaults
     mobjType = aobjData.Item("Type")
     ThisApplication = aobjData.Item("Application")
     ThisWorkbook = aobjData.Item("Workbook")
-    mobjUSIWorkbook = If(aobjData.Item("USIWorkbook"), aobjData.Item("GARSAZAWorkbook"))
+    mobjUSIWorkbook = aobjData.Item("USIWorkbook")
 
     ' A "Code" entry marks the window as opened from retrievals. Without it, the active sheet and
     ' cell are used.

@@ -163,7 +163,7 @@ Public Class wdEventListRetrievals
 
         ThisApplication = CType(aobjData.Item("Application"), Excel.Application)
         ThisWorkbook = CType(aobjData.Item("Workbook"), Excel.Workbook)
-        mobjGARSAZAWorkbook = CType(If(aobjData.Item("GARSAZAWorkbook"), aobjData.Item("USIWorkbook")), GARSAZAWorkbook2)
+        mobjGARSAZAWorkbook = CType(aobjData.Item("USIWorkbook"), GARSAZAWorkbook2)
 
         mstrOrgCode = aobjData.Item("OrgCode").ToString
         mobjDocInfo = CType(aobjData.Item("DocInfo"), SortedList)
@@ -622,7 +622,7 @@ Public Class wdEventListRetrievals
         objData.Add("OrgCode", mstrOrgCode)
         objData.Add("ThisWorkbook", ThisWorkbook)
         objData.Add("Application", ThisApplication)
-        objData.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+        objData.Add("USIWorkbook", mobjGARSAZAWorkbook)
         objData.Add("GLSecurityCodes", mobjGLSecurity)
         objData.Add("DocInfo", mobjDocInfo)
         objData.Add("Type", mobjType)
@@ -774,7 +774,7 @@ Public Class wdEventListRetrievals
             objData.Add("ThisWorkbook", ThisWorkbook)
             objData.Add("Source", mtblSources)
             objData.Add("Application", ThisApplication)
-            objData.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+            objData.Add("USIWorkbook", mobjGARSAZAWorkbook)
             objData.Add("GLSecurityCodes", mobjGLSecurity)
             objData.Add("DocInfo", mobjDocInfo)
             objData.Add("Type", mobjType)
@@ -834,7 +834,7 @@ Public Class wdEventListRetrievals
             objData.Add("Source", mtblSources)
             objData.Add("OrgCode", mstrOrgCode)
             objData.Add("Application", ThisApplication)
-            objData.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+            objData.Add("USIWorkbook", mobjGARSAZAWorkbook)
             objData.Add("Type", mobjType)
             objData.Add("Results", mtblRetrievals)
             objData.Add("TaxDetail", mtblTaxDrillDown)

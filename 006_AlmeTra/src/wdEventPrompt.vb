@@ -88,7 +88,7 @@ Public Class wdEventPrompt
     '*********************************************************************
     Public Overrides Sub SetFormData(ByVal aobjData As SortedList)
 
-        ' Keys expected in aobjData: OrgCode, Mode, PromptEvent, PromptFYP, GARSAZAWorkbook, Data,
+        ' Keys expected in aobjData: OrgCode, Mode, PromptEvent, PromptFYP, USIWorkbook, Data,
         ' Application and PromptValues. Sheet and Title are also read in sheet and column scope,
         ' and Column in column scope only.
         mstrOrgCode = aobjData.Item("OrgCode")
@@ -96,7 +96,7 @@ Public Class wdEventPrompt
         mblnEventPrompt = aobjData.Item("PromptEvent")
         mblnFYPPrompt = aobjData.Item("PromptFYP")
 
-        mobjGARSAZAWorkbook = If(aobjData.Item("GARSAZAWorkbook"), aobjData.Item("USIWorkbook"))
+        mobjGARSAZAWorkbook = aobjData.Item("USIWorkbook")
         mobjRow = aobjData.Item("Data")
 
         ThisApplication = aobjData.Item("Application")

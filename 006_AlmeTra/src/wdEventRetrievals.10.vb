@@ -663,7 +663,7 @@ Partial Public Class wdEventRetrievals
                 End Select
                 objArgs.Add("Application", ThisApplication)
                 objArgs.Add("Workbook", ThisWorkbook)
-                objArgs.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+                objArgs.Add("USIWorkbook", mobjGARSAZAWorkbook)
                 objArgs.Add("OrgCode", mstrOrgCode)
                 objArgs.Add("Mode", intMode)
                 objArgs.Add("WorkbookDefaults", mtblWorkbook)

@@ -38,7 +38,7 @@ Partial Public Class wdEventRetrievals
         ThisApplication = aobjData("Application")
         ThisWorkbook = aobjData("Workbook")
         mshActive = ThisApplication.ActiveSheet
-        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook")) : mobjUSIWorkbook = mobjGARSAZAWorkbook
+        mobjGARSAZAWorkbook = aobjData("USIWorkbook") : mobjUSIWorkbook = mobjGARSAZAWorkbook
         mstrCodeName = GARSAZAWorkbook2.GetCodeName(mshActive)
         mobjDocInfo = aobjData("DocInfo")
         mobjType = aobjData("Type")

@@ -219,7 +219,7 @@ Public Class wdGLDefaults
         mtblSources = CType(aobjData("Source"), DataTable)
         ThisApplication = CType(aobjData("Application"), Microsoft.Office.Interop.Excel.Application)
         ThisWorkbook = CType(aobjData("Workbook"), Microsoft.Office.Interop.Excel.Workbook)
-        mobjUSIWorkbook = CType(If(aobjData("USIWorkbook"), aobjData("GARSAZAWorkbook")), USIWorkbook2)
+        mobjUSIWorkbook = CType(aobjData("USIWorkbook"), USIWorkbook2)
 
         If aobjData.Contains("Code") Then
             mblnFromRetrievals = True

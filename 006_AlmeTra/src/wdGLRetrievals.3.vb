@@ -81,7 +81,7 @@ Partial Public Class wdGLRetrievals
         ' form uses it.
         mshActive = DirectCast(ThisApplication.ActiveSheet, Worksheet)
         mstrCodeName = USIWorkbook2.GetCodeName(mshActive)
-        mobjUSIWorkbook = DirectCast(If(aobjData.Item("USIWorkbook"), aobjData.Item("GARSAZAWorkbook")), USIWorkbook2) : mobjGARSAZAWorkbook = mobjUSIWorkbook
+        mobjUSIWorkbook = DirectCast(aobjData.Item("USIWorkbook"), USIWorkbook2) : mobjGARSAZAWorkbook = mobjUSIWorkbook
 
         ' True selects a single cell and False selects the whole active row.
         If CBool(aobjData.Item("Mode")) Then

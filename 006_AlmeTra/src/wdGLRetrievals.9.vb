@@ -400,7 +400,7 @@ Partial Public Class wdGLRetrievals
 
                 sltParameters.Add("Application", ThisApplication)
                 sltParameters.Add("Workbook", ThisWorkbook)
-                sltParameters.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+                sltParameters.Add("USIWorkbook", mobjGARSAZAWorkbook)
                 sltParameters.Add("OrgCode", mstrOrgCode)
                 sltParameters.Add("Mode", intMode)
                 sltParameters.Add("WorkbookDefaults", mtblWorkbook)

@@ -138,7 +138,7 @@ Public Class wdGenericDrillDown
         mtblSources = aobjData("Source")
         ThisApplication = aobjData("Application")
         ThisWorkbook = If(aobjData("Workbook"), aobjData("ThisWorkbook"))
-        mobjUSIWorkbook = If(aobjData("USIWorkbook"), aobjData("GARSAZAWorkbook"))
+        mobjUSIWorkbook = aobjData("USIWorkbook")
         mstrOrgCode = aobjData("OrgCode").ToString
         Me.mobjDocInfo = aobjData("DocInfo")
         Me.mobjPhrases = aobjData("Phrases")

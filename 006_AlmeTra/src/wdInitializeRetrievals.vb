@@ -131,7 +131,7 @@ Public Class wdInitializeRetrievals
         mobjType = aobjData("Type")
         ThisApplication = aobjData("Application")
         ThisWorkbook = aobjData("ThisWorkbook")
-        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
+        mobjGARSAZAWorkbook = aobjData("USIWorkbook")
         mstrMode = aobjData("Mode")
         mobjPhrases = aobjData("Phrases")
 
@@ -406,7 +406,7 @@ Public Class wdInitializeRetrievals
         objColl.Add("OrgCode", mstrOrgCode)
         objColl.Add("ThisWorkbook", ThisWorkbook)
         objColl.Add("Application", ThisApplication)
-        objColl.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+        objColl.Add("USIWorkbook", mobjGARSAZAWorkbook)
         objColl.Add("GLSecurityCodes", mobjGLSecurity)
         objColl.Add("DocInfo", mobjDocInfo)
         objColl.Add("Type", mobjType)
@@ -2879,7 +2879,7 @@ Public Class wdInitializeRetrievals
         objColl.Add("PromptEvent", ablnPromptEvent)
         objColl.Add("Data", aobjRow)
         objColl.Add("Application", ThisApplication)
-        objColl.Add("GARSAZAWorkbook", mobjGARSAZAWorkbook)
+        objColl.Add("USIWorkbook", mobjGARSAZAWorkbook)
         objColl.Add("PromptValues", aobjPromptValues)
 
         Select Case aintMode

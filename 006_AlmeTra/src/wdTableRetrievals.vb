@@ -91,7 +91,7 @@ Partial Public Class wdTableRetrievals
         mobjType = aobjData("Type")
         ThisApplication = aobjData("Application")
         ThisWorkbook = aobjData("Workbook")
-        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
+        mobjGARSAZAWorkbook = aobjData("USIWorkbook")
 
 
         'See if it was called from the retrievals code.

@@ -106,7 +106,7 @@ Public Class wdTaxDefaults
         mtblSources = aobjData("Source")
         ThisApplication = aobjData("Application")
         mobjWorkbook = aobjData("Workbook")
-        mobjGARSAZAWorkbook = If(aobjData("GARSAZAWorkbook"), aobjData("USIWorkbook"))
+        mobjGARSAZAWorkbook = aobjData("USIWorkbook")
         If aobjData.Contains("Code") Then
             mblnFromRetrievals = True
             mstrCode = aobjData("Code")

@@ -35,7 +35,7 @@ Partial Public Class wdTaxRetrievals
         ' The active sheet is captured now, and its code name is what ties the retrievals to the
         ' sheet.
         mshActive = CType(ThisApplication.ActiveSheet, Excel.Worksheet)
-        mobjUSIWorkbook = CType(If(aobjData("USIWorkbook"), aobjData("GARSAZAWorkbook")), USIWorkbook2)
+        mobjUSIWorkbook = CType(aobjData("USIWorkbook"), USIWorkbook2)
         mstrCodeName = USIWorkbook2.GetCodeName(mshActive)
 
         'if value is true, load details for the active cell, else load details for the active row
