@@ -57,7 +57,7 @@ namespace EbmsServer
                 Organizations = orgs.Rows.Cast<DataRow>().ToDictionary(o => (string)o[0], o => (string)o[1]),
                 LoadedValues = new Dictionary<string, object>
                 {
-                    ["Version"] = Scalar("SELECT VALUE FROM SETTINGS WHERE NAME = 'Version'"),
+                    ["Version"] = Setting("Version"),
                     ["UserID"] = user["USER_ID"],
                     ["HasAccessToBookings"] = user["HAS_BOOKINGS"],
                     ["DocumentManagement"] = user["DOC_MGMT"],

@@ -47,13 +47,16 @@ namespace EbmsServer
             return int.TryParse(seq, out n) ? Row("SELECT * FROM MM420 WHERE MM420_DOC_SEQ = @p0 AND MM420_DOC_CLASS = @p1", n, cls) : null;
         }
 
+        /// <summary>The refusal for a document checked out to another user; null where the user may have it.</summary>
+        static string CheckedOutToOther(DataRow d) => (string)d["MM420_STATUS"] == "CO" && !((string)d["MM420_CHECKED_OUT_BY"]).Equals(CurrentUser, StringComparison.OrdinalIgnoreCase)
+            ? "The document is checked out to " + d["MM420_CHECKED_OUT_BY"] + "." : null;
+
         static string StoreDocument(string seq, string cls, string base64, bool checkIn)
         {
             var d = Document(seq, cls);
             if (d == null) return "Document " + cls + seq + " was not found.";
             if (checkIn && (string)d["MM420_STATUS"] != "CO") return "ALREADY CHECKED IN";
-            if ((string)d["MM420_STATUS"] == "CO" && !((string)d["MM420_CHECKED_OUT_BY"]).Equals(CurrentUser, StringComparison.OrdinalIgnoreCase))
-                return "The document is checked out to " + d["MM420_CHECKED_OUT_BY"] + ".";
+            if (CheckedOutToOther(d) is string other) return other;
             Convert.FromBase64String(base64);
             Exec("UPDATE MM420 SET MM420_DATA = @p0, MM420_STATUS = CASE WHEN @p3 = 1 THEN 'CI' ELSE MM420_STATUS END, " +
                  "MM420_CHECKED_OUT_BY = CASE WHEN @p3 = 1 THEN '' ELSE MM420_CHECKED_OUT_BY END WHERE MM420_DOC_SEQ = @p1 AND MM420_DOC_CLASS = @p2",
@@ -65,8 +68,7 @@ namespace EbmsServer
         {
             var d = Document(seq, cls);
             if (d == null) return new { Result = "Document " + cls + seq + " was not found.", Data = "", Document = DocumentModel(null) };
-            if ((string)d["MM420_STATUS"] == "CO" && !((string)d["MM420_CHECKED_OUT_BY"]).Equals(CurrentUser, StringComparison.OrdinalIgnoreCase))
-                return new { Result = "The document is checked out to " + d["MM420_CHECKED_OUT_BY"] + ".", Data = "", Document = DocumentModel(d) };
+            if (CheckedOutToOther(d) is string other) return new { Result = other, Data = "", Document = DocumentModel(d) };
             Exec("UPDATE MM420 SET MM420_STATUS = 'CO', MM420_CHECKED_OUT_BY = @p0, MM420_LOCATION = @p1 WHERE MM420_DOC_SEQ = @p2 AND MM420_DOC_CLASS = @p3",
                  CurrentUser, location, d["MM420_DOC_SEQ"], cls);
             d = Document(seq, cls);
@@ -78,7 +80,7 @@ namespace EbmsServer
         {
             try
             {
-                var key = (string)Scalar("SELECT VALUE FROM SETTINGS WHERE NAME = 'DocumentKey'");
+                var key = Setting("DocumentKey");
                 using (var des = new TripleDESCryptoServiceProvider { Key = MD5.Create().ComputeHash(Encoding.UTF8.GetBytes(key)), Mode = CipherMode.ECB })
                 {
                     var bytes = Convert.FromBase64String(text.Replace('-', '+').Replace('_', '/'));

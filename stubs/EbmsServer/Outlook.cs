@@ -64,7 +64,7 @@ namespace EbmsServer
             JToken v = null;
             if (p is JObject) v = ((JObject)p).Properties().FirstOrDefault(x => x.Name.Equals(name, StringComparison.OrdinalIgnoreCase))?.Value;
             else if (p is JArray) v = p.FirstOrDefault(x => name.Equals((string)(x["Key"] ?? x["Name"]), StringComparison.OrdinalIgnoreCase))?["Value"];
-            return v == null || v.Type == JTokenType.Null ? "" : v is JArray ? string.Join(",", v.Select(x => x.ToString())) : v.ToString();
+            return v is JArray ? string.Join(",", v.Select(x => x.ToString())) : Text(v);
         }
 
         static DateTime D(string s) => string.IsNullOrEmpty(s) ? DateTime.MinValue : DateTime.Parse(s, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind);
@@ -118,7 +118,7 @@ namespace EbmsServer
         /// <summary>Files an e-mail and its attachments in the record's folder (the subject code and the record's key).</summary>
         static object ImportEmail(string org, JToken m)
         {
-            Func<string, string> f = n => m[n] == null || m[n].Type == JTokenType.Null ? "" : m[n].ToString();
+            Func<string, string> f = n => Text(m[n]);
             var key = new[] { "Event", "Order", "Account", "Contact", "Contract", "Exhibitor", "Function", "Invoice", "Meeting", "Opportunity", "Project", "Quote", "Suite", "Voucher" }
                 .Select(n => f(n)).FirstOrDefault(v => v != "" && v != "0") ?? "";
             Exec("INSERT INTO MM430 (MM430_ORG_CODE, MM430_SUBJECT, MM430_RECORD_KEY, MM430_EMAIL_SUBJECT, MM430_FROM_NAME, MM430_FROM_EMAIL, MM430_TO, MM430_CC, MM430_BCC, " +

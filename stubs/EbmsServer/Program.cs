@@ -20,7 +20,7 @@ namespace EbmsServer
         public JArray Args = new JArray();
         public Dictionary<string, string> Query = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
         public JToken this[int i] => i < Args.Count ? Args[i] : JValue.CreateNull();
-        public string S(int i) => this[i].Type == JTokenType.Null ? "" : this[i].ToString();
+        public string S(int i) => Server.Text(this[i]);
         public int I(int i) => this[i].Type == JTokenType.Null || S(i) == "" ? 0 : (int)Convert.ToDouble(S(i), System.Globalization.CultureInfo.InvariantCulture);
     }
 
@@ -88,6 +88,9 @@ namespace EbmsServer
 
         /// <summary>Replies are written with DataTables as {"TableName","Columns":[{"Name","Type"}],"Rows":[[...]]}, the client's form.</summary>
         static readonly JsonSerializer Json = JsonSerializer.Create(new JsonSerializerSettings { Converters = { new TableConverter() } });
+
+        /// <summary>A value the client sent as text; "" where it is missing or null.</summary>
+        public static string Text(JToken t) => t == null || t.Type == JTokenType.Null ? "" : t.ToString();
 
         public static JToken ToJson(object value) => JToken.FromObject(value, Json);
 

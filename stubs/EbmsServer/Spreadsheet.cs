@@ -227,7 +227,7 @@ namespace EbmsServer
         /// <summary>The WHERE text and arguments for a retrieval row's GL criteria (organisation, book, accounts, sub-accounts, account type).</summary>
         static string GLCriteria(JObject r, string org, List<object> args, string account, string sub)
         {
-            Func<string, string> v = n => r[n] == null || r[n].Type == JTokenType.Null ? "" : r[n].ToString();
+            Func<string, string> v = n => Text(r[n]);
             Func<string, string> arg = x => { args.Add(x); return "@p" + (args.Count - 1); };
             var sql = " WHERE " + account.Split('_')[0] + "_ORG_CODE = " + arg(org);
             if (v("BegAcct") != "") sql += " AND " + account + " >= " + arg(v("BegAcct"));
@@ -242,7 +242,7 @@ namespace EbmsServer
         /// <summary>Organisation, FYP range and event of a retrieval row, defaulting to the workbook's organisation, this year up to now, and the document's event.</summary>
         static void RowScope(JObject m, JObject r, out string org, out string beg, out string end, out int evt)
         {
-            Func<string, string> v = n => r[n] == null || r[n].Type == JTokenType.Null ? "" : r[n].ToString();
+            Func<string, string> v = n => Text(r[n]);
             org = v("Org") != "" && v("Org") != "**" ? v("Org") : (string)m["strOrgCode"];
             end = v("EndFYP") != "" ? v("EndFYP") : DateTime.Now.ToString("yyyyMM");
             beg = v("BegFYP") != "" ? v("BegFYP") : end.Substring(0, 4) + "01";
@@ -260,9 +260,10 @@ namespace EbmsServer
                 tax.Columns.Add(c, c.EndsWith("Amount") ? typeof(decimal) : new[] { "Row", "Column", "Sequence", "SubSequence", "TransSeq" }.Contains(c) ? typeof(int) : typeof(string));
             Action<JObject, string, DataTable> taxLines = (r, org, invoices) =>
             {
+                var rates = Query("SELECT EV373_TAX_RES_TYPE, EV373_TAX_RES_CODE, EV373_RATE, EV370_CODE_DESC FROM EV373 LEFT JOIN EV370 ON EV370_ORG_CODE = EV373_ORG_CODE " +
+                    "AND EV370_NEW_RES_TYPE = EV373_TAX_RES_TYPE AND EV370_RES_CODE = EV373_TAX_RES_CODE WHERE EV373_ORG_CODE = @p0 ORDER BY 2", org).Rows;
                 foreach (DataRow i in invoices.Rows)
-                    foreach (DataRow t in Query("SELECT EV373_TAX_RES_TYPE, EV373_TAX_RES_CODE, EV373_RATE, EV370_CODE_DESC FROM EV373 LEFT JOIN EV370 ON EV370_ORG_CODE = EV373_ORG_CODE " +
-                        "AND EV370_NEW_RES_TYPE = EV373_TAX_RES_TYPE AND EV370_RES_CODE = EV373_TAX_RES_CODE WHERE EV373_ORG_CODE = @p0 ORDER BY 2", org).Rows)
+                    foreach (DataRow t in rates)
                     {
                         decimal taxable = Convert.ToDecimal(i[1]), amount = Math.Round(taxable * Convert.ToDecimal(t[2]) / 100m, 2);
                         tax.Rows.Add(r["ID"]?.ToString(), r["Sheet"]?.ToString(), (int?)r["Row"], (int?)r["Column"], (int?)r["Sequence"], (int?)r["SubSequence"], org, "AR", t[0], t[1], t[3],
@@ -290,18 +291,17 @@ namespace EbmsServer
                         args.Add(Int(beg)); args.Add(Int(end));
                         value = Scalar("SELECT TOTAL(GL101_AMT) FROM GL101" + je + " AND GL101_FISCAL_YR * 100 + GL101_FISCAL_PERIOD BETWEEN @p" + (args.Count - 2) + " AND @p" + (args.Count - 1), args.ToArray());
                         break;
-                    case "EV010": case "TX010":
+                    case "EV010":
                         value = Scalar("SELECT TOTAL(AR030_AMT) FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1", org, evt);
-                        if (source == "TX010")
-                        {
-                            var before = tax.Rows.Count;
-                            taxLines(r, org, Query("SELECT 0, TOTAL(AR030_AMT) FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1", org, evt));
-                            value = tax.Rows.Cast<DataRow>().Skip(before).Sum(t => (decimal)t["TaxAmount"]);
-                        }
+                        break;
+                    case "TX010":
+                        var before = tax.Rows.Count;
+                        taxLines(r, org, Query("SELECT 0, TOTAL(AR030_AMT) FROM AR030 WHERE AR030_ORG_CODE = @p0 AND AR030_EVT_ID = @p1", org, evt));
+                        value = tax.Rows.Cast<DataRow>().Skip(before).Sum(t => (decimal)t["TaxAmount"]);
                         break;
                     case "AR810": case "AR820": case "AR830":
                         // Receivables tax (810), taxable amount (820) and amount with tax (830) of the invoices dated in the cell's range.
-                        Func<string, string> day = n => r[n] == null || r[n].Type == JTokenType.Null ? "" : DateText(r[n].Type == JTokenType.Date ? ((DateTime)r[n]).ToString("s") : r[n].ToString());
+                        Func<string, string> day = n => DateText(r[n]?.Type == JTokenType.Date ? ((DateTime)r[n]).ToString("s") : Text(r[n]));
                         var first = tax.Rows.Count;
                         taxLines(r, org, Query("SELECT AR030_INVOICE, AR030_AMT FROM AR030 WHERE AR030_ORG_CODE = @p0 AND (@p1 = '' OR @p1 LIKE '1900%' OR AR030_INVOICE_DATE >= @p1) " +
                             "AND (@p2 = '' OR @p2 LIKE '1900%' OR AR030_INVOICE_DATE <= @p2) ORDER BY 1", org, day("BegDate"), day("EndDate")));
