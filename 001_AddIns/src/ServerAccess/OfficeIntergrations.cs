@@ -168,15 +168,13 @@ namespace AddIns.ServerAccess
             var result = SignIn(out Message);
             connected = result == ConnectionResult.Success;
             if (result == ConnectionResult.Success)
-                Message = BaseWindowPhrase(SharedPhrase.SuccessfulConnection);
+                Message = Windows.BaseWindow.Phrase(SharedPhrase.SuccessfulConnection);
             else if (result == ConnectionResult.InvalidUserIdOrPassword)
                 Message = SharedPhrases.IncorrectUserIDPassword;
             else
                 Message = SharedPhrases.ConnectionFailed + " " + Message;
             return connected.Value;
         }
-
-        static string BaseWindowPhrase(SharedPhrase phrase) { return Windows.BaseWindow.Phrase(phrase); }
 
         public void Load(IUSIDictionary phrasesDictionary)
         {
@@ -347,7 +345,7 @@ namespace AddIns.ServerAccess
 
         public DataTable GetBookableOutlookSpaces(string orgCode, IList<string> spaceCodes, string selectedSpaceCode)
         {
-            return Special<DataTable>(orgCode, SpecialActions.GetBookableOutlookSpaces, Constants.Parameters.SpaceCode, (spaceCodes ?? new List<string>()).CreateInList(false), Constants.Parameters.Code, selectedSpaceCode);
+            return Special<DataTable>(orgCode, SpecialActions.GetBookableOutlookSpaces, Constants.Parameters.SpaceCode, spaceCodes.CreateInList(false), Constants.Parameters.Code, selectedSpaceCode);
         }
 
         public DataTable GetContracts(string astrOrgCode, string astrContractId, string astrEvtDesc, string astrAcctName, string astrContractDesc)

@@ -85,7 +85,6 @@ namespace AddIns.Windows
         readonly TextBox website, userID, password;
         readonly ComboBox authType = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 300 };
         readonly Label status;
-        bool? valid;
 
         public ConnectionsWindow() : base(SharedPhrases.labelConnectionToBratelin)
         {
@@ -101,7 +100,7 @@ namespace AddIns.Windows
             status.Name = "labelStatus";
             CancelButton = AddButton(Phrase(SharedPhrase.Cancel), () => { DialogResult = DialogResult.Cancel; });
             AcceptButton = AddButton(SharedPhrases.Save, () => { Apply(); settings.Save(); DialogResult = DialogResult.OK; });
-            AddButton(SharedPhrases.TestConnection, () => { valid = null; IsValidConnection(); });
+            AddButton(SharedPhrases.TestConnection, () => IsValidConnection());
         }
 
         void Apply()
@@ -110,18 +109,16 @@ namespace AddIns.Windows
             settings.UserID = userID.Text.Trim();
             settings.Password = password.Text;
             if (authType.SelectedItem != null) settings.AuthType = (AuthenticationType)authType.SelectedItem;
-            valid = null;
         }
 
         /// <summary>Signs in with the entered settings and shows the outcome.</summary>
         public bool IsValidConnection()
         {
-            if (valid.HasValue) return valid.Value;
             Apply();
             string message;
-            valid = new ServerAccess.OfficeIntergrations(settings).CanConnect(out message);
+            bool valid = new ServerAccess.OfficeIntergrations(settings).CanConnect(out message);
             status.Text = message;
-            return valid.Value;
+            return valid;
         }
     }
 }
