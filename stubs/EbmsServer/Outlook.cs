@@ -115,11 +115,11 @@ namespace EbmsServer
         static string TimeInfo(DateTime t) => new JObject { ["UniversalDateTime"] = DateTime.SpecifyKind(t, DateTimeKind.Utc), ["LocalDateTime"] = t,
             ["USIDatabaseDateTime"] = t, ["IsValidDate"] = true }.ToString(Newtonsoft.Json.Formatting.None);
 
-        /// <summary>Files an e-mail and its attachments in the record's folder (the subject code and the record's key).</summary>
+        /// <summary>Files an e-mail and its attachments in the record's folder (the subject code and the picked record's key: the most specific record sent).</summary>
         static object ImportEmail(string org, JToken m)
         {
             Func<string, string> f = n => Text(m[n]);
-            var key = new[] { "Event", "Order", "Account", "Contact", "Contract", "Exhibitor", "Function", "Invoice", "Meeting", "Opportunity", "Project", "Quote", "Suite", "Voucher" }
+            var key = new[] { "Meeting", "Opportunity", "Contract", "Exhibitor", "Voucher", "Invoice", "Suite", "Quote", "Project", "Order", "Function", "Event", "Account", "Contact" }
                 .Select(n => f(n)).FirstOrDefault(v => v != "" && v != "0") ?? "";
             Exec("INSERT INTO MM430 (MM430_ORG_CODE, MM430_SUBJECT, MM430_RECORD_KEY, MM430_EMAIL_SUBJECT, MM430_FROM_NAME, MM430_FROM_EMAIL, MM430_TO, MM430_CC, MM430_BCC, " +
                 "MM430_BODY, MM430_HTML_BODY, MM430_FLAG, MM430_STAMP, MM430_HEADING, MM430_SUBHEADING, MM430_SENSITIVITY, MM430_USER_ID, MM430_FILED) " +
