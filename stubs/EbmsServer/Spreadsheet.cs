@@ -261,7 +261,7 @@ namespace EbmsServer
             Action<JObject, string, DataTable> taxLines = (r, org, invoices) =>
             {
                 var rates = Query("SELECT EV373_TAX_RES_TYPE, EV373_TAX_RES_CODE, EV373_RATE, EV370_CODE_DESC FROM EV373 LEFT JOIN EV370 ON EV370_ORG_CODE = EV373_ORG_CODE " +
-                    "AND EV370_NEW_RES_TYPE = EV373_TAX_RES_TYPE AND EV370_RES_CODE = EV373_TAX_RES_CODE WHERE EV373_ORG_CODE = @p0 ORDER BY 2", org).Rows;
+                    "AND EV370_NEW_RES_TYPE = EV373_TAX_RES_TYPE AND EV370_RES_CODE = EV373_TAX_RES_CODE WHERE EV373_ORG_CODE = @p0 AND (@p1 = '' OR EV373_TAX_RES_CODE = @p1) ORDER BY 2", org, Text(r["ResCode"])).Rows;
                 foreach (DataRow i in invoices.Rows)
                     foreach (DataRow t in rates)
                     {
