@@ -81,11 +81,16 @@ INSERT INTO LOOKUPS VALUES ('TSMTransType','INV','Invoice'), ('TSMTransType','CR
 CREATE TABLE EV741 (EV741_SOURCE TEXT PRIMARY KEY, EV741_DESC TEXT, EV741_SEL TEXT, EV741_GROUP TEXT, EV741_DISP_SEQ INTEGER, EV741_RETRIEVE TEXT,
  EV741_RETRIEVE_STS TEXT, EV741_UPDATE TEXT, EV741_UPDATE_STS TEXT);
 INSERT INTO EV741 VALUES ('GL010','GL actual, period to date','GL','GLBAL0',1,'Y','A','N','I'), ('GL020','GL actual, year to date','GL','GLBAL0',2,'Y','A','N','I'),
- ('GL030','GL budget','GL','GLBUD0',3,'Y','A','N','I'), ('JE010','Journal entry detail','GL','GLBJE0',4,'Y','A','N','I'),
+ ('GL030','GL budget','GL','GLBUD0',3,'Y','A','N','I'), ('JE010','Journal entry detail','GL','GLBJE0',4,'Y','A','Y','A'),
  ('EV010','Event invoiced revenue','EV','AR0000',5,'Y','A','N','I'), ('EV020','Event function count','EV','EV0100',6,'Y','A','N','I'),
  ('TX010','Tax on invoiced revenue','TX','TXIV00',7,'Y','A','N','I'), ('AR810','Receivables sales tax','TX','TXAR00',11,'Y','A','N','I'),
  ('AR820','Receivables taxable amount','TX','TXAR00',12,'Y','A','N','I'), ('JE100','Journal entry line','GL','GLBJE1',8,'N','I','Y','A'),
- ('JE112','Journal entry batch line','GL','GLBJE0',9,'N','I','Y','A'), ('MT100','Meeting economic impact','EV','MT0100',10,'N','I','Y','A');
+ ('JE112','Journal entry batch line','GL','GLBJE0',9,'N','I','Y','A'), ('MT100','Meeting economic impact','EV','MT0100',10,'N','I','Y','A'),
+ ('JE111','Journal entry period','GL','GLBJE1',13,'N','I','Y','A'), ('JE103','Journal entry source','GL','GLBJE1',14,'N','I','Y','A'),
+ ('JE104','Journal entry number','GL','GLBJE1',15,'N','I','Y','A'), ('JE109','Journal entry date','GL','GLBJE1',16,'N','I','Y','A'),
+ ('JE110','Journal entry description','GL','GLBJE1',17,'N','I','Y','A'), ('JE105','Journal entry account','GL','GLBJE0',18,'N','I','Y','A'),
+ ('JE106','Journal entry sub-account','GL','GLBJE0',19,'N','I','Y','A'), ('MT330','Meeting economic impact amount','EV','MT0100',20,'N','I','Y','A'),
+ ('MT335','Meeting segmentation','EV','MT0100',21,'N','I','Y','A');
 
 -- Security: masters (MM900), rights by role (MM910) and detail rights (MM911). Role 1 may do everything; role 2 has no journal entries.
 CREATE TABLE MM900 (MM900_SEC_KEY INTEGER, MM900_DESC TEXT, MM900_STATUS TEXT, MM900_ORG_FLAG TEXT, MM900_ACCESS_TYPE TEXT, MM900_VALIDATION TEXT,
