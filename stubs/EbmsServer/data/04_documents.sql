@@ -28,4 +28,4 @@ CREATE TABLE MERGE_WILDCARDS (SOURCE_ID INTEGER, SOURCE_TYPE INTEGER, ID INTEGER
 INSERT INTO MERGE_WILDCARDS VALUES (11,1,1,'EV200_EVT_DESC','Event Description','H',0), (11,1,2,'EV200_EVT_START_DATE','Event Start Date','H',4),
  (11,1,3,'EV870_NAME','Account Name','H',0), (11,1,4,'EV700_FUNC_DESC','Function Description','D',0), (11,1,5,'EV700_START_DATE','Function Date','D',4),
  (11,1,6,'TOTAL_ATTENDANCE','Total Attendance','S',0), (12,1,1,'ER100_ORD_NBR','Order Number','H',0), (12,1,2,'ER110_ITEM_DESC','Item','D',0),
- (21,2,101,'','Event Name','H',0), (21,2,102,'','Event Dates','H',0), (21,2,103,'','Primary Contact','H',0);
+ (21,2,101,'EVENT_NAME','Event Name','H',0), (21,2,102,'EVENT_DATES','Event Dates','H',0), (21,2,103,'PRIMARY_CONTACT','Primary Contact','H',0);
