@@ -334,7 +334,7 @@ namespace Microsoft.Office.Interop.Excel
         public Range Range(object Cell1, object Cell2 = null)
         {
             var a = Cell1 as RangeObject ?? Address.Parse(this, Convert.ToString(Cell1));
-            if (Cell2 == null) return a;
+            if (Cell2 == null || Cell2 == Type.Missing) return a;
             var b = Cell2 as RangeObject ?? Address.Parse(this, Convert.ToString(Cell2));
             return new RangeObject(this, Math.Min(a.Row, b.Row), Math.Min(a.Column, b.Column), Math.Max(a.LastRow, b.LastRow), Math.Max(a.LastColumn, b.LastColumn));
         }
