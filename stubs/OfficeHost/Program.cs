@@ -9,9 +9,10 @@ A command that opens a modal window returns at once, so the next commands can fi
   click <controlId>                 click a ribbon control (onAction, toggle, or the designer control's Click)
   choose <dropDownId> <label>       pick an item of a designer ribbon drop-down
   forms                             open forms and their named controls
-  set <form> <control> <value>      type or pick a value in a control (text box, combo, check box, date, number …);
+  set <form> <control> <value>      type or pick a value in a control (text box, combo, check box, date, number, tab page …);
                                     <control> is a name, a caption, or #Type[n] (the n-th control of that type)
-  press <form> <control>            click a button, check box or menu item (by name or caption)
+  press <form> <control>            click a button, check box or menu item (by name or caption; menu items of the form's
+                                    main menu and of its controls' context menus too, e.g. press wdGLRetrievals "Save Settings")
   row <form> <grid> <index> [double]  select (or double-click) a grid row
   grid <form> <grid>                print a grid's rows
   closeform <form>                  close a form
@@ -263,7 +264,8 @@ static class Program
     {
         var all = All(f).ToList();
         return (object)all.FirstOrDefault(c => Eq(c.Name, name)) ?? (object)all.FirstOrDefault(c => (c is ButtonBase || c is Label) && Eq(c.Text, name))
-            ?? all.OfType<ToolStrip>().SelectMany(t => Items(t.Items)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
+            ?? all.OfType<ToolStrip>().Concat(all.Select(c => c.ContextMenuStrip)).Where(t => t != null).SelectMany(t => Items(t.Items)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
+            ?? new Menu[] { f.Menu }.Concat(all.Select(c => c.ContextMenu)).Where(m => m != null).SelectMany(m => MenuItems(m.MenuItems)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
             ?? (object)ByType(all, name) ?? throw new ArgumentException($"no control {name} on {f.Name}");
     }
     // "#ComboBox2": the second ComboBox of the form, for dialogs whose controls have no names (the file dialogs)
@@ -273,6 +275,7 @@ static class Program
         return m.Success ? all.Where(c => c.GetType().Name == m.Groups[1].Value).ElementAtOrDefault(m.Groups[2].Value == "" ? 0 : int.Parse(m.Groups[2].Value) - 1) : null;
     }
     static IEnumerable<ToolStripItem> Items(ToolStripItemCollection items) => items.Cast<ToolStripItem>().SelectMany(i => new[] { i }.Concat(i is ToolStripDropDownItem d ? Items(d.DropDownItems) : Enumerable.Empty<ToolStripItem>()));
+    static IEnumerable<MenuItem> MenuItems(Menu.MenuItemCollection items) => items.Cast<MenuItem>().SelectMany(i => new[] { i }.Concat(MenuItems(i.MenuItems)));
     static void Protected(object target, string method, params object[] args)
         => target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public, null, args.Select(a => a.GetType()).ToArray(), null)?.Invoke(target, args);
     static string Describe(Control c)
@@ -317,6 +320,7 @@ static class Program
             case DateTimePicker dt: dt.Value = DateTime.Parse(v, CultureInfo.InvariantCulture); break;
             case NumericUpDown nu: nu.Value = decimal.Parse(v, CultureInfo.InvariantCulture); break;
             case ListBox lb: lb.SelectedIndex = Enumerable.Range(0, lb.Items.Count).First(k => Eq(lb.GetItemText(lb.Items[k]), v)); break;
+            case TabControl tc: tc.SelectedTab = tc.TabPages.Cast<TabPage>().First(p => Eq(p.Name, v) || Eq(p.Text, v)); break;
             default:
                 var p = c.GetType().GetProperty("Value", BindingFlags.Public | BindingFlags.Instance);
                 if (p != null && p.CanWrite && !(c is TextBoxBase)) p.SetValue(c, ConvertTo(v, p.PropertyType)); else c.Text = v;
