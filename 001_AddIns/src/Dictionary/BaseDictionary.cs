@@ -47,7 +47,7 @@ namespace AddIns.Dictionary
                 phraseToLookup = phrase.Phrase;
             }
 
-            return phraseToLookup;
+            return phraseToLookup.Replace(SharedPhrases.AddinPlaceholder, AddInManager.AddinDescription);
         }
 
         public string LookUp(SharedPhrase phraseId)

@@ -54,7 +54,7 @@ namespace AddIns.Windows
         public DocumentInformation(USIDocumentModel document) : base(SharedPhrases.DocumentInformation)
         {
             foreach (var property in typeof(GARSAZADocumentModel).GetProperties())
-                AddLabel(property.Name + ": " + property.GetValue(document));
+                AddLabel(property.Name + ": " + property.GetValue(document)).Name = "label" + property.Name;
             AcceptButton = AddButton(SharedPhrases.OK, () => { DialogResult = DialogResult.OK; });
         }
     }
@@ -70,7 +70,8 @@ namespace AddIns.Windows
             CancelButton = AddButton(phrases.LookUp(SharedPhrase.Cancel), () => Answer(CloseResult.Cancel));
             if (saveAction == SaveAction.Closing)
                 AddButton(phrases.LookUp(SharedPhrase.BtnDiscardChanges), () => Answer(CloseResult.DontSave));
-            AddButton(SharedPhrases.BtnSaveLocally, () => Answer(CloseResult.SaveLocally));
+            if (saveAction != SaveAction.Save)
+                AddButton(SharedPhrases.BtnSaveLocally, () => Answer(CloseResult.SaveLocally));
             AddButton(phrases.LookUp(SharedPhrase.BtnSaveToBratelin), () => Answer(CloseResult.SaveToBratelin));
             AcceptButton = AddButton(phrases.LookUp(SharedPhrase.SaveAndCheckin), () => Answer(CloseResult.CheckInToBratelin));
         }
@@ -78,10 +79,10 @@ namespace AddIns.Windows
         void Answer(CloseResult result) { ClosingResponse = result; DialogResult = result == CloseResult.Cancel ? DialogResult.Cancel : DialogResult.OK; }
     }
 
-    /// <summary>Edits the connection settings, tests them and saves them on OK.</summary>
+    /// <summary>Edits a copy of the connection settings, tests them and saves them on OK when they connect.</summary>
     public class ConnectionsWindow : BaseWindow
     {
-        readonly ISettings settings = AddInManager.Settings;
+        readonly ISettings settings = new Settings(AddInManager.AddInType);
         readonly TextBox website, userID, password;
         readonly ComboBox authType = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 300 };
         readonly Label status;
@@ -99,7 +100,7 @@ namespace AddIns.Windows
             status = AddLabel(string.Empty);
             status.Name = "labelStatus";
             CancelButton = AddButton(Phrase(SharedPhrase.Cancel), () => { DialogResult = DialogResult.Cancel; });
-            AcceptButton = AddButton(SharedPhrases.Save, () => { Apply(); settings.Save(); DialogResult = DialogResult.OK; });
+            AcceptButton = AddButton(SharedPhrases.Save, () => { if (!IsValidConnection()) return; settings.Save(); DialogResult = DialogResult.OK; });
             AddButton(SharedPhrases.TestConnection, () => IsValidConnection());
         }
 
