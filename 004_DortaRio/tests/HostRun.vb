@@ -3,11 +3,12 @@ Imports System.IO
 
 ''' <summary>
 ''' Runs an add-in in stubs/OfficeHost against a fresh stubs/EbmsServer (both as programs) with a script of OfficeHost
-''' commands, after signing in through the add-in's settings window. {dir} in the script is a new folder for the files.
+''' commands, after signing in through the add-in's settings window. {dir} in the script is a new folder for the files;
+''' atEnd reads the server once the host has ended.
 ''' </summary>
 Public Module HostRun
 
-    Public Function Run(host As String, addIn As String, script As String) As (Output As String, Server As String)
+    Public Function Run(host As String, addIn As String, script As String, Optional atEnd As Action(Of StubServer) = Nothing) As (Output As String, Server As String)
         Dim dir = Path.Combine(Path.GetTempPath(), "addin-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Dim server As New StubServer()
@@ -23,6 +24,7 @@ Public Module HostRun
             Dim office = Process.Start(info)
             output = office.StandardOutput.ReadToEnd()
             office.WaitForExit()
+            atEnd?.Invoke(server)
         Finally
             server.Dispose()
             Directory.Delete(dir, True)
