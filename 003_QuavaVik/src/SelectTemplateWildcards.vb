@@ -172,7 +172,7 @@ Public Class SelectTemplateWildcards
             If Not aobjControl.Tag = LastInsertedTag AndAlso DTO.MergeTemplateWildCard.TryParseTag(aobjControl.Tag, intTagSourceID, intTagSourceType, eValueType, intTagID, strTagID) Then
                 ' The next LoadWildcardsControl call skips its reload and resets this flag. That
                 ' keeps the list bound here from being replaced by the first change event the
-                ' combo box assignments below raise.
+                ' combo box assignments below raise. The flag is cleared when the sync ends.
                 ManualSetSourceWildCards = True
                 LastInsertedTag = String.Empty
                 Dim templateSource As DTO.MergeTemplateSource = TemplateSources.Where(Function(source) source.ID = intTagSourceID AndAlso source.Type = intTagSourceType).FirstOrDefault()
@@ -203,6 +203,7 @@ Public Class SelectTemplateWildcards
                         End If
                     End If
                 End If
+                ManualSetSourceWildCards = False
                 ' These are set even when no template source matched the tag.
                 CurrentDetail = eValueType
                 CurrentSource = intTagSourceID
@@ -489,7 +490,7 @@ Public Class SelectTemplateWildcards
             End Try
         End If
         ' The flag is reset on every call, so a flag set by SetSelectValuesFromTemplateTag
-        ' suppresses exactly one reload.
+        ' suppresses at most one reload.
         ManualSetSourceWildCards = False
     End Sub
 
