@@ -193,8 +193,8 @@ Partial Public Class USIDateMask
       ' blanks the mask.
       If ablnBlankOut = False Then ldatTemp = DateTimeConversions.ConvertUSIInteger.ToDate(aintDate)
       If ablnBlankOut OrElse ldatTemp = NullDate Then
-        Text = BlankDate()
         mblnValidDate = False
+        Text = BlankDate()
       Else
         SetDate(ldatTemp)
         mblnValidDate = True
@@ -208,11 +208,11 @@ Partial Public Class USIDateMask
   Public Sub SetDate(ByVal adatDate As DateTime,
                      Optional ByVal ablnBlankOut As Boolean = False)
     If ablnBlankOut OrElse adatDate = NullDate Then
-      Text = BlankDate()
       mblnValidDate = False
+      Text = BlankDate()
     Else
-      Text = adatDate.ToString(mstrDateFormat)
       mblnValidDate = True
+      Text = adatDate.ToString(mstrDateFormat)
     End If
   End Sub
 
@@ -271,8 +271,6 @@ Partial Public Class USIDateMask
 
     If astrText.Length <> mintMaxLength Then Throw luexError
 
-    mblnValidDate = False
-
     ' While the month or day is still zero the date cannot be checked against a calendar, so
     ' only impossible leading digits are corrected.
     If lintMonth = 0 OrElse lintDay = 0 Then
@@ -313,6 +311,7 @@ Partial Public Class USIDateMask
         Case Else
           Throw luexError
       End Select
+      mblnValidDate = False
       Return lstrText
     ElseIf lintYear = 0 AndAlso mintYearLength > 2 Then
       If (lintMonth > 12) AndAlso (lintMonth < 20) Then
@@ -371,6 +370,7 @@ Partial Public Class USIDateMask
         Case Else
           Throw luexError
       End Select
+      mblnValidDate = False
       Return lstrText
     Else
       Try

@@ -68,6 +68,24 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub DateMaskKeysSeeTheDateShown()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Dim ldtmMask As New TypingDateMask
+        Dim lblnValidShown As Boolean
+        Using lfrmForm = Shown(ldtmMask)
+            AddHandler ldtmMask.TextChanged, Sub(s, e) lblnValidShown = ldtmMask.IsValidDate
+            ldtmMask.Type("T")
+            Assert.True(lblnValidShown)
+
+            ' Month 13 is refused; the date shown stays valid, so + still moves it.
+            ldtmMask.SetDate(#12/15/2024#)
+            ldtmMask.SelectionStart = 1
+            ldtmMask.Type("3+")
+            Assert.Equal(#12/16/2024#, ldtmMask.GetDate())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub JsonHelpersRoundTripDateTimeInfo()
         Dim lobjInfo As New DateTimeInfo(#6/1/2024 10:00:00 AM#, TimeZoneInfo.Utc)
         Dim lstrJson = USIOfficeJSON.ObjectToJSON(lobjInfo)
