@@ -34,4 +34,38 @@ Public Class QuavaVikTests
         Assert.Contains("button btnSaveToBratelinRibbon: label=""Save to Bratelin"" enabled=False", result.Output)
     End Sub
 
+    <Fact>
+    Public Sub ClosingWithSaveAndCheckInChecksTheDocumentIn()
+        Dim result = Run("word", "QuavaVik.dll", Template & "close" & vbLf & "press modal ""Save and Check In to Bratelin""" & vbLf & "wait 3000")
+        Assert.Contains("POST CheckInDocument -> 200", result.Server)
+        Assert.Contains("closed S0000101.docx", result.Output)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentInformationListsTheDocumentsFields()
+        ' press finds a label by its text, and reports a label the window lacks.
+        Dim result = Run("word", "QuavaVik.dll", Template & "click btnDocumentInformationRibbon" & vbLf & "press modal ""Sequence: 101""" & vbLf &
+                         "press modal ""Description: Event confirmation letter""" & vbLf & "press modal ""CheckedOutTo: JSMITH""" & vbLf & "press modal OK")
+        Assert.DoesNotContain("Exception", result.Output)
+    End Sub
+
+    <Fact>
+    Public Sub RibbonCheckInChecksTheDocumentIn()
+        Dim result = Run("word", "QuavaVik.dll", Template & "click btnCheckInToBratelinRibbon" & vbLf & "wait 3000" & vbLf & "ribbon")
+        Assert.Contains("POST CheckInDocument -> 200", result.Server)
+        Assert.Contains("button btnCheckInToBratelinRibbon: label=""Save and Check In to Bratelin"" enabled=False", result.Output)
+    End Sub
+
+    <Fact>
+    Public Sub ClickingIntoAWildcardSelectsItsSourceAndWildcard()
+        Dim result = Run("word", "QuavaVik.dll", Template & "click btnShowSelectWildcards" & vbLf & "wait 1000" & vbLf & "set TaskPane lbWildcards ""Account Name""" & vbLf &
+                         "select 5" & vbLf & "press TaskPane btnInsertWildcard" & vbLf & "set TaskPane cbSource ""Order Details""" & vbLf & "set TaskPane lbWildcards ""Order Number""" & vbLf &
+                         "press TaskPane btnInsertWildcard" & vbLf & "select 10" & vbLf & "forms TaskPane" & vbLf &
+                         "select 0" & vbLf & "select 10" & vbLf & "set TaskPane cbSource ""Order Details""" & vbLf & "forms TaskPane")
+        Assert.Contains("cbSource ComboBox = ""Event Confirmation""", result.Output)
+        Assert.Contains("lbWildcards ListBox (3 items; selected ""Account Name"")", result.Output)
+        ' A second click into it, with the pane already showing its values, leaves the next source change loading.
+        Assert.Contains("lbWildcards ListBox (1 items; selected """")", result.Output)
+    End Sub
+
 End Class
