@@ -174,8 +174,8 @@ Public Class SelectEvent
         Me.SetEvent(e, False, True)
     End Sub
     ''' <summary>
-    ''' Builds the arguments from the current org code. An ID of 0 clears the text fields; a
-    ''' non-zero ID is looked up (SpreadSheetFunctions.GetEventRow) and is valid only when found.
+    ''' Builds the arguments from the current org code. Only an ID of 0 clears the text fields; a
+    ''' non-zero ID passes them on without setting them.
     ''' </summary>
     Private Sub SetEventInternal(ByVal aintEventId As Int32)
         Dim lblnValid As Boolean
@@ -187,14 +187,7 @@ Public Class SelectEvent
             lobjEvent.EventType = String.Empty
             lblnValid = True
         Else
-            Dim lrowEvent As DataRow = SpreadSheetFunctions.GetEventRow(mstrOrgCode, aintEventId)
-            lblnValid = lrowEvent IsNot Nothing
-            If lblnValid Then
-                lobjEvent.EventDesc = StdFuncs.DenullString(lrowEvent("EV200_EVT_DESC"))
-                lobjEvent.EventCategory = StdFuncs.DenullString(lrowEvent("EV200_EVT_CATEGORY"))
-                lobjEvent.EventClass = StdFuncs.DenullString(lrowEvent("EV200_EVT_CLASS"))
-                lobjEvent.EventType = StdFuncs.DenullString(lrowEvent("EV200_EVT_TYPE"))
-            End If
+            lblnValid = True
         End If
         Me.SetEvent(lobjEvent, True, lblnValid)
     End Sub

@@ -159,15 +159,32 @@ Partial Public Class USIWorkbook2 : Implements System.ComponentModel.INotifyProp
 
                 mblnLoading = True
 
-                ' GL subjects make a GL (Financial) workbook, TX subjects a tax workbook and
-                ' every other subject an event workbook; the windows are chosen by these types.
+                ' Subjects not listed here are treated as Stock.
                 Select Case _mstrDocSubject
                     Case "GL", "GLA", "GLI"
-                        Me.Type = WorkbookType.Financial
+                        ' A GL subject with STA stock type counts as current attendance rather
+                        ' than a grid.
+                        If objUSIDoc.StockType = "STA" Then
+                            Me.Type = WorkbookType.CurrentAttendance
+                        Else
+                            Me.Type = WorkbookType.Grid
+                        End If
+                    Case "EAD", "STA"
+                        Me.Type = WorkbookType.CurrentAttendance
+                    Case "EVD", "STE", "STJ"
+                        Me.Type = WorkbookType.Stock
+                    Case "MTD", "MTS", "ACD", "STK"
+                        ' A meeting id above zero makes it an ASPR workbook; zero means an event
+                        ' workbook.
+                        If CInt(DocInfo("Meeting")) > 0 Then
+                            Me.Type = WorkbookType.ASPR
+                        Else
+                            Me.Type = WorkbookType.EventType
+                        End If
                     Case "TX", "TXA"
-                        Me.Type = WorkbookType.Tax
+                        Me.Type = WorkbookType.TransInquiry
                     Case Else
-                        Me.Type = WorkbookType.Event
+                        Me.Type = WorkbookType.Stock
                 End Select
 
                 Me.Load(aobjWorkbook)

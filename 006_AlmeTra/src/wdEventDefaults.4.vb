@@ -1,4 +1,3 @@
-Imports USIOffice
 Imports AddInManagerDTOs
 Imports MicrosoftIntergrationDTOs.SharePoint
 Imports Constants = AddIns.Constants

@@ -224,9 +224,12 @@ Partial Public Class wdEventRun
 		Catch ex As Exception
 			ErrorHandler.LogException(ex, True)
 		Finally
-			' The window closes when no errors were collected; otherwise it stays open with the
-			' details panel expanded.
-			If mtblErrors Is Nothing OrElse mtblErrors.Rows.Count = 0 Then
+			' Update mode always closes with OK. Other modes close only when no cell errors were
+			' collected; otherwise the form stays open with the details panel expanded.
+			If mstrMode = Mode.Update Then
+				DialogResult = System.Windows.Forms.DialogResult.OK
+				Me.Close()
+			ElseIf mtblErrors Is Nothing OrElse mtblErrors.Rows.Count = 0 Then
 				DialogResult = System.Windows.Forms.DialogResult.OK
 				Me.Close()
 			Else

@@ -392,7 +392,6 @@ Partial Public Class wdEventRun
                 Case "", Nothing
                     mintJECount += 1
                 Case Else 'Error message
-                    mtblErrors.Rows.Add(Nothing, Nothing, Nothing, Nothing, USIOffice.Phrases.LookUp(1126), ws.ErrorCode)
             End Select
 
         Catch ex As Exception

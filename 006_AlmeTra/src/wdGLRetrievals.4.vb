@@ -1,4 +1,3 @@
-Imports USIOffice
 Imports System.ComponentModel
 Imports System.Resources
 Imports System.Runtime.InteropServices
@@ -257,7 +256,7 @@ Partial Public Class wdGLRetrievals
             ' Nothing, and workbook-level settings are skipped.
             adrWorkbook = mtblWorkbook.Rows.Item(0)
         Catch excep As Exception
-            ErrorHandler.LogException(excep, True)
+            LogException(excep, True)
         End Try
         ' The disable flags are not cleared here. A true value set before this call blocks
         ' inheritance at every level below.

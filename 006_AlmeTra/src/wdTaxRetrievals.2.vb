@@ -106,10 +106,10 @@ Partial Public Class wdTaxRetrievals
         SetReferenceVariables()
         LoadRetrievalDatamaps()
         If mstrMode = Mode.Row Then
-            Me.Text = USIOffice.Phrases.LookUp(1007) + " " + CStr(mrngActive.Row) + " " + USIOffice.Phrases.LookUp(1028)
+            Me.Text = USIOffice.Phrases.LookUp(MsgRow) + " " + CStr(mrngActive.Row) + " " + USIOffice.Phrases.LookUp(MsgRetrievals)
         Else
             ' The address loses its "$" signs, e.g. "$B$4" is shown as "B4" in the title.
-            Me.Text = USIOffice.Phrases.LookUp(1008) + " " + mrngActive.Address().Replace("$", "") + " " + USIOffice.Phrases.LookUp(1028)
+            Me.Text = USIOffice.Phrases.LookUp(MsgCell) + " " + mrngActive.Address().Replace("$", "") + " " + USIOffice.Phrases.LookUp(MsgRetrievals)
         End If
         LoadControls()
         EnableDisableControls()

@@ -48,8 +48,8 @@ Partial Public Class wdTaxRetrievals
     Private Const MsgWorkBook As Integer = 203
     Private Const MsgSheet As Integer = 204
     Private Const MsgColumn As Integer = 205
-    Private Const MsgRow As Integer = 206
-    Private Const MsgCell As Integer = 207
+    Private Const MsgRow As Integer = 1007 ' the add-in's phrase ids (ExcelReportingDictionary), read by USIOffice.Phrases
+    Private Const MsgCell As Integer = 1008
 
     Private Const MsgReceivables As Integer = 216
     Private Const MsgSpreadsheetInformation As Integer = 217
@@ -64,7 +64,7 @@ Partial Public Class wdTaxRetrievals
     Private Const MsgAll As Integer = 251
     Private Const MsgNone As Integer = 252
 
-    Private Const MsgRetrievals As Integer = 305
+    Private Const MsgRetrievals As Integer = 1028
     Private Const MsgInvalidAccountRangePrompt As Integer = 317
     Private Const MsgInvalidSubAccountRangePrompt As Integer = 319
 

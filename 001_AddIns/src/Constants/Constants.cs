@@ -253,7 +253,6 @@ namespace AddIns.Constants
         Meeting,
         EventFolder,
         Tax,
-        ASPR,
         ArInvoices,
         BenefitsAdmin,
         Billing,
@@ -269,7 +268,6 @@ namespace AddIns.Constants
         Comparative,
         ContractUtilization,
         CostForecast,
-        CurrentAttendance,
         CustomData,
         Data,
         DataEntry,
@@ -281,7 +279,6 @@ namespace AddIns.Constants
         EventBilling,
         EventJob,
         EventList,
-        EventType,
         ExcelGLMapping,
         ExcelReporting,
         Forecast,
@@ -292,7 +289,6 @@ namespace AddIns.Constants
         GLPO,
         General,
         GeneralLedger,
-        Grid,
         HeadcountUtilization,
         Input,
         Inquiry,
@@ -318,13 +314,11 @@ namespace AddIns.Constants
         SpaceDefinition,
         Spaces,
         StagingContractUtilization,
-        Stock,
         T_E,
         TaxMiningEE,
         TaxMiningER,
         Tax_Reporting,
         TimeMgmt,
-        TransInquiry,
         Utilization,
         UtilizationAllItems,
         UtilizationTransactions,
@@ -342,7 +336,14 @@ namespace AddIns.Constants
         wsEventUtilizationRetrieval,
         wsOrganizationPreviewUtilizationRetrieval,
         wtActivityAttendance,
-        wtEventActivityLineItems
+        wtEventActivityLineItems,
+        // 006 USIWorkbook2 gives these names by subject; its readers test Financial, Tax and Event
+        Grid = Financial,
+        TransInquiry = Tax,
+        CurrentAttendance = Event,
+        Stock = Event,
+        EventType = Event,
+        ASPR = Event
     }
 
     public enum SaveToBratelinMode
