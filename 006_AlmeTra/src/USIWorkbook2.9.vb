@@ -230,8 +230,7 @@ Partial Public Class USIWorkbook2
 
     ''' <summary>
     ''' Tax counterpart of AddFinancialColumns, with the same rules: tables are changed in place and
-    ''' only missing names are appended. The workbook, worksheet, cell and update tables must not be
-    ''' Nothing. The column and row tables are left exactly as they were passed in.
+    ''' only missing names are appended. None of the six tables may be Nothing.
     ''' </summary>
     Private Shared Sub AddTaxColumns(ByVal aobjType As AddIns.Constants.WorkbookType,
                                      ByRef atblWorkbook As DataTable, ByRef atblWorksheets As DataTable,
@@ -255,6 +254,15 @@ Partial Public Class USIWorkbook2
             If Not .Contains("Title") Then .Add(New DataColumn("Title", GetType(System.String)))
             If Not .Contains("BegDate") Then .Add(New DataColumn("BegDate", GetType(System.DateTime)))
             If Not .Contains("EndDate") Then .Add(New DataColumn("EndDate", GetType(System.DateTime)))
+        End With
+
+        ' The retrievals list (GetRowDesc) and the source conversion read these, as on the financial path.
+        With atblColumns.Columns
+            If Not .Contains("Source") Then .Add(New DataColumn("Source", GetType(System.String)))
+            If Not .Contains("ContainsRowDesc") Then .Add(New DataColumn("ContainsRowDesc", GetType(System.Boolean)))
+        End With
+        With atblRows.Columns
+            If Not .Contains("Source") Then .Add(New DataColumn("Source", GetType(System.String)))
         End With
 
         ' Compared with the financial cell table, this set leaves out the event, status, dimension
