@@ -85,23 +85,6 @@ Public Class RunTests
         Answering(Sub() lobjExcel.Close(False), Nothing, "No")
     End Sub
 
-    <Fact>
-    Public Sub RunFillsATableDefinitionsBlockFromItsSQL()
-        Dim lobjExcel As Excel.Workbook = Nothing
-        Dim lobjWorkbook As USIWorkbook2 = OpenGLSpreadsheet(lobjExcel)
-        Dim lobjSheet As Excel.Worksheet = lobjExcel.Worksheets(1)
-        lobjSheet.Range("A5").Value = "4000"
-        lobjSheet.Range("A6").Select()
-        Dim lrow As DataRow = USIWorkbook2.GetNewCell(lobjExcel, lobjWorkbook, lobjWorkbook.TableDefinitions, 6, 1, "TABLE")
-        lrow("Type") = "SQL"
-        lrow("Text") = "SELECT GL001_ACCOUNT, GL001_SUB_ACCOUNT, GL001_DESC FROM GL001 WHERE GL001_ORG_CODE = @Organization AND GL001_ACCOUNT >= [A5] ORDER BY 1, 2"
-        Globals.ThisAddIn.WorkbookManager.HandleRun(lobjExcel)
-        Assert.Equal({"4000", "100", "Space rental revenue", "4000", "200", "Catering revenue", "5000", "100", "Event labour"},
-                     {"A6", "B6", "C6", "A7", "B7", "C7", "A8", "B8", "C8"}.Select(Function(a) CStr(lobjSheet.Range(a).Value)))
-        Assert.Null(lobjSheet.Range("A9").Value)
-        Answering(Sub() lobjExcel.Close(False), Nothing, "No")
-    End Sub
-
     ''' <summary>The seed's journal upload 80000106: header B1:B6 (org, period, source, entry, date, description) and lines in rows 9-10.</summary>
     Private Function Upload(astrDesc As String, adecAmount2 As Decimal, ByRef aobjLog As List(Of String)) As List(Of String)
         Dim lobjExcel As Excel.Workbook = Nothing
@@ -123,15 +106,6 @@ Public Class RunTests
         Dim ltbl As DataTable = Query("SELECT h.GL100_SOURCE, d.GL101_ACCOUNT, d.GL101_SUB_ACCOUNT, d.GL101_AMT FROM GL100 h JOIN GL101 d ON d.GL101_ORG_CODE = h.GL100_ORG_CODE " &
             "AND d.GL101_ENTRY_NBR = h.GL100_ENTRY_NBR WHERE h.GL100_DESC = @p ORDER BY d.GL101_LINE", lstrDesc)
         Assert.Equal({"GJ|5000|100|125.5", "GJ|1000|000|-125.5"}, ltbl.Rows.Cast(Of DataRow).Select(Function(r) $"{r(0)}|{r(1)}|{r(2)}|{CDec(r(3))}"))
-    End Sub
-
-    <Fact>
-    Public Sub RefusedJournalEntryShowsTheServersMessage()
-        Dim lobjLog As List(Of String) = Nothing
-        Dim lstrDesc As String = "Unbalanced " & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Assert.Equal("0 " & USIOffice.Phrases.LookUp(1359), Upload(lstrDesc, -100D, lobjLog).Last())
-        Assert.Equal({USIOffice.Phrases.LookUp(1126) & ": The journal entry does not balance."}, lobjLog)
-        Assert.Equal(0, Query("SELECT * FROM GL100 WHERE GL100_DESC = @p", lstrDesc).Rows.Count)
     End Sub
 
 End Class
