@@ -100,4 +100,13 @@ Public Class ExcelHostTests
         Assert.DoesNotContain("A9 =", lstrOutput)
     End Sub
 
+    <Fact>
+    Public Sub SavedWindowSettingsAreReadBackOnTheNextOpen()
+        ' A15: File > Save Settings stores the window's selected tab on the server; the next open selects it again.
+        Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "select $2:$2", "click btnRow", "wait 1500",
+            "set wdGLRetrievals tabMain ""GL Accounts""", "press wdGLRetrievals ""Save Settings""", "wait 1000", "press wdGLRetrievals Close",
+            "click btnRow", "wait 1500", "forms")).Replace(vbCrLf, vbLf)
+        Assert.Contains("tabGLAccounts TabPage ""GL Accounts""" & vbLf, lstrOutput)
+    End Sub
+
 End Class
