@@ -210,7 +210,7 @@ Public Class SearchOrdersWindow
 
         ' This gives the combo a blank choice whose code is an empty string.
         dctTypes(String.Empty) = String.Empty
-        dctTypes.AddRange(USIOutlook.ServiceProxy.GetUSIDefinedDatamaps(USIOutlook.Settings.OrgCode, USIDefinedDatamaps.ER130_ORD_SUBTYP), False)
+        dctTypes.AddRange(USIOutlook.ServiceProxy.GetUSIDefinedDatamaps(USIOutlook.Settings.OrgCode, USIDefinedDatamaps.ER130_ORD_SUBTYP), ablnOverrideValue:=False)
 
         ' GetOrderTypes and GetOrderCodeByDesc also read this table, so it must be loaded on Load
         ' before any search or selection.
