@@ -36,6 +36,7 @@ Public Class SelectedSpacesWindow
             For Each currentRow As DataGridViewRow In grdSelectedSpaces.SelectedRows
                 Settings.SpaceCodes.Remove(DenullString(currentRow.Cells("EV800_SPACE_CODE").Value))
             Next
+            Settings.Save()
 
             ' Reloading once, after the loop, keeps SelectedRows unchanged while it is being
             ' enumerated.
