@@ -116,6 +116,7 @@ Public Class SpaceControl
                         lobjinspectorWrapper.FinderControl.SetSpaceSelection(
                             DirectCast(sender,
                                        Windows.Forms.ComboBox).SelectedValue.ToString)
+                        lobjinspectorWrapper.FinderControl.ChangeSpaceComboSelection = True
                     End If
                 Else
                     mblnReloadSpaceFinder = True

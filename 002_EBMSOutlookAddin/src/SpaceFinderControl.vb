@@ -704,8 +704,9 @@ Public Class SpaceFinderControl
     Private Sub SpacesListBox_SelectedIndexChanged(
                 sender As Object, e As EventArgs) Handles SpacesListBox.SelectedIndexChanged
 
-        ' Changing space abandons any suggestion load still running.
-        If SuggestedTimesThread.IsBusy Then
+        ' Changing space abandons any suggestion load still running, unless the change only
+        ' follows the Space pane (ChangeSpaceComboSelection off), whose space started that load.
+        If ChangeSpaceComboSelection AndAlso SuggestedTimesThread.IsBusy Then
             SuggestedTimesThread.CancelAsync()
         End If
 
