@@ -15,18 +15,9 @@ Public Class PostMeetingWindow
     Private ReadOnly mblnAllDayEvent As Boolean
     Private ReadOnly mstrAttendees As String
 
-    Friend ReadOnly grdAccounts As New DataGridView With {.Name = "grdAccounts", .Location = New Point(8, 28), .Size = New Size(464, 150),
-        .ReadOnly = True, .AllowUserToAddRows = False, .MultiSelect = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect,
-        .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
-    Friend ReadOnly txtDescription As New TextBox With {.Name = "txtDescription", .Location = New Point(130, 188), .Width = 342}
-    Friend ReadOnly cboAppointmentType As New ComboBox With {.Name = "cboAppointmentType", .Location = New Point(130, 216), .Width = 200,
-        .DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend ReadOnly txtNote As New TextBox With {.Name = "txtNote", .Location = New Point(130, 244), .Size = New Size(342, 60), .Multiline = True}
-    Friend WithEvents buttonOK As New Button With {.Name = "buttonOK", .Location = New Point(316, 316), .Text = USIOutlook.Phrases.LookUp(182)}
-    Friend WithEvents buttonCancel As New Button With {.Name = "buttonCancel", .Location = New Point(397, 316), .Text = USIOutlook.Phrases.LookUp(183)}
-
     Public Sub New(astrEmails As String, astrSubject As String, astrGlobalAppointmentID As String, adatStartUTC As Date, adatEndUTC As Date,
                    aenumBusyStatus As Microsoft.Office.Interop.Outlook.OlBusyStatus, ablnAllDayEvent As Boolean, astrAttendees As String)
+        InitializeComponent()
         Dim objAccounts As DataTable = Nothing
         Dim objTypes As DataTable = USIOutlook.ServiceProxy.GetPostToMeetingsInfo(astrGlobalAppointmentID, USIOutlook.Settings.OrgCode, astrEmails, objAccounts)
 
@@ -38,17 +29,12 @@ Public Class PostMeetingWindow
         mstrAttendees = astrAttendees
 
         Text = USIOutlook.Phrases.LookUp(438)
-        ClientSize = New Size(480, 348)
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterScreen
-        Controls.AddRange(New Control() {New Label With {.Text = USIOutlook.Phrases.LookUp(441), .Location = New Point(8, 8), .AutoSize = True}, grdAccounts,
-            New Label With {.Text = USIOutlook.Phrases.LookUp(302), .Location = New Point(8, 191), .AutoSize = True}, txtDescription,
-            New Label With {.Text = USIOutlook.Phrases.LookUp(442), .Location = New Point(8, 219), .AutoSize = True}, cboAppointmentType,
-            New Label With {.Text = USIOutlook.Phrases.LookUp(443), .Location = New Point(8, 247), .AutoSize = True}, txtNote, buttonOK, buttonCancel})
-        AcceptButton = buttonOK
-        CancelButton = buttonCancel
+        lblAccounts.Text = USIOutlook.Phrases.LookUp(441)
+        lblDescription.Text = USIOutlook.Phrases.LookUp(302)
+        lblAppointmentType.Text = USIOutlook.Phrases.LookUp(442)
+        lblNote.Text = USIOutlook.Phrases.LookUp(443)
+        buttonOK.Text = USIOutlook.Phrases.LookUp(182)
+        buttonCancel.Text = USIOutlook.Phrases.LookUp(183)
 
         txtDescription.Text = astrSubject
         grdAccounts.DataSource = objAccounts
