@@ -74,6 +74,17 @@ Public Class CalendarTests
     End Sub
 
     <Fact>
+    Public Sub PickingASpaceInTheSpacePaneWritesItsUserProperties()
+        Dim strSpace As String = Space()
+        Dim objWrapper As InspectorWrapper = OpenMeeting("Space pane", Nothing)
+
+        objWrapper.SpaceControl.SpacesComboBox.SelectedValue = strSpace
+
+        Assert.Equal(strSpace, objWrapper.AppointmentItem.UserProperties("Bratelin Space Code").Value)
+        Assert.Equal(USIOutlook.Settings.OrgCode, objWrapper.AppointmentItem.UserProperties("Bratelin Org Code").Value)
+    End Sub
+
+    <Fact>
     Public Sub SendingAMeetingBooksItOnlyWithASubjectAndASpace()
         ' Without a space the meeting goes out unbooked (SaveEventFlag); without a subject it is refused.
         Dim objMeeting As Outlook.AppointmentItem = OpenMeeting("No space", Nothing).AppointmentItem
@@ -104,5 +115,45 @@ Public Class CalendarTests
 
         Assert.Equal("Deleted Items", objMeeting.Parent.Name)
         Assert.Equal("Cancelled", ServerEvent(intEventID)("EV200_EVT_STATUS"))
+    End Sub
+
+    <Fact>
+    Public Sub AnotherOrganizersMeetingMovedBackIntoTheCalendarIsRefused()
+        Dim objMeeting As Outlook.AppointmentItem = OpenMeeting("Their meeting", Nothing).AppointmentItem
+        Dim objCalendar As Outlook.MAPIFolder = Host.App.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderCalendar)
+        objMeeting.Organizer = "Pat Organizer"
+        objMeeting.UserProperties.Add("Bratelin Event ID", Outlook.OlUserPropertyType.olNumber).Value = 1001
+        objMeeting.Delete()
+
+        AnswerMessage()
+        Assert.Null(objMeeting.Move(objCalendar))
+        Assert.Equal("Deleted Items", objMeeting.Parent.Name)
+    End Sub
+
+    <Fact>
+    Public Sub PostToBratelinStoresTheAppointment()
+        Dim objMeeting As Outlook.AppointmentItem = OpenMeeting("Posted meeting", Nothing).AppointmentItem
+        Dim strAccount As String = Nothing
+        Dim objType As Object = Nothing
+        objMeeting.Recipients.Add("alice.brown@contoso.example").Resolve()
+
+        OutlookHost.OnDialog(Of PostMeetingWindow)(Sub(w)
+                                                        w.grdAccounts.Rows(0).Selected = True
+                                                        strAccount = CStr(CType(w.grdAccounts.Rows(0).DataBoundItem, DataRowView)("cACCOUNT_CODE"))
+                                                        w.cboAppointmentType.SelectedIndex = 1
+                                                        objType = w.cboAppointmentType.SelectedValue
+                                                        AnswerMessage()
+                                                        w.buttonOK.PerformClick()
+                                                    End Sub)
+        ' Under Mono a modal loop may end at once after an earlier booking's progress thread was aborted: then the window opens again.
+        For intTry As Integer = 1 To 3
+            If strAccount Is Nothing Then Call New OutlookFunctions(Host.App).OpenPostMeetingWindow(OutlookFunctions.Source.Ribbon)
+        Next
+
+        Dim objStored As DataRow = USIOutlook.ServiceProxy.RetrieveTable("SELECT APPT_ID, ACCT_CODE, SUBJECT, APPT_TYPE FROM OUTLOOK_APPTS ORDER BY rowid DESC LIMIT 1").Rows(0)
+        Assert.Equal(objMeeting.GlobalAppointmentID, objStored("APPT_ID"))
+        Assert.Equal(strAccount, objStored("ACCT_CODE"))
+        Assert.Equal("Posted meeting", objStored("SUBJECT"))
+        Assert.Equal(CInt(objType), CInt(objStored("APPT_TYPE")))
     End Sub
 End Class

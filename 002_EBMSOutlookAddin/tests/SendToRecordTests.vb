@@ -90,6 +90,23 @@ Public Class SendToRecordTests
         Assert.Equal(CStr(objSensitivity), CStr(objFiled("MM430_SENSITIVITY")))
     End Sub
 
+    <Fact>
+    Public Sub AnUnexpectedErrorOpensAMailWithTheErrorText()
+        ' A calendar item among the selected items has none of a mail's parts to read.
+        SelectNewMail("Mail with a meeting", "01")
+        Host.App.ActiveExplorer().Selection.Items.Add(Host.App.CreateItem(Outlook.OlItemType.olAppointmentItem))
+        OutlookHost.OnDialog(Of SearchJobsWindow)(Sub(w)
+                                                       w.grdJobs.Rows(0).Selected = True
+                                                       w.buttonOK.PerformClick()
+                                                   End Sub)
+        Call New OutlookFunctions(Host.App).Open(OutlookFunctions.Action.Jobs, OutlookFunctions.Source.ContextMenu)
+
+        Dim objReport As Outlook.MailItem = Host.App.ActiveInspector().CurrentItem
+        Assert.Equal(USIOutlook.Phrases.LookUp(289), objReport.Subject)
+        Assert.Contains(GetType(NullReferenceException).FullName, objReport.Body)
+        Assert.Equal(Screen.AllScreens.Length, objReport.Attachments.Count)
+    End Sub
+
     ''' <summary>
     ''' A received mail with an attachment, the only one selected in the Inbox; the organisation set.
     ''' </summary>
