@@ -11,22 +11,22 @@ Public Class SendToRecordTests
     End Sub
 
     <Theory>
-    <InlineData("Accounts", "01", "txtCompanyName", "Contoso", "ACD")>
-    <InlineData("Opportunity", "01", "txtAccount", "Contoso", "ACD")>
-    <InlineData("Projects", "01", "txtProjectDesc", "Hall", "CAM")>
-    <InlineData("Meetings", "01", "", "", "ACD")>
-    <InlineData("Events", "01", "", "", "EVD")>
-    <InlineData("Jobs", "01", "", "", "EVD")>
-    <InlineData("Orders", "01", "txtOrder", "EXPO", "ORD")>
-    <InlineData("Contract", "01", "txtAccountName", "Contoso", "CND")>
-    <InlineData("Quote", "01", "txtAccountName", "Northwind", "QT")>
-    <InlineData("Exhibitor", "01", "txtExhibitor", "Northwind", "EXH")>
-    <InlineData("Requisition", "01", "txtSearch", "LINENS", "REQ")>
-    <InlineData("PurchaseOrder", "01", "txtSearch", "FABRIKAM", "PUR")>
-    <InlineData("Voucher", "01", "", "", "APV")>
-    <InlineData("Invoice", "01", "", "", "INV")>
-    <InlineData("EventSuite", "02", "txbxSuiteDesc", "Suite", "ESD")>
-    Public Sub TheMailGoesToThePickedRecord(astrAction As String, astrOrg As String, astrField As String, astrValue As String, astrSubject As String)
+    <InlineData("Accounts", "01", "txtCompanyName", "Contoso", "ACD A000100")>
+    <InlineData("Opportunity", "01", "txtAccount", "Contoso", "ACD 2")>
+    <InlineData("Projects", "01", "txtProjectDesc", "Hall", "CAM PRJ-01")>
+    <InlineData("Meetings", "01", "", "", "ACD 802")>
+    <InlineData("Events", "01", "", "", "EVD 1002")>
+    <InlineData("Jobs", "01", "", "", "EVD 2001")>
+    <InlineData("Orders", "01", "txtOrder", "EXPO", "ORD 30001")>
+    <InlineData("Contract", "01", "txtAccountName", "Contoso", "CND 6001")>
+    <InlineData("Quote", "01", "txtAccountName", "Northwind", "QT 4002")>
+    <InlineData("Exhibitor", "01", "txtExhibitor", "Northwind", "EXH 501")>
+    <InlineData("Requisition", "01", "txtSearch", "LINENS", "REQ 9501")>
+    <InlineData("PurchaseOrder", "01", "txtSearch", "FABRIKAM", "PUR 9001")>
+    <InlineData("Voucher", "01", "", "", "APV 11002")>
+    <InlineData("Invoice", "01", "", "", "INV 21002")>
+    <InlineData("EventSuite", "02", "txbxSuiteDesc", "Suite", "ESD 1")>
+    Public Sub TheMailGoesToThePickedRecord(astrAction As String, astrOrg As String, astrField As String, astrValue As String, astrRecord As String)
         Dim aenumAction As OutlookFunctions.Action = [Enum].Parse(GetType(OutlookFunctions.Action), astrAction)
         Dim objMail As Outlook.MailItem = SelectNewMail("Mail for " & astrAction, astrOrg)
         Dim strPicked As String = Nothing
@@ -59,7 +59,7 @@ Public Class SendToRecordTests
 
         Assert.Null(objError)
         Assert.NotNull(strPicked)
-        Assert.True(Threading.SpinWait.SpinUntil(Function() Host.Server.Output.Any(Function(l) l.StartsWith($"Filed e-mail '{objMail.Subject}' under {astrSubject} ") AndAlso l.EndsWith("with 1 attachment(s)")), 5000),
+        Assert.True(Threading.SpinWait.SpinUntil(Function() Host.Server.Output.Any(Function(l) l.StartsWith($"Filed e-mail '{objMail.Subject}' under {astrRecord} ") AndAlso l.EndsWith("with 1 attachment(s)")), 5000),
                     String.Join(vbLf, Host.Server.Output))
         Assert.Equal("agenda", Text.Encoding.UTF8.GetString(Convert.FromBase64String(Host.LastFiled()("MM431_DATA"))))
     End Sub
