@@ -9,14 +9,21 @@ Imports System.IO
 Public Module HostRun
 
     Public Function Run(host As String, addIn As String, script As String, Optional atEnd As Action(Of StubServer) = Nothing) As (Output As String, Server As String)
+        Return Launch(host, addIn, String.Join(vbLf, "new", "click btnEditSettingsRibbon", "set modal textWebsite http://127.0.0.1:{port}",
+            "set modal textUserID JSMITH", "set modal textPassword Welcome1", "press modal Save", "wait 3000", "close", script), atEnd)
+    End Function
+
+    ''' <summary>Runs the whole script ({port} is the server's port, {dir} the new folder, which first gets copies of the files).</summary>
+    Public Function Launch(host As String, addIn As String, script As String, Optional atEnd As Action(Of StubServer) = Nothing, Optional files As String() = Nothing) As (Output As String, Server As String)
         Dim dir = Path.Combine(Path.GetTempPath(), "addin-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Dim server As New StubServer()
         Dim output As String = Nothing
         Try
-            File.WriteAllText(Path.Combine(dir, "script.txt"), String.Join(vbLf, "new", "click btnEditSettingsRibbon",
-                "set modal textWebsite http://127.0.0.1:" & server.Port, "set modal textUserID JSMITH", "set modal textPassword Welcome1",
-                "press modal Save", "wait 3000", "close", script.Replace("{dir}", dir), "quit"))
+            For Each file In If(files, {})
+                IO.File.Copy(file, Path.Combine(dir, Path.GetFileName(file)))
+            Next
+            IO.File.WriteAllText(Path.Combine(dir, "script.txt"), script.Replace("{port}", CStr(server.Port)).Replace("{dir}", dir) & vbLf & "quit")
             Dim info As New ProcessStartInfo("mono", $"""{StubServer.Program("OfficeHost")}"" {host} ""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, addIn)}"" ""{Path.Combine(dir, "script.txt")}""") With {
                 .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = dir}
             info.EnvironmentVariables("MONO_IOMAP") = "all"

@@ -8,28 +8,9 @@ Public Class ExcelHostTests
     ''' spreadsheets (006_AlmeTra/run); returns what the host printed.
     ''' </summary>
     Private Shared Function Excel(astrScript As String) As String
-        Dim lstrHost As String = StubServer.Program("OfficeHost")
-        Dim lstrDir As String = Path.Combine(Path.GetTempPath(), "almetra-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(lstrDir)
-        For Each lstrSeed As String In Directory.GetFiles(Path.GetFullPath(Path.Combine(lstrHost, "../../../../../../006_AlmeTra/run")), "*.xlsx")
-            File.Copy(lstrSeed, Path.Combine(lstrDir, Path.GetFileName(lstrSeed)))
-        Next
-        Try
-            Using lobjServer As New StubServer
-                File.WriteAllText(Path.Combine(lstrDir, "script.txt"), String.Join(vbLf, "ribbon btnConnection", "click btnConnection",
-                    $"set modal textWebsite http://127.0.0.1:{lobjServer.Port}", "set modal textUserID JSMITH", "set modal textPassword Welcome1",
-                    "press modal Save", "wait 2000", astrScript, "quit"))
-                Dim lobjStart As New Diagnostics.ProcessStartInfo("mono", $"""{lstrHost}"" excel ""{Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlmeTra.dll")}"" script.txt") With {
-                    .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = lstrDir}
-                lobjStart.EnvironmentVariables("MONO_IOMAP") = "all"
-                lobjStart.EnvironmentVariables("XDG_CONFIG_HOME") = lstrDir
-                Using lobjExcel As Diagnostics.Process = Diagnostics.Process.Start(lobjStart)
-                    Return lobjExcel.StandardOutput.ReadToEnd()
-                End Using
-            End Using
-        Finally
-            Directory.Delete(lstrDir, True)
-        End Try
+        Dim lstrSeeds As String = Path.GetFullPath(Path.Combine(StubServer.Program("OfficeHost"), "../../../../../../006_AlmeTra/run"))
+        Return HostRun.Launch("excel", "AlmeTra.dll", String.Join(vbLf, "ribbon btnConnection", "click btnConnection", "set modal textWebsite http://127.0.0.1:{port}",
+            "set modal textUserID JSMITH", "set modal textPassword Welcome1", "press modal Save", "wait 2000", astrScript), files:=Directory.GetFiles(lstrSeeds, "*.xlsx")).Output
     End Function
 
     <Fact>
