@@ -28,6 +28,7 @@ Public Module HostRun
                 .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = dir}
             info.EnvironmentVariables("MONO_IOMAP") = "all"
             info.EnvironmentVariables("XDG_CONFIG_HOME") = dir
+            info.EnvironmentVariables("HOME") = dir
             Dim office = Process.Start(info)
             output = office.StandardOutput.ReadToEnd()
             office.WaitForExit()

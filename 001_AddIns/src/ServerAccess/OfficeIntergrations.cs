@@ -1,4 +1,4 @@
-// The add-ins' client of the Bratelin web server (protocol: /tmp/protocol_001.md, summed up here).
+// The add-ins' client of the Bratelin web server.
 // Every call goes through ServerCall: POST {Website}/{Controllers' Description}/{ControllerEndpoints' Description}
 // with GetContent() (a JSON array of the positional arguments) as the body, or GET with GetContent() as the query
 // string for CallType.Get; header "UserToken" carries the token SignIn returned. The reply is the JSON of the
