@@ -88,6 +88,8 @@ public static class USIOffice
     }
     public static DialogResult ShowMessageDialog(string astrMessage, string astrTitle, AddIns.Windows.MessageWindowStatus aenumMessageBoxIcon, MessageBoxButtons aobjMessageBoxButtons = MessageBoxButtons.OK)
     {
+        if (aobjMessageBoxButtons != MessageBoxButtons.OK)
+            return MessageBox.Show(astrMessage, astrTitle, aobjMessageBoxButtons);
         return AddIns.Windows.WindowManager.ShowMessage(astrTitle, astrMessage, aenumMessageBoxIcon);
     }
     public static DialogResult ShowMessageWindow(string astrMessage, string astrTitle, AddIns.Windows.MessageWindowStatus aenumMessageBoxIcon)
