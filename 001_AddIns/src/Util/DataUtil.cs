@@ -32,7 +32,7 @@ namespace AddIns.Util
         {
             if(IsNotNull(value))
             {
-                return value.ToString();
+                return string.Join(",", value.ToArray());
             }
 
             return string.Empty;
