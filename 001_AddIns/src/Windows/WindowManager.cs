@@ -31,7 +31,7 @@ namespace AddIns.Windows
         public static DialogResult ShowMessage(string title, string message, MessageBoxIcon messageBoxIcon, int handleWindowId)
         {
             var result = DialogResult.Cancel;
-            using(var window = new MessageWindow())
+            using(var window = new MessageWindow(title, message, messageBoxIcon))
             {
                 var wrapper = new Win32WindowWrapper(new IntPtr(handleWindowId));
                 result = window.ShowDialog(wrapper);
