@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 10: the Space Finder, booking a meeting when it is sent, and cancelling it when deleted.
+''' The Space Finder, booking a meeting when it is sent, and cancelling it when deleted.
 ''' </summary>
 <Collection("Outlook")>
 Public Class CalendarTests

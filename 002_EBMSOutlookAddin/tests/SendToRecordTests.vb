@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 9: a mail selected in the explorer goes, with its attachment, to the record picked in
+''' A mail selected in the explorer goes, with its attachment, to the record picked in
 ''' each target's search window.
 ''' </summary>
 <Collection("Outlook")>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 8: the start, and the options page's organisation and booking options.
+''' The start, and the options page's organisation and booking options.
 ''' </summary>
 <Collection("Outlook")>
 Public Class StartAndOptionsTests

@@ -35,7 +35,7 @@ Public Class DortaRioTests
     End Sub
 
     ''' <summary>
-    ''' C4 through D5: the ribbon's Document Information opens the window on the workbook's own fields.
+    ''' The ribbon's Document Information opens the window on the workbook's own fields.
     ''' </summary>
     <Fact>
     Public Sub DocumentInformationListsTheWorkbooksOwnFields()

@@ -15,7 +15,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub ConnectionButtonSignsIn()
-        ' A14: the settings window signs the seed user in, and the ribbon hides the button of a connected add-in.
+        ' The settings window signs the seed user in, and the ribbon hides the button of a connected add-in.
         Dim lstrOutput As String = Excel("ribbon btnConnection")
         Dim lstrButton As String = "RibbonButton btnConnection: label=""Connection"" enabled=True visible="
         Assert.Contains(lstrButton & "True", lstrOutput.Substring(0, lstrOutput.IndexOf("> click btnConnection")))
@@ -24,7 +24,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub CellContextMenuOpensTheCellsRetrievals()
-        ' A1: the Cell menu's Definitions opens the tax retrievals of the selected cell.
+        ' The Cell menu's Definitions opens the tax retrievals of the selected cell.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "select B2", "menuclick cell popupUSICellDefinitions", "wait 1000", "forms", "grid modal grdRetrievals"))
         Assert.Contains("form wdTaxRetrievals ""Cell B2 Retrievals: Riverside Convention Center""", lstrOutput)
         Assert.Contains("0: 1 | Field: Receivables sales tax, Reverse Sign: No", lstrOutput)
@@ -32,7 +32,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub RetrievalsListShowsTheSelectedCellsOnly()
-        ' A5: the list opened for a cell holds that cell's retrieval and its value, not the other cell's.
+        ' The list opened for a cell holds that cell's retrieval and its value, not the other cell's.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "select B2", "menuclick cell popupUSICellRetrievals", "wait 1500", "grid modal grdRetrievals"))
         Assert.Contains("0: Sheet1 | B2 | Field: Receivables sales tax, Reverse Sign: No | 1410.50", lstrOutput)
         Assert.DoesNotContain("1: Sheet1", lstrOutput)
@@ -40,14 +40,14 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub SelectionInfoNamesTheCellsDefinition()
-        ' A13: the ribbon's Selection drop-down names the selected cell's source.
+        ' The ribbon's Selection drop-down names the selected cell's source.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "select B3", "ribbon ddSelection"))
         Assert.Contains("RibbonDropDown ddSelection: label=""Selection"" enabled=True visible=True selected=""SOURCE: Receivables taxable amount""", lstrOutput)
     End Sub
 
     <Fact>
     Public Sub ExportedRetrievalsImportIntoAnotherWorkbook()
-        ' A11: a row definition pasted to row 6 of 80000103, exported, is a name of 80000104 after the import.
+        ' A row definition pasted to row 6 of 80000103, exported, is a name of 80000104 after the import.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000103.xlsx", "wait 1500", "select $2:$2", "menuclick row popupUSIRowCopy", "select $6:$6",
             "menuclick row popupUSIRowPaste", "save", "wait 500", "click btnExport", "set modal #ComboBox2 export.ev740", "press modal Open", "wait 500", "close",
             "open 80000104.xlsx", "wait 1500", "click btnImport", "press modal Yes", "wait 500", "set modal #ComboBox2 export.ev740", "press modal Open", "wait 800", "names"))
@@ -56,7 +56,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub WorksheetDefinitionsKeepTheTitle()
-        ' A3: the worksheet title entered in wdTaxDefaults is there when the window opens again.
+        ' The worksheet title entered in wdTaxDefaults is there when the window opens again.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "click btnWorksheet", "wait 1000", "set modal txtDesc ""Tax sheet""",
             "press modal OK", "wait 500", "click btnWorksheet", "wait 1000", "forms"))
         Assert.Contains("txtDesc TextBox ""Tax sheet""", lstrOutput.Substring(lstrOutput.LastIndexOf("> forms")))
@@ -64,7 +64,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub RowRetrievalSavedWithItsRName()
-        ' A4: a GL row retrieval saved in wdGLRetrievals gets the next R_ name on its row.
+        ' A GL row retrieval saved in wdGLRetrievals gets the next R_ name on its row.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "select $5:$5", "click btnRow", "wait 1000",
             "set modal cboGroup ""GENERAL LEDGER BALANCES""", "set modal cboSource ""GL actual, period to date""", "press modal OK", "wait 500", "names"))
         Assert.Contains("R_4 ='Sheet1'!$5:$5 (hidden)", lstrOutput)
@@ -72,7 +72,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub TableDefinitionFillsItsBlockAtRun()
-        ' A6: a table definition entered at A6, whose SQL takes the account from A5, fills A6:C8 at Run.
+        ' A table definition entered at A6, whose SQL takes the account from A5, fills A6:C8 at Run.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "type A5 4000", "select A6", "click btnTable",
             "set modal txtDesc ""Accounts from A5""", "set modal txtSQL ""SELECT GL001_ACCOUNT, GL001_SUB_ACCOUNT, GL001_DESC FROM GL001 WHERE GL001_ORG_CODE = @Organization AND GL001_ACCOUNT >= [A5] ORDER BY 1, 2""",
             "press modal OK", "click btnRun", "wait 1500", "cells"))
@@ -83,7 +83,7 @@ Public Class ExcelHostTests
 
     <Fact>
     Public Sub SavedWindowSettingsAreReadBackOnTheNextOpen()
-        ' A15: File > Save Settings stores the window's selected tab on the server; the next open selects it again.
+        ' File > Save Settings stores the window's selected tab on the server; the next open selects it again.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "select $2:$2", "click btnRow", "wait 1500",
             "set wdGLRetrievals tabMain ""GL Accounts""", "press wdGLRetrievals ""Save Settings""", "wait 1000", "press wdGLRetrievals Close",
             "click btnRow", "wait 1500", "forms")).Replace(vbCrLf, vbLf)

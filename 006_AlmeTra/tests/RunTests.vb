@@ -5,7 +5,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ' The host fixtures (a server and the add-in each) and the windows share process-wide state: one test class at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Run and Update (jobs A8, A9) on workbooks named as the seed's class 8 spreadsheets, against the stand-in server.
+' Run and Update on workbooks named as the seed's class 8 spreadsheets, against the stand-in server.
 <Collection("Host")>
 Public Class RunTests
 
