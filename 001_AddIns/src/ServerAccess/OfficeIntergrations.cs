@@ -221,7 +221,7 @@ namespace AddIns.ServerAccess
             lock (AddInManager.Cache) // Outlook's panes load the same datamap on a worker and on the UI thread at once
             {
                 if (!AddInManager.Cache.TryGetValue(key, out table))
-                    AddInManager.Cache[key] = table = Send<DataTable>(ServerCall.SearchObject(orgCode, (Objects)(int)datamapId, new List<int>(), new List<SearchParameter>()));
+                    AddInManager.Cache[key] = table = Send<DataTable>(ServerCall.SearchObject(orgCode, (Objects)datamapId, new List<int>(), new List<SearchParameter>()));
                 return new DataView(table, filter ?? string.Empty, string.Empty, DataViewRowState.CurrentRows).ToTable();
             }
         }
