@@ -29,12 +29,12 @@ Public Class OrganizeDocumentsWindow
         InitializeComponent()
         mstrDocSubject = aobjDocument.Subject
         EmailCount = aintCount
-        lblHeader.Text = $"{USIOutlook.Phrases.LookUp(276)} {aintCount} {USIOutlook.Phrases.LookUp(If(aintCount = 1, 278, 277))} {USIOutlook.Phrases.LookUp(279)}"
-        lblHeading.Text = USIOutlook.Phrases.LookUp(312)
-        lblSensitivity.Text = USIOutlook.Phrases.LookUp(313)
-        lblSequence.Text = USIOutlook.Phrases.LookUp(314)
-        lblSubHeading.Text = USIOutlook.Phrases.LookUp(315)
-        Text = USIOutlook.Phrases.LookUp(316)
+        lblHeader.Text = $"{USIOutlook.Phrases.LookUp(Phrase.YouAreAdding)} {aintCount} {USIOutlook.Phrases.LookUp(If(aintCount = 1, Phrase.DocumentToBratelin, Phrase.DocumentsToBratelin))} {USIOutlook.Phrases.LookUp(Phrase.PleaseCategorize)}"
+        lblHeading.Text = USIOutlook.Phrases.LookUp(Phrase.Heading)
+        lblSensitivity.Text = USIOutlook.Phrases.LookUp(Phrase.Sensitivity)
+        lblSequence.Text = USIOutlook.Phrases.LookUp(Phrase.Sequence)
+        lblSubHeading.Text = USIOutlook.Phrases.LookUp(Phrase.SubHeading)
+        Text = USIOutlook.Phrases.LookUp(Phrase.DocumentProperties)
     End Sub
 
 #Region "Event Handlers"

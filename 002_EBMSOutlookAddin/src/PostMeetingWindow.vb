@@ -28,13 +28,13 @@ Public Class PostMeetingWindow
         mblnAllDayEvent = ablnAllDayEvent
         mstrAttendees = astrAttendees
 
-        Text = USIOutlook.Phrases.LookUp(438)
-        lblAccounts.Text = USIOutlook.Phrases.LookUp(441)
-        lblDescription.Text = USIOutlook.Phrases.LookUp(302)
-        lblAppointmentType.Text = USIOutlook.Phrases.LookUp(442)
-        lblNote.Text = USIOutlook.Phrases.LookUp(443)
-        buttonOK.Text = USIOutlook.Phrases.LookUp(182)
-        buttonCancel.Text = USIOutlook.Phrases.LookUp(183)
+        Text = USIOutlook.Phrases.LookUp(Phrase.PostToBratelin)
+        lblAccounts.Text = USIOutlook.Phrases.LookUp(Phrase.SelectAccountToPost)
+        lblDescription.Text = USIOutlook.Phrases.LookUp(Phrase.Description)
+        lblAppointmentType.Text = USIOutlook.Phrases.LookUp(Phrase.AppointmentType)
+        lblNote.Text = USIOutlook.Phrases.LookUp(Phrase.Note)
+        buttonOK.Text = USIOutlook.Phrases.LookUp(Phrase.OK)
+        buttonCancel.Text = USIOutlook.Phrases.LookUp(Phrase.Cancel)
 
         txtDescription.Text = astrSubject
         grdAccounts.DataSource = objAccounts
@@ -62,14 +62,14 @@ Public Class PostMeetingWindow
 
         ' Account, description and type are required, in that order.
         If grdAccounts.SelectedRows.Count = 0 Then
-            intMessage = 444
+            intMessage = Phrase.SelectAccount
         ElseIf txtDescription.Text.Trim = String.Empty Then
-            intMessage = 445
+            intMessage = Phrase.FillDescription
         ElseIf cboAppointmentType.SelectedValue Is Nothing Then
-            intMessage = 446
+            intMessage = Phrase.SelectApptType
         End If
         If intMessage <> 0 Then
-            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(intMessage), USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(intMessage), USIOutlook.Phrases.LookUp(Phrase.BratelinOutlookAddin), MessageBoxIcon.Information)
             Return
         End If
 
@@ -80,9 +80,9 @@ Public Class PostMeetingWindow
             CInt(cboAppointmentType.SelectedValue), mintBusyStatus, mdatStartUTC.ToServerDateTime(TimeZoneInfo.Utc),
             mdatEndUTC.ToServerDateTime(TimeZoneInfo.Utc), txtNote.Text, mblnAllDayEvent, mstrAttendees)
         If strResult.IsNotNullOrWhitespace Then
-            USIOutlook.ShowMessage(strResult, USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+            USIOutlook.ShowMessage(strResult, USIOutlook.Phrases.LookUp(Phrase.BratelinOutlookAddin), MessageBoxIcon.Information)
         Else
-            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(447), USIOutlook.Phrases.LookUp(390), MessageBoxIcon.Information)
+            USIOutlook.ShowMessage(USIOutlook.Phrases.LookUp(Phrase.PostedToBratelin), USIOutlook.Phrases.LookUp(Phrase.BratelinOutlookAddin), MessageBoxIcon.Information)
             OnOkClose()
         End If
     End Sub

@@ -102,7 +102,7 @@ Public Class SendToRecordTests
         Call New OutlookFunctions(Host.App).Open(OutlookFunctions.Action.Jobs, OutlookFunctions.Source.ContextMenu)
 
         Dim objReport As Outlook.MailItem = Host.App.ActiveInspector().CurrentItem
-        Assert.Equal(USIOutlook.Phrases.LookUp(289), objReport.Subject)
+        Assert.Equal(USIOutlook.Phrases.LookUp(Phrase.BratelinOfficeAddinError), objReport.Subject)
         Assert.Contains(GetType(NullReferenceException).FullName, objReport.Body)
         Assert.Equal(Screen.AllScreens.Length, objReport.Attachments.Count)
     End Sub
