@@ -652,7 +652,7 @@ Partial Public NotInheritable Class ThisAddIn
     Try
       Dim lobjBar As CommandBar = GetCommandBar(aenumSelectionType)
       For lintItem As Integer = lobjBar.Controls.Count To 1 Step -1
-        If CStr(lobjBar.Controls(lintItem).Tag).StartsWith("popupUSI") Then lobjBar.Controls(lintItem).Delete()
+        If lobjBar.Controls(lintItem).Tag.StartsWith("popupUSI") Then lobjBar.Controls(lintItem).Delete()
       Next
     Catch ex As Exception
       ErrorHandler.LogException(ex, True)
