@@ -38,7 +38,7 @@ Public Class RunTests
     Private Shared Function Query(astrSQL As String, Optional astrP As String = "") As DataTable
         Return USIOffice.InternalAccess.GetEBMSSpreadsheetData(New EBMSSpreadsheetDataModel With {.strMethodName = "RunGenericInputSqlStatement",
             .objQueryParams = New Dictionary(Of String, String) From {{"strSQL", astrSQL}},
-            .objSQLParameters = New List(Of SQLParameterDataObject) From {New SQLParameterDataObject With {.strParamName = "@p", .intParamDataType = 1, .strParamValue = astrP}}}).tblReturnDataTable
+            .objSQLParameters = New List(Of SQLParameterDataObject) From {New SQLParameterDataObject With {.strParamName = "@p", .intParamDataType = EnumParamTypeClass.ParamTypeEnum.dbTypeText, .strParamValue = astrP}}}).tblReturnDataTable
     End Function
 
     ''' <summary>Runs the job, answering its message boxes (OK or the answer given); returns their texts and the run window's error log.</summary>
