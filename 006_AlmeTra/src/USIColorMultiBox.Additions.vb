@@ -1,4 +1,4 @@
-' The popup USIColorMultiBox's button opens, as USIMultiBox.OpenMultiSelect does; the first commit lacks it here.
+' The popup USIColorMultiBox's button opens, as USIMultiBox.OpenMultiSelect does.
 Partial Public Class USIColorMultiBox
     Private Sub OpenMultiSelect()
         Dim lfrmMulti As New wdMultiBox

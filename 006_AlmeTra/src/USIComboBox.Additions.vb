@@ -1,4 +1,4 @@
-' The loaders USIComboBox's LoadFunctions, LoadAbtractTopics and ReloadUsingLastUsedSQL call, which the first commit lacks.
+' The loaders USIComboBox's LoadFunctions, LoadAbtractTopics and ReloadUsingLastUsedSQL call.
 Partial Public Class USIComboBox
 
     Private Sub LoadFunctionsTable(ByVal astrOrgCode As String, ByVal aintEventID As Integer, ByVal astrSelectedValue As String, ByVal aintSelectedValue As Integer, _

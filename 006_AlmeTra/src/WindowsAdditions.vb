@@ -1,4 +1,4 @@
-' Types the windows use that the first commit does not define, written from their callers.
+' Types the windows use.
 
 ''' <summary>The settings row sent to the server when a window saves its settings (USIExcelBaseForm).</summary>
 Public Class SettingArgs
