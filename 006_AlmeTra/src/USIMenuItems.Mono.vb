@@ -3,8 +3,8 @@
 ' field: there both are one list already.
 Partial Public Class USIMenuItems
     Public Overrides Function Add(ByVal item As MenuItem) As Integer
-        Dim lobjList As Reflection.FieldInfo = GetType(Menu).GetField("menu_items", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        If lobjList IsNot Nothing Then lobjList.SetValue(GetType(Menu.MenuItemCollection).GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Me), Me)
+        Dim lobjMenuItemsField As Reflection.FieldInfo = GetType(Menu).GetField("menu_items", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If lobjMenuItemsField IsNot Nothing Then lobjMenuItemsField.SetValue(GetType(Menu.MenuItemCollection).GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Me), Me)
         Return MyBase.Add(item)
     End Function
 End Class
