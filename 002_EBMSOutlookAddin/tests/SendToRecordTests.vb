@@ -27,7 +27,7 @@ Public Class SendToRecordTests
     <InlineData("Invoice", "01", "", "", "INV 21002")>
     <InlineData("EventSuite", "02", "txbxSuiteDesc", "Suite", "ESD 1")>
     Public Sub TheMailGoesToThePickedRecord(astrAction As String, astrOrg As String, astrField As String, astrValue As String, astrRecord As String)
-        Dim aenumAction As OutlookFunctions.Action = [Enum].Parse(GetType(OutlookFunctions.Action), astrAction)
+        Dim enumAction As OutlookFunctions.Action = [Enum].Parse(GetType(OutlookFunctions.Action), astrAction)
         Dim objMail As Outlook.MailItem = SelectNewMail("Mail for " & astrAction, astrOrg)
         Dim strPicked As String = Nothing
         Dim objError As Exception = Nothing
@@ -43,19 +43,19 @@ Public Class SendToRecordTests
                     End If
                     If astrField <> "" Then
                         w.Controls.Find(astrField, True)(0).Text = astrValue
-                        CType(w.Controls.Find(If(aenumAction = OutlookFunctions.Action.EventSuite, "btnRefresh", "buttonRefresh"), True)(0), Button).PerformClick()
+                        CType(w.Controls.Find(If(enumAction = OutlookFunctions.Action.EventSuite, "btnRefresh", "buttonRefresh"), True)(0), Button).PerformClick()
                     End If
                     Dim grdRecords As DataGridView = FindGrid(w)
                     strPicked = grdRecords.Rows(0).Cells(0).FormattedValue.ToString()
                     grdRecords.Rows(0).Selected = True
-                    CType(w.Controls.Find(If(aenumAction = OutlookFunctions.Action.EventSuite, "btnOK", "buttonOK"), True)(0), Button).PerformClick()
+                    CType(w.Controls.Find(If(enumAction = OutlookFunctions.Action.EventSuite, "btnOK", "buttonOK"), True)(0), Button).PerformClick()
                 Catch ex As Exception
                     objError = ex
                     w.Close()
                 End Try
             End Sub
         OutlookHost.OnDialog(Of BaseSelectionWindow)(Pick)
-        Call New OutlookFunctions(Host.App).Open(aenumAction, OutlookFunctions.Source.ContextMenu)
+        Call New OutlookFunctions(Host.App).Open(enumAction, OutlookFunctions.Source.ContextMenu)
 
         Assert.Null(objError)
         Assert.NotNull(strPicked)
