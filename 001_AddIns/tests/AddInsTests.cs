@@ -78,10 +78,10 @@ namespace AddIns.Tests
             Assert.IsType<WordDictionary>(USIOffice.Phrases);
             AddInManager.Initalize(AddInType.Excel);
             Assert.IsType<ExcelReportingDictionary>(USIOffice.Phrases);
-            Assert.NotEmpty(USIOffice.Phrases.LookUp(1374));
+            Assert.NotEmpty(USIOffice.Phrases.LookUp(ExcelReportingDictionary.MsgSelectDesiredTask));
             AddInManager.Initalize(AddInType.Outlook);
             Assert.IsType<OutlookDictionary>(AddInManager.Phrases);
-            Assert.NotEmpty(AddInManager.Phrases.LookUp(284));
+            Assert.NotEmpty(AddInManager.Phrases.LookUp(OutlookDictionary.PleaseSelectAnOrder));
             AddInManager.Initalize(AddInType.EBMSWord);
             Assert.IsType<WordDictionary>(USIOffice.Phrases);
         }
@@ -156,7 +156,7 @@ namespace AddIns.Tests
                 : "{\"Result\":\"SUCCESS\",\"Document\":{\"Sequence\":5,\"Class\":\"8\",\"Status\":\"CO\",\"OrganizationCode\":\"01\"}}"))
             {
                 var client = server.Client();
-                var events = client.GetEventsDatasetWithStatus("01", 0, " Show ", "", new DateTime(2026, 1, 1), new DateTime(1900, 1, 1), "");
+                var events = client.GetEventsDatasetWithStatus("01", 0, " Show ", "", new DateTime(2026, 1, 1), USIConstants.NullDate, "");
                 var search = server.Calls("SearchObject").Single();
                 Assert.Equal("POST", search.Item1);
                 Assert.Equal("/MicrosoftInergration/api/SearchObject", search.Item2);
