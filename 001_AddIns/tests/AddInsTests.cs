@@ -87,7 +87,7 @@ namespace AddIns.Tests
         }
 
         /// <summary>Shows the closing window, clicks the button with the given text, and hands its answer to HandleDocumentResult.</summary>
-        static void CloseDocument(string button, string checkInReply, FakeServer server, string file)
+        static void CloseDocument(string button, FakeServer server, string file)
         {
             AddInManager.LocalService = server.Client();
             USIOffice.Reset();
@@ -124,25 +124,25 @@ namespace AddIns.Tests
             var phrases = new WordDictionary();
             using (var server = new FakeServer(DocumentServer("SUCCESS")))
             {
-                CloseDocument(phrases.LookUp(SharedPhrase.SaveAndCheckin), "SUCCESS", server, file);
+                CloseDocument(phrases.LookUp(SharedPhrase.SaveAndCheckin), server, file);
                 var checkIn = JArray.Parse(server.Calls("CheckInDocument").Single().Item3);
                 Assert.Equal("12", ((string)checkIn[0]).Decrypt("DocumentAPI"));
                 Assert.Equal("AQID", ((string)checkIn[2]).Decrypt("DocumentAPI"));
                 Assert.Empty(server.Calls("CheckOutDocument"));
                 Assert.Contains(file, USIOffice.DeleteFiles);
 
-                CloseDocument(phrases.LookUp(SharedPhrase.BtnSaveToBratelin), "SUCCESS", server, file);
+                CloseDocument(phrases.LookUp(SharedPhrase.BtnSaveToBratelin), server, file);
                 Assert.Equal(2, server.Calls("CheckInDocument").Count);
                 Assert.Single(server.Calls("CheckOutDocument"));
                 Assert.Empty(USIOffice.DeleteFiles);
 
-                CloseDocument(phrases.LookUp(SharedPhrase.BtnDiscardChanges), "SUCCESS", server, file);
+                CloseDocument(phrases.LookUp(SharedPhrase.BtnDiscardChanges), server, file);
                 Assert.Single(server.Calls("UndoCheckOut"));
                 Assert.Contains(file, USIOffice.DeleteFiles);
             }
             using (var server = new FakeServer(DocumentServer("Locked by the administrator")))
             {
-                CloseDocument(phrases.LookUp(SharedPhrase.SaveAndCheckin), "", server, file);
+                CloseDocument(phrases.LookUp(SharedPhrase.SaveAndCheckin), server, file);
                 Assert.Single(server.Calls("CheckInDocument"));
                 Assert.Empty(USIOffice.DeleteFiles);
             }
