@@ -96,8 +96,8 @@ namespace EbmsServer
                 var value = c["Value"];
                 if (op.Equals("in", StringComparison.OrdinalIgnoreCase))
                 {
-                    var items = value is JArray ? value.Select(v => (object)v.ToString()).ToList()
-                        : value.ToString().Split(',', ';', ' ').Select(v => (object)v.Trim()).Where(v => (string)v != "").ToList();
+                    var items = value is JArray ? value.Select(v => v.ToString()).ToList()
+                        : value.ToString().Split(',', ';', ' ').Select(v => v.Trim()).Where(v => v != "").ToList();
                     where.Add(column + " IN (" + string.Join(",", items.Select((v, i) => "@p" + (args.Count + i)).DefaultIfEmpty("NULL")) + ")");
                     args.AddRange(items);
                 }

@@ -385,7 +385,7 @@ namespace EbmsServer
                     if (table != "GL100") row[table + "_LINE"] = ++line;
                     var names = row.Properties().Select(p => p.Name).Where(n => columns.Contains(n)).ToList();
                     Exec("INSERT INTO " + table + " (" + string.Join(",", names) + ") VALUES (" + string.Join(",", names.Select((n, i) => "@p" + i)) + ")",
-                        names.Select(n => (object)SqlText(row[n])).ToArray());
+                        names.Select(n => SqlText(row[n])).ToArray());
                 }
             }
             foreach (var l in lines)

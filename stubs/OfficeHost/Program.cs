@@ -263,7 +263,7 @@ static class Program
     static object FindControl(Form f, string name)
     {
         var all = All(f).ToList();
-        return (object)all.FirstOrDefault(c => Eq(c.Name, name)) ?? (object)all.FirstOrDefault(c => (c is ButtonBase || c is Label) && Eq(c.Text, name))
+        return all.FirstOrDefault(c => Eq(c.Name, name)) ?? all.FirstOrDefault(c => (c is ButtonBase || c is Label) && Eq(c.Text, name))
             ?? all.OfType<ToolStrip>().Concat(all.Select(c => c.ContextMenuStrip)).Where(t => t != null).SelectMany(t => Items(t.Items)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
             ?? new Menu[] { f.Menu }.Concat(all.Select(c => c.ContextMenu)).Where(m => m != null).SelectMany(m => MenuItems(m.MenuItems)).FirstOrDefault(i => Eq(i.Name, name) || Eq(i.Text, name))
             ?? (object)ByType(all, name) ?? throw new ArgumentException($"no control {name} on {f.Name}");
