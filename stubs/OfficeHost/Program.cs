@@ -192,9 +192,9 @@ static class Program
         if (ribbonXml.TryGetValue(id, out var doc)) return doc;
         var xml = ((IRibbonExtensibility)ribbon).GetCustomUI(id);
         ribbonXml[id] = doc = string.IsNullOrWhiteSpace(xml) ? null : XDocument.Parse(xml);
-        var ui = new HostRibbonUI();
-        if (ribbon is RibbonManager rm) rm.RaiseLoad(ui);
-        else if (doc?.Root.Attribute("onLoad") is XAttribute load) Callback((string)load, ui);
+        var ribbonUI = new HostRibbonUI();
+        if (ribbon is RibbonManager rm) rm.RaiseLoad(ribbonUI);
+        else if (doc?.Root.Attribute("onLoad") is XAttribute load) Callback((string)load, ribbonUI);
         return doc;
     }
     static object Callback(string name, params object[] args)
