@@ -87,16 +87,16 @@ namespace Microsoft.Office.Interop.Excel
         internal readonly RangeKind Kind;
         internal RangeObject(Worksheet ws, int r1, int c1, int r2, int c2, RangeKind kind = RangeKind.Cells) : this(ws, new List<Area> { new Area(r1, c1, r2, c2) }, kind) { }
         internal RangeObject(Worksheet ws, List<Area> areas, RangeKind kind = RangeKind.Cells) { Sheet = ws; Areas_ = areas; Kind = kind; }
-        Area A => Areas_[0];
-        public int Row => A.R1;
-        public int Column => A.C1;
-        internal int LastRow => A.R2;
-        internal int LastColumn => A.C2;
+        Area FirstArea => Areas_[0];
+        public int Row => FirstArea.R1;
+        public int Column => FirstArea.C1;
+        internal int LastRow => FirstArea.R2;
+        internal int LastColumn => FirstArea.C2;
         public Worksheet Worksheet => Sheet;
         public object Parent => Sheet;
         public Application Application => Sheet.Wb.App;
         public int Count => (int)Math.Min(int.MaxValue, CountLarge);
-        public long CountLarge => Kind == RangeKind.Rows ? A.R2 - A.R1 + 1 : Kind == RangeKind.Columns ? A.C2 - A.C1 + 1 : Areas_.Sum(a => a.Size);
+        public long CountLarge => Kind == RangeKind.Rows ? FirstArea.R2 - FirstArea.R1 + 1 : Kind == RangeKind.Columns ? FirstArea.C2 - FirstArea.C1 + 1 : Areas_.Sum(a => a.Size);
         public Range Rows => new RangeObject(Sheet, Areas_, RangeKind.Rows);
         public Range Columns => new RangeObject(Sheet, Areas_, RangeKind.Columns);
         public Range Cells => new RangeObject(Sheet, Areas_, RangeKind.Cells);
@@ -112,11 +112,11 @@ namespace Microsoft.Office.Interop.Excel
             {
                 if (RowIndex is string addr) return Sheet.Range(addr);
                 int i = Convert.ToInt32(RowIndex);
-                if (ColumnIndex != null && ColumnIndex != Type.Missing) { int c = ColumnIndex is string cs ? Excel.Address.ColumnNumber(cs) : Convert.ToInt32(ColumnIndex); return Cell(A.R1 + i - 1, A.C1 + c - 1); }
-                if (Kind == RangeKind.Rows) return new RangeObject(Sheet, A.R1 + i - 1, A.C1, A.R1 + i - 1, A.C2);
-                if (Kind == RangeKind.Columns) return new RangeObject(Sheet, A.R1, A.C1 + i - 1, A.R2, A.C1 + i - 1);
-                int w = A.C2 - A.C1 + 1;
-                return Cell(A.R1 + (i - 1) / w, A.C1 + (i - 1) % w);
+                if (ColumnIndex != null && ColumnIndex != Type.Missing) { int c = ColumnIndex is string cs ? Excel.Address.ColumnNumber(cs) : Convert.ToInt32(ColumnIndex); return Cell(FirstArea.R1 + i - 1, FirstArea.C1 + c - 1); }
+                if (Kind == RangeKind.Rows) return new RangeObject(Sheet, FirstArea.R1 + i - 1, FirstArea.C1, FirstArea.R1 + i - 1, FirstArea.C2);
+                if (Kind == RangeKind.Columns) return new RangeObject(Sheet, FirstArea.R1, FirstArea.C1 + i - 1, FirstArea.R2, FirstArea.C1 + i - 1);
+                int w = FirstArea.C2 - FirstArea.C1 + 1;
+                return Cell(FirstArea.R1 + (i - 1) / w, FirstArea.C1 + (i - 1) % w);
             }
             set { ((Range)this[RowIndex, ColumnIndex]).Value = value is Range r ? r.Value : value; }
         }
@@ -126,9 +126,9 @@ namespace Microsoft.Office.Interop.Excel
         {
             get
             {
-                if (A.Size == 1) return Sheet.Get(A.R1, A.C1);
-                var arr = Array.CreateInstance(typeof(object), new[] { A.R2 - A.R1 + 1, A.C2 - A.C1 + 1 }, new[] { 1, 1 });
-                for (int r = A.R1; r <= A.R2; r++) for (int c = A.C1; c <= A.C2; c++) arr.SetValue(Sheet.Get(r, c), r - A.R1 + 1, c - A.C1 + 1);
+                if (FirstArea.Size == 1) return Sheet.Get(FirstArea.R1, FirstArea.C1);
+                var arr = Array.CreateInstance(typeof(object), new[] { FirstArea.R2 - FirstArea.R1 + 1, FirstArea.C2 - FirstArea.C1 + 1 }, new[] { 1, 1 });
+                for (int r = FirstArea.R1; r <= FirstArea.R2; r++) for (int c = FirstArea.C1; c <= FirstArea.C2; c++) arr.SetValue(Sheet.Get(r, c), r - FirstArea.R1 + 1, c - FirstArea.C1 + 1);
                 return arr;
             }
             set { SetValue(value); Application.RaiseChange(Sheet, this); }
@@ -138,10 +138,10 @@ namespace Microsoft.Office.Interop.Excel
             if (value is Array arr && arr.Rank == 2)
             {
                 int lb0 = arr.GetLowerBound(0), lb1 = arr.GetLowerBound(1);
-                for (int i = 0; i < arr.GetLength(0); i++) for (int j = 0; j < arr.GetLength(1); j++) Sheet.Set(A.R1 + i, A.C1 + j, arr.GetValue(i + lb0, j + lb1));
+                for (int i = 0; i < arr.GetLength(0); i++) for (int j = 0; j < arr.GetLength(1); j++) Sheet.Set(FirstArea.R1 + i, FirstArea.C1 + j, arr.GetValue(i + lb0, j + lb1));
                 return;
             }
-            if (value is Array row && row.Rank == 1) { for (int j = 0; j < row.Length; j++) Sheet.Set(A.R1, A.C1 + j, row.GetValue(j + row.GetLowerBound(0))); return; }
+            if (value is Array row && row.Rank == 1) { for (int j = 0; j < row.Length; j++) Sheet.Set(FirstArea.R1, FirstArea.C1 + j, row.GetValue(j + row.GetLowerBound(0))); return; }
             foreach (var a in Areas_)
             {
                 if (value == null || (value is string s && s.Length == 0) || a.Size > 100000)
@@ -156,7 +156,7 @@ namespace Microsoft.Office.Interop.Excel
         public object Value2 { get => Value; set => Value = value; }
         public object Formula { get => Value; set => Value = value; }
         public object FormulaR1C1 { get => Value; set => Value = value; }
-        public object Text => A.Size == 1 ? Convert.ToString(Value) : null;
+        public object Text => FirstArea.Size == 1 ? Convert.ToString(Value) : null;
         public object NumberFormat { get; set; } = "General";
         public Font Font { get; } = new Font();
         public Interior Interior { get; } = new Interior();
@@ -182,12 +182,12 @@ namespace Microsoft.Office.Interop.Excel
         public string AddressLocal(object RowAbsolute = null, object ColumnAbsolute = null, XlReferenceStyle ReferenceStyle = XlReferenceStyle.xlA1, object External = null, object RelativeTo = null)
             => Address(RowAbsolute, ColumnAbsolute, ReferenceStyle, External, RelativeTo);
         /// <summary>A cell address relative to this range ("A1" is its top-left cell).</summary>
-        public Range Range(object Cell1, object Cell2 = null) { var r = (RangeObject)Sheet.Range(Cell1, Cell2); return r.Offset(A.R1 - 1, A.C1 - 1); }
+        public Range Range(object Cell1, object Cell2 = null) { var r = (RangeObject)Sheet.Range(Cell1, Cell2); return r.Offset(FirstArea.R1 - 1, FirstArea.C1 - 1); }
         /// <summary>Fills the destination by repeating this range's values.</summary>
         public object AutoFill(Range Destination, XlAutoFillType Type = XlAutoFillType.xlFillDefault)
         {
-            var d = (RangeObject)Destination; int h = A.R2 - A.R1 + 1, w = A.C2 - A.C1 + 1;
-            for (int r = d.Row; r <= d.LastRow; r++) for (int c = d.Column; c <= d.LastColumn; c++) d.Sheet.Set(r, c, Sheet.Get(A.R1 + (r - d.Row) % h, A.C1 + (c - d.Column) % w));
+            var d = (RangeObject)Destination; int h = FirstArea.R2 - FirstArea.R1 + 1, w = FirstArea.C2 - FirstArea.C1 + 1;
+            for (int r = d.Row; r <= d.LastRow; r++) for (int c = d.Column; c <= d.LastColumn; c++) d.Sheet.Set(r, c, Sheet.Get(FirstArea.R1 + (r - d.Row) % h, FirstArea.C1 + (c - d.Column) % w));
             return true;
         }
         internal string SheetAddress() => Excel.Address.Quote(Sheet.Name) + "!" + Address();
@@ -224,9 +224,9 @@ namespace Microsoft.Office.Interop.Excel
         internal void CopyTo(RangeObject d)
         {
             var vals = Sheet.Data.Where(k => Areas_[0].Contains(k.Key.Item1, k.Key.Item2)).ToList();
-            var to = new Area(d.Row, d.Column, d.Row + A.R2 - A.R1, d.Column + A.C2 - A.C1);
+            var to = new Area(d.Row, d.Column, d.Row + FirstArea.R2 - FirstArea.R1, d.Column + FirstArea.C2 - FirstArea.C1);
             foreach (var k in d.Sheet.Data.Keys.Where(k => to.Contains(k.Item1, k.Item2)).ToList()) d.Sheet.Data.Remove(k);
-            foreach (var k in vals) d.Sheet.Set(d.Row + k.Key.Item1 - A.R1, d.Column + k.Key.Item2 - A.C1, k.Value);
+            foreach (var k in vals) d.Sheet.Set(d.Row + k.Key.Item1 - FirstArea.R1, d.Column + k.Key.Item2 - FirstArea.C1, k.Value);
         }
         public object PasteSpecial(object Paste = null, object Operation = null, object SkipBlanks = null, object Transpose = null) { Application.Clipboard?.CopyTo(this); return true; }
         public object ClearContents() { SetValue(null); return true; }
@@ -235,14 +235,14 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>Deletes whole rows or columns, moving the cells below / right of them.</summary>
         public object Delete(object Shift = null)
         {
-            bool rows = A.C1 == 1 && A.C2 == Worksheet.MaxColumns || (Shift != null && Convert.ToInt32(Shift) == (int)XlDeleteShiftDirection.xlShiftUp);
-            Move(rows, rows ? A.R1 : A.C1, -((rows ? A.R2 - A.R1 : A.C2 - A.C1) + 1));
+            bool rows = FirstArea.C1 == 1 && FirstArea.C2 == Worksheet.MaxColumns || (Shift != null && Convert.ToInt32(Shift) == (int)XlDeleteShiftDirection.xlShiftUp);
+            Move(rows, rows ? FirstArea.R1 : FirstArea.C1, -((rows ? FirstArea.R2 - FirstArea.R1 : FirstArea.C2 - FirstArea.C1) + 1));
             return true;
         }
         public object Insert(object Shift = null, object CopyOrigin = null)
         {
-            bool rows = A.C1 == 1 && A.C2 == Worksheet.MaxColumns || (Shift != null && Convert.ToInt32(Shift) == (int)XlInsertShiftDirection.xlShiftDown);
-            Move(rows, rows ? A.R1 : A.C1, (rows ? A.R2 - A.R1 : A.C2 - A.C1) + 1);
+            bool rows = FirstArea.C1 == 1 && FirstArea.C2 == Worksheet.MaxColumns || (Shift != null && Convert.ToInt32(Shift) == (int)XlInsertShiftDirection.xlShiftDown);
+            Move(rows, rows ? FirstArea.R1 : FirstArea.C1, (rows ? FirstArea.R2 - FirstArea.R1 : FirstArea.C2 - FirstArea.C1) + 1);
             return true;
         }
         void Move(bool rows, int from, int by)
@@ -263,12 +263,12 @@ namespace Microsoft.Office.Interop.Excel
             return new RangeObject(Sheet, Areas_.Select(a => new Area(a.R1 + r, a.C1 + c, a.R2 + r, a.C2 + c)).ToList(), Kind);
         }
         public Range Resize(object RowSize = null, object ColumnSize = null)
-            => new RangeObject(Sheet, A.R1, A.C1, RowSize == null ? A.R2 : A.R1 + Convert.ToInt32(RowSize) - 1, ColumnSize == null ? A.C2 : A.C1 + Convert.ToInt32(ColumnSize) - 1);
+            => new RangeObject(Sheet, FirstArea.R1, FirstArea.C1, RowSize == null ? FirstArea.R2 : FirstArea.R1 + Convert.ToInt32(RowSize) - 1, ColumnSize == null ? FirstArea.C2 : FirstArea.C1 + Convert.ToInt32(ColumnSize) - 1);
         /// <summary>Ctrl+arrow: the last filled cell before a gap, as Excel moves.</summary>
         public Range End(XlDirection Direction)
         {
             int dr = Direction == XlDirection.xlDown ? 1 : Direction == XlDirection.xlUp ? -1 : 0, dc = Direction == XlDirection.xlToRight ? 1 : Direction == XlDirection.xlToLeft ? -1 : 0;
-            int r = A.R1, c = A.C1;
+            int r = FirstArea.R1, c = FirstArea.C1;
             bool filled(int rr, int cc) => Sheet.Data.ContainsKey((rr, cc));
             bool inside(int rr, int cc) => rr >= 1 && cc >= 1 && rr <= Worksheet.MaxRows && cc <= Worksheet.MaxColumns;
             if (filled(r, c) && inside(r + dr, c + dc) && filled(r + dr, c + dc)) { while (inside(r + dr, c + dc) && filled(r + dr, c + dc)) { r += dr; c += dc; } }
@@ -284,16 +284,16 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>First cell (row by row) whose text equals (xlWhole) or contains What; Nothing where none.</summary>
         public Range Find(object What, object After = null, object LookIn = null, object LookAt = null, object SearchOrder = null, XlSearchDirection SearchDirection = XlSearchDirection.xlNext, object MatchCase = null, object MatchByte = null, object SearchFormat = null)
         {
-            var w = Convert.ToString(What); bool whole = LookAt != null && Convert.ToInt32(LookAt) == (int)XlLookAt.xlWhole;
+            var sought = Convert.ToString(What); bool whole = LookAt != null && Convert.ToInt32(LookAt) == (int)XlLookAt.xlWhole;
             var cmp = MatchCase is bool mc && mc ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
             var hits = Sheet.Data.Where(k => Areas_.Any(a => a.Contains(k.Key.Item1, k.Key.Item2)))
-                .Where(k => { var t = Convert.ToString(k.Value); return whole ? string.Equals(t, w, cmp) : t.IndexOf(w, cmp) >= 0; })
+                .Where(k => { var t = Convert.ToString(k.Value); return whole ? string.Equals(t, sought, cmp) : t.IndexOf(sought, cmp) >= 0; })
                 .Select(k => k.Key).OrderBy(k => k.Item1).ThenBy(k => k.Item2).ToList();
             if (hits.Count == 0) return null;
             var after = After as RangeObject;
-            var h = after == null ? hits[0] : hits.FirstOrDefault(k => k.Item1 > after.Row || (k.Item1 == after.Row && k.Item2 > after.Column));
-            if (h == default) h = hits[0];
-            return new RangeObject(Sheet, h.Item1, h.Item2, h.Item1, h.Item2);
+            var hit = after == null ? hits[0] : hits.FirstOrDefault(k => k.Item1 > after.Row || (k.Item1 == after.Row && k.Item2 > after.Column));
+            if (hit == default) hit = hits[0];
+            return new RangeObject(Sheet, hit.Item1, hit.Item2, hit.Item1, hit.Item2);
         }
 
         internal RangeObject Intersect(RangeObject o)
@@ -302,8 +302,8 @@ namespace Microsoft.Office.Interop.Excel
             var res = new List<Area>();
             foreach (var a in Areas_) foreach (var b in o.Areas_)
             {
-                var x = new Area(Math.Max(a.R1, b.R1), Math.Max(a.C1, b.C1), Math.Min(a.R2, b.R2), Math.Min(a.C2, b.C2));
-                if (x.R1 <= x.R2 && x.C1 <= x.C2) res.Add(x);
+                var overlap = new Area(Math.Max(a.R1, b.R1), Math.Max(a.C1, b.C1), Math.Min(a.R2, b.R2), Math.Min(a.C2, b.C2));
+                if (overlap.R1 <= overlap.R2 && overlap.C1 <= overlap.C2) res.Add(overlap);
             }
             return res.Count == 0 ? null : new RangeObject(Sheet, res);
         }
@@ -358,8 +358,8 @@ namespace Microsoft.Office.Interop.Excel
             if (c1 == "" && c2 == "" && r1 != "" && r2 != "") return new Area(int.Parse(r1), 1, int.Parse(r2), Worksheet.MaxColumns);
             if (r1 == "" && r2 == "" && c1 != "" && c2 != "") return new Area(1, ColumnNumber(c1), Worksheet.MaxRows, ColumnNumber(c2));
             if (c1 == "" || r1 == "" || c2 == "" || r2 == "") return null;
-            int a = int.Parse(r1), b = int.Parse(r2), x = ColumnNumber(c1), y = ColumnNumber(c2);
-            return new Area(Math.Min(a, b), Math.Min(x, y), Math.Max(a, b), Math.Max(x, y));
+            int row1 = int.Parse(r1), row2 = int.Parse(r2), column1 = ColumnNumber(c1), column2 = ColumnNumber(c2);
+            return new Area(Math.Min(row1, row2), Math.Min(column1, column2), Math.Max(row1, row2), Math.Max(column1, column2));
         }
         static (Worksheet, string) SplitSheet(Workbook wb, Worksheet dflt, string s)
         {

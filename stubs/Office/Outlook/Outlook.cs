@@ -320,7 +320,7 @@ namespace Microsoft.Office.Interop.Outlook
 
     public partial class AppointmentItem : ItemBase
     {
-        internal AppointmentItem(Application app) : base(app) { var now = DateTime.Today.AddHours(DateTime.Now.Hour + 1); start = now; end = now.AddMinutes(30); }
+        internal AppointmentItem(Application app) : base(app) { var nextHour = DateTime.Today.AddHours(DateTime.Now.Hour + 1); start = nextHour; end = nextHour.AddMinutes(30); }
         public override OlObjectClass Class => OlObjectClass.olAppointment;
         public override string MessageClass => "IPM.Appointment";
         DateTime start, end;
