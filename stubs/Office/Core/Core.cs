@@ -80,7 +80,7 @@ namespace Microsoft.Office.Core
         public CommandBarControl Add(object Type = null, object Id = null, object Parameter = null, object Before = null, object Temporary = null)
         {
             var t = Type == null || Type == System.Type.Missing ? MsoControlType.msoControlButton : (MsoControlType)Convert.ToInt32(Type);
-            CommandBarControl c = t == MsoControlType.msoControlPopup ? new CommandBarPopup() : (CommandBarControl)new CommandBarButton();
+            CommandBarControl c = t == MsoControlType.msoControlPopup ? new CommandBarPopup() : new CommandBarButton();
             c.Type = t; c.Parent = this;
             c.Temporary = Temporary is bool b && b;
             c.Parameter = Parameter is string p ? p : "";

@@ -182,7 +182,7 @@ namespace Microsoft.Office.Interop.Excel
         public string AddressLocal(object RowAbsolute = null, object ColumnAbsolute = null, XlReferenceStyle ReferenceStyle = XlReferenceStyle.xlA1, object External = null, object RelativeTo = null)
             => Address(RowAbsolute, ColumnAbsolute, ReferenceStyle, External, RelativeTo);
         /// <summary>A cell address relative to this range ("A1" is its top-left cell).</summary>
-        public Range Range(object Cell1, object Cell2 = null) { var r = (RangeObject)Sheet.Range(Cell1, Cell2); return r.Offset(FirstArea.R1 - 1, FirstArea.C1 - 1); }
+        public Range Range(object Cell1, object Cell2 = null) { return Sheet.Range(Cell1, Cell2).Offset(FirstArea.R1 - 1, FirstArea.C1 - 1); }
         /// <summary>Fills the destination by repeating this range's values.</summary>
         public object AutoFill(Range Destination, XlAutoFillType Type = XlAutoFillType.xlFillDefault)
         {
@@ -197,7 +197,6 @@ namespace Microsoft.Office.Interop.Excel
         {
             get
             {
-                var mine = SheetAddress();
                 foreach (Name n in Sheet.Wb.Names)
                 {
                     var r = Excel.Address.Resolve(Sheet.Wb, n.RefersTo);

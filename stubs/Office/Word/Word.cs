@@ -285,7 +285,7 @@ namespace Microsoft.Office.Interop.Word
         public int End { get => end; set { SetRange(Math.Min(start, value), value); } }
         public Range Range => new Range(doc, start, end);
         public Document Document => doc;
-        public string Text { get => Range.Text; set { var r = Range; r.Text = value; end = start + (value ?? "").Length; } }
+        public string Text { get => Range.Text; set { Range.Text = value; end = start + (value ?? "").Length; } }
         public WdSelectionType Type => start == end ? WdSelectionType.wdSelectionIP : WdSelectionType.wdSelectionNormal;
         public void Collapse(object Direction = null) { if (Direction != null && Convert.ToInt32(Direction) == (int)WdCollapseDirection.wdCollapseEnd) start = end; else end = start; }
         /// <summary>Typing: replaces the selection (Options.ReplaceSelection) and leaves the caret after the text.</summary>
