@@ -341,7 +341,7 @@ namespace Microsoft.Office.Interop.Outlook
         public string Location { get => location; set { location = value; Changed("Location"); } }
         public string Organizer { get; set; } = "Office User";
         public string GlobalAppointmentID { get; } = Guid.NewGuid().ToString("N").ToUpper();
-        public string RequiredAttendees { get => string.Join("; ", Recipients.List.Where(r => r.Type == (int)OlMeetingRecipientType.olRequired).Select(r => r.Name)); set { foreach (var s in (value ?? "").Split(';').Select(x => x.Trim()).Where(x => x != "")) Recipients.Add(s).Type = 1; Changed("RequiredAttendees"); } }
+        public string RequiredAttendees { get => string.Join("; ", Recipients.List.Where(r => r.Type == (int)OlMeetingRecipientType.olRequired).Select(r => r.Name)); set { foreach (var s in (value ?? "").Split(';').Select(x => x.Trim()).Where(x => x != "")) Recipients.Add(s).Type = (int)OlMeetingRecipientType.olRequired; Changed("RequiredAttendees"); } }
         public string OptionalAttendees { get; set; } = "";
         public bool IsRecurring => false;
         /// <summary>A meeting's Send puts the request in Sent Items; the appointment stays in the calendar.</summary>
