@@ -70,7 +70,7 @@ Public Class MeetingWrapper
 	''' </summary>
 	Public ReadOnly Property SaveEventFlag As Boolean
 		Get
-			Dim lobjOriginalValues As OriginalValues = Nothing
+			Dim lobjOriginalValues As OriginalValues = Me.OriginalValues
 
 			If Globals.ThisAddIn.OriginalMeetingValues.ContainsKey(Me.AppointmentItem) Then
 				lobjOriginalValues = Globals.ThisAddIn.OriginalMeetingValues(Me.AppointmentItem)
@@ -194,6 +194,7 @@ Public Class MeetingWrapper
 				If Me._AppointmentItem IsNot Nothing AndAlso Globals.ThisAddIn.OriginalMeetingValues.ContainsKey(Me._AppointmentItem) Then
 					Globals.ThisAddIn.OriginalMeetingValues.Remove(Me._AppointmentItem)
 				End If
+				Me.AppointmentItem = Nothing
 
 			End If
 		End If
