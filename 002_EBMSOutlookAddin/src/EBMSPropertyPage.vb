@@ -144,8 +144,9 @@ Public Class EBMSPropertyPage
         '==========================================================================
         'Load and display the dialog to collect copy to criteria
         '==========================================================================
-        Dim fmCopyToWindow As New CopyToWindow()
-        fmCopyToWindow.ShowDialog()
+        Using fmCopyToWindow As New CopyToWindow()
+            fmCopyToWindow.ShowDialog()
+        End Using
 
     End Sub
 
@@ -168,13 +169,18 @@ Public Class EBMSPropertyPage
     End Sub
 
     Private Sub buttonOrganization_Click(sender As Object, e As EventArgs) Handles buttonOrganization.Click
-        Dim fmOrganizationWindow As New OrganizationWindow()
-        If fmOrganizationWindow.AllowOpen() AndAlso fmOrganizationWindow.ShowDialog = DialogResult.OK Then
-            ' Runs only when AllowOpen passes and the dialog returns OK. The org is reset with the
-            ' code now in settings, then every section is refreshed.
-            AddIns.AddInManager.ResetOrg(ObvaNix.Settings.OrgCode)
-            OnSuccessfulConnection()
+        If Dirty Then
+            ShowPendingChangesMessage()
+            Return
         End If
+        Using fmOrganizationWindow As New OrganizationWindow()
+            If fmOrganizationWindow.AllowOpen() AndAlso fmOrganizationWindow.ShowDialog = DialogResult.OK Then
+                ' Runs only when AllowOpen passes and the dialog returns OK. The org is reset with the
+                ' code now in settings, then every section is refreshed.
+                AddIns.AddInManager.ResetOrg(ObvaNix.Settings.OrgCode)
+                OnSuccessfulConnection()
+            End If
+        End Using
     End Sub
     ''' <summary>
     ''' Sets IsLoading while filling the check boxes from settings, so Control_TextChanged does not
@@ -238,8 +244,9 @@ Public Class EBMSPropertyPage
     End Sub
 
     Private Sub buttonBookingsOptions_Click(sender As Object, e As EventArgs) Handles buttonBookingsOptions.Click
-        Dim objBookings As New SelectedSpacesWindow
-        objBookings.ShowDialog()
+        Using objBookings As New SelectedSpacesWindow
+            objBookings.ShowDialog()
+        End Using
     End Sub
 
     Private Sub btnResetSettings_Click(sender As Object, e As EventArgs) Handles btnResetSettings.Click
