@@ -190,7 +190,7 @@ Partial Public Class InspectorWrapper
             Case "MeetingStatus"
                 ' Both panes must exist before their visibility can follow the new status.
                 If mobjFinderTaskPane.IsConstructed AndAlso mobjSpaceTaskPane.IsConstructed Then
-                    Dim Wrapper As InspectorWrapper = Globals.ThisAddIn.InspectorWrappers(Globals.ThisAddIn.Application.ActiveInspector)
+                    Dim Wrapper As InspectorWrapper = Me
 
                     mobjFinderTaskPane.Visible = FinderControl.IsVisible(Wrapper)
                     mobjSpaceTaskPane.Visible = SpaceControl.IsVisible(Wrapper)
