@@ -85,9 +85,9 @@ Public Class OrganizationWindow
         Try
             Me.UseWaitCursor = True
 
-            ' Settings are written only when the choice differs from the current organization
-            ' code.
-            If Not (strSelectedValue = AddInManager.OrgCode) Then
+            ' Settings are written only when a choice is made and it differs from the current
+            ' organization code.
+            If strSelectedValue.IsNotNullOrWhitespace AndAlso Not (strSelectedValue = AddInManager.OrgCode) Then
                 GARSAZAOutlook.Settings.ChangOrgCode(strSelectedValue)
                 GARSAZAOutlook.Settings.Save()
             End If
