@@ -123,6 +123,8 @@ Public Class OrganizeDocumentsWindow
         Dim dtSubHeading As DataTable = Nothing
         Dim dtRow As DataRow
 
+        cboSubHeading.DataSource = Nothing
+
         If USIOutlook.IsConnectionValidated = False Then Exit Sub
         ' Also skips the blank placeholder entry, whose sequence is -1.
         If aintHeadingSeq <= 0 Then Exit Sub
