@@ -728,14 +728,14 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
             Dim strOrgCode As String = String.Empty
             Dim strSpace As String = String.Empty
             Dim objInspectorWrapper As InspectorWrapper = Nothing
-            Dim meeting As MeetingWrapper
+            Dim meeting As MeetingWrapper = Nothing
             Dim objSendingToEbms As SendingToEbms = Nothing
-            ' The wrapper is looked up by the active Inspector, so this relies on the appointment
-            ' being saved from its open window.
-            objInspectorWrapper = Globals.ThisAddIn.InspectorWrappers(Globals.ThisAddIn.Application.ActiveInspector)
-
-            meeting = objInspectorWrapper.Meeting
+            ' The wrapper is the one holding this appointment, whichever window is active. With
+            ' none, the appointment is wrapped here, and that wrapper is disposed at the end.
             Try
+                objInspectorWrapper = Globals.ThisAddIn.InspectorWrappers.Values.FirstOrDefault(Function(w) w.Meeting IsNot Nothing AndAlso w.Meeting.AppointmentItem Is aobjAppointment)
+
+                meeting = If(objInspectorWrapper IsNot Nothing, objInspectorWrapper.Meeting, New MeetingWrapper(aobjAppointment))
                 ' Nothing is sent unless saving to the event is flagged and the item is a meeting
                 ' or is already linked to an event. An unlinked meeting sends EventID 0.
                 If meeting.SaveEventFlag Then
@@ -806,6 +806,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
                 OutlookErrorHandler.HandleException(ex)
             Finally
                 System.Windows.Forms.Cursor.Current = Cursors.Default
+                If objInspectorWrapper Is Nothing AndAlso meeting IsNot Nothing Then meeting.Dispose()
             End Try
         End If
     End Sub
@@ -881,7 +882,7 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
         Dim intCount As Integer
         Dim strTempFolder As String = Path.GetFullPath(Path.GetTempPath)
 
-        ' Each attachment is handled on its own, and any exception is swallowed. One unreadable
+        ' Each attachment is handled on its own, and any exception is reported. One unreadable
         ' attachment drops out without stopping the email or the other attachments.
         For Each attachment As Outlook.Attachment In aobjEmailItem.AttachmentItems
             Try
@@ -897,12 +898,15 @@ Imports Bratelin.Business.ReportsAndCommunication.MicrosoftIntergrations
                 If Not strTemporaryFile.StartsWith(strTempFolder, StringComparison.OrdinalIgnoreCase) OrElse
                    strTemporaryFile.Length <= strTempFolder.Length Then Continue For
                 attachment.SaveAsFile(strTemporaryFile)
-                lstAttachments.Add(New AttachmentData(intCount, attachment.FileName, GetByteArray(strTemporaryFile)))
-                ' The temporary copy is only needed to get the bytes, so it is removed straight
-                ' away. If reading fails, the exception skips this delete.
-                File.Delete(strTemporaryFile)
+                Try
+                    lstAttachments.Add(New AttachmentData(intCount, attachment.FileName, GetByteArray(strTemporaryFile)))
+                Finally
+                    ' The temporary copy is only needed to get the bytes, so it is removed straight
+                    ' away, even if reading fails.
+                    File.Delete(strTemporaryFile)
+                End Try
             Catch ex As Exception
-
+                OutlookErrorHandler.HandleException(ex)
             End Try
         Next
         result.Subject = astrDocumentSubject
