@@ -218,7 +218,7 @@ Public Class OutlookSettings
   ''' <summary>
   ''' Returns the stored text for a setting, creating the property if it is missing. A blank value
   ''' is replaced by GetDefaultSetting and ablnDefaultSetting is set to True. If a step throws,
-  ''' the error is logged and Nothing may be returned.
+  ''' the error is logged and, when no value was read, the default is returned.
   ''' </summary>
   Friend Function GetSetting(
       astrPropertyName As String,
@@ -261,6 +261,9 @@ Public Class OutlookSettings
 
     Catch ex As Exception
       OutlookErrorHandler.LogException(ex)
+      If osObjectValue Is Nothing Then
+        osObjectValue = Me.GetDefaultSetting(astrPropertyName)
+      End If
     End Try
 
     ' A property created on this call gets its default written and saved right away, so later
@@ -305,8 +308,8 @@ Public Class OutlookSettings
           objDefaultObject = False
         Case SettingKeys.LastModified
           ' "u" is the universal sortable pattern, for example yyyy-MM-dd HH:mm:ssZ, taken from
-          ' DateTime.Now.
-          objDefaultObject = DateTime.Now.ToString("u")
+          ' DateTime.UtcNow.
+          objDefaultObject = DateTime.UtcNow.ToString("u")
         Case Else
           objDefaultObject = Me.GetRegistryValue(astrName)
       End Select
