@@ -26,6 +26,8 @@ Public Class ScreenShotUtil
 		' capture entire screen 
 		objGraphic.CopyFromScreen(aobjScreen.Bounds.X, aobjScreen.Bounds.Y, 0, 0, aobjScreen.Bounds.Size, CopyPixelOperation.SourceCopy)
 		objBMP.Save(strTempName, Imaging.ImageFormat.Png) ' save the screenshot to your temp folder
+		objGraphic.Dispose()
+		objBMP.Dispose()
 		mobjLocalFiles.Add(strTempName)
 		Return strTempName
 	End Function
