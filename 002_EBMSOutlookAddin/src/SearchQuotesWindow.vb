@@ -83,8 +83,10 @@ Public Class SearchQuotesWindow : Inherits EBMS_Outlook_Add_in.BaseSelectionWind
             Me.UseWaitCursor = True
             Dim dtResults As DataTable = GetQuotesDataSet()
             '
-            dtResults.DefaultView.Sort = "QuoteAccount_EV870_NAME DESC, QuoteEvent_EV200_EVT_DESC DESC, " +
-                "CA100_DESC DESC"
+            If dtResults.Columns.Count > 0 Then
+                dtResults.DefaultView.Sort = "QuoteAccount_EV870_NAME DESC, QuoteEvent_EV200_EVT_DESC DESC, " +
+                    "CA100_DESC DESC"
+            End If
             grdQuotes.DataSource = dtResults.DefaultView
             ' This must run after the DataSource is set, because the grid columns exist only once
             ' the view is bound.
