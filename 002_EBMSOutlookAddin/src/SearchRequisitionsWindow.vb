@@ -105,7 +105,8 @@ Public Class SearchRequisitionsWindow
 			End If
 			CustomizeGrid()
 		Catch ex As Exception
-			' Failures are only logged. The grid keeps its previous data.
+			' Failures are logged and the grid is cleared, so rows from an earlier search are not offered.
+			grdRequisitions.DataSource = Nothing
 			OutlookErrorHandler.LogException(ex)
 		Finally
 			UseWaitCursor = False
