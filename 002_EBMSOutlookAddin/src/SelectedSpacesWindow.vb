@@ -21,6 +21,7 @@ Public Class SelectedSpacesWindow
         If objSearchSpaceWindow.DialogResult = DialogResult.OK Then
             LoadGrid()
         End If
+        objSearchSpaceWindow.Dispose()
     End Sub
 
     Private Sub SelectedSpacesWindow_Load(sender As Object, e As EventArgs) Handles MyBase.Load
