@@ -146,6 +146,9 @@ Public Class SendingToEbms
                               , Brushes.Black _
                               , New PointF(intCenterX, intCenterY) _
                               , sf)
+
+        sf.Dispose()
+        objFont.Dispose()
     End Sub
 
 #End Region
