@@ -407,7 +407,7 @@ Public Class SpaceFinderControl
         Dim adstSpaces As DataSet
 
         ' The space list is bound once, and later loads are ignored after that.
-        If Me Is Nothing OrElse mblnSpaceFinderLoaded OrElse mblnInvokeCancelled Then Exit Sub
+        If Me Is Nothing OrElse mblnSpaceFinderLoaded OrElse mblnInvokeCancelled OrElse e.Error IsNot Nothing Then Exit Sub
 
         adstSpaces = DirectCast(e.Result, DataSet)
 
@@ -437,7 +437,17 @@ Public Class SpaceFinderControl
 
         ' Results are dropped when a cancel was requested, for this worker or through
         ' CancelAllThreads.
-        If Me Is Nothing OrElse SuggestedTimesThread.CancellationPending OrElse e.Cancelled OrElse mblnInvokeCancelled Then Exit Sub
+        If Me Is Nothing OrElse mblnInvokeCancelled Then Exit Sub
+        If SuggestedTimesThread.CancellationPending OrElse e.Cancelled Then
+            If mstrLoadedSpace <> mobjWrappedMeeting.Meeting.Space Then
+                LoadSuggestedTime(mobjWrappedMeeting.Meeting.Space)
+            End If
+            Exit Sub
+        End If
+        If e.Error IsNot Nothing Then
+            SetSuggestionMessage(Messages.NoSuggestions)
+            Exit Sub
+        End If
 
         Me.Invoke(New SetSuggestedTimes(AddressOf SetSuggestedTimesHandler), New Object() {e.Result})
 
@@ -538,6 +548,7 @@ Public Class SpaceFinderControl
             ' conflict image at +15, 20 pixels in from the right edge.
             e.Graphics.DrawString(DirectCast(TimesListBox.Items(e.Index), DataRowView)("Display").ToString(),
                                   lobjFont, Brushes.Black, lobjBounds)
+            If lobjFont IsNot e.Font Then lobjFont.Dispose()
         End If
     End Sub
 
@@ -615,17 +626,19 @@ Public Class SpaceFinderControl
         If ablnSenderIsEnabled Then
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 If ablnSenderHasFocus Then
-                    e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(153, 204, 255)), e.Bounds)
+                    Using lobjBrush As New SolidBrush(Color.FromArgb(153, 204, 255))
+                        e.Graphics.FillRectangle(lobjBrush, e.Bounds)
+                    End Using
                     e.Graphics.DrawRectangle(Pens.LightGray, e.Bounds)
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(Color.LightGray), e.Bounds)
+                    e.Graphics.FillRectangle(Brushes.LightGray, e.Bounds)
                     e.Graphics.DrawRectangle(Pens.LightGray, e.Bounds)
                 End If
             Else
                 e.Graphics.DrawRectangle(Pens.LightGray, e.Bounds)
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
             e.Graphics.DrawRectangle(Pens.White, e.Bounds)
         End If
     End Sub
@@ -686,6 +699,7 @@ Public Class SpaceFinderControl
             FillRectangle(sender, e, SpacesListBox.Enabled, mblnSpacesListBoxHasFocus)
             e.Graphics.DrawString(DirectCast(SpacesListBox.Items(e.Index), DataRowView)("EV800_SPACE_DESC").ToString(),
                                   lobjFont, Brushes.Black, CSng(e.Bounds.X + 3), CSng(e.Bounds.Y + 3))
+            lobjFont.Dispose()
         End If
     End Sub
 
