@@ -40,8 +40,8 @@ Public Class SuggestAccountsWindow
             Me.AccountCode = objSearchAccountWindow.AccountCode
             Me.ContactCode = objSearchAccountWindow.ContactCode
 
-            ' Recording the email list makes later loads for it read the cache instead of calling
-            ' the service.
+            ' Recording the email list makes later loads for it add its cached accounts to the
+            ' service defaults.
             If Not mobjEmails.Contains(Me.EmailList) Then mobjEmails.Add(Me.EmailList)
 
             Dim row As DataRow = objSearchAccountWindow.SelectedView(0).Row
@@ -62,7 +62,7 @@ Public Class SuggestAccountsWindow
             ' Both keys are written together; a cached email list is read back assuming the table
             ' is cached too.
             AddInManager.SetAddinCache(Me.EmailsSearched, mobjEmails)
-            AddInManager.SetAddinCache(Me.SuggestAccounts, mtblSuggestedAccounts)
+            AddInManager.SetAddinCache(Me.SuggestAccounts & Me.EmailList, mtblSuggestedAccounts)
 
             Me.OnOkClose()
         End If
@@ -139,12 +139,14 @@ Public Class SuggestAccountsWindow
         If Not IsConnectionValidated Then Return New DataTable
 
         mobjEmails = AddInManager.GetAddinCache(Of List(Of String))(Me.EmailsSearched)
-        mtblSuggestedAccounts = AddInManager.GetAddinCache(Of DataTable)(Me.SuggestAccounts)
+        mtblSuggestedAccounts = AddInManager.GetAddinCache(Of DataTable)(Me.SuggestAccounts & Me.EmailList)
 
         Dim dt As DataTable
         ' A copy is bound, so customizing the grid's table leaves the cached table unchanged.
         If mobjEmails.Contains(Me.EmailList) Then
-            dt = mtblSuggestedAccounts.Copy
+            dt = ServiceProxy.GetDefaultAccountsByEmail(Settings.OrgCode, Me.EmailList)
+            If dt.IsConstructed Then dt = dt.Copy Else dt = New DataTable
+            dt.Merge(mtblSuggestedAccounts)
         Else
             dt = ServiceProxy.GetDefaultAccountsByEmail(Settings.OrgCode, Me.EmailList)
             If dt.IsConstructed Then dt = dt.Copy
