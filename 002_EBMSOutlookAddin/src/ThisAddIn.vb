@@ -458,14 +458,16 @@ Partial Public Class ThisAddIn
       mobjSendToJob.BeginGroup = True
     ElseIf mobjSendToOrder.Visible Then
       mobjSendToOrder.BeginGroup = True
+    ElseIf mobjSendToContracts.Visible Then
+      mobjSendToContracts.BeginGroup = True
     ElseIf mobjSendToQuotes.Visible Then
       mobjSendToQuotes.BeginGroup = True
+    ElseIf mobjSendToExhibitor.Visible Then
+      mobjSendToExhibitor.BeginGroup = True
     ElseIf mobjSendToRequisition.Visible Then
       mobjSendToRequisition.BeginGroup = True
     ElseIf mobjSendToPurchaseOrder.Visible Then
       mobjSendToPurchaseOrder.BeginGroup = True
-    ElseIf mobjSendToExhibitor.Visible Then
-      mobjSendToExhibitor.BeginGroup = True
     ElseIf mobjSendToVoucher.Visible Then
       mobjSendToVoucher.BeginGroup = True
     ElseIf mobjSendToInvoice.Visible Then
