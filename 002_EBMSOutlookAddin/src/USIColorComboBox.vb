@@ -621,14 +621,19 @@ DrawText:
             ' A selected row ignores its own colours and draws with the system highlight text
             ' colour and the regular font.
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.DrawString(strDescription, Me.Font, New SolidBrush(SystemColors.HighlightText), e.Bounds.X, e.Bounds.Y)
-                e.Graphics.DrawRectangle(New Pen(SystemColors.Highlight), e.Bounds)
+                e.Graphics.DrawString(strDescription, Me.Font, SystemBrushes.HighlightText, e.Bounds.X, e.Bounds.Y)
+                e.Graphics.DrawRectangle(SystemPens.Highlight, e.Bounds)
                 e.DrawFocusRectangle()
             Else
                 e.Graphics.FillRectangle(brush, e.Bounds)
                 e.Graphics.DrawString(strDescription, objfont, textbrush, e.Bounds.X, e.Bounds.Y)
                 e.Graphics.DrawRectangle(objpen, e.Bounds)
             End If
+
+            If objfont IsNot Me.Font Then objfont.Dispose()
+            If brush IsNot Nothing Then brush.Dispose()
+            If textbrush IsNot Nothing Then textbrush.Dispose()
+            If objpen IsNot Nothing Then objpen.Dispose()
         End If
 
     End Sub
@@ -657,7 +662,7 @@ DrawText:
                     For i = 0 To MaxDropDownItems - 1
                         totalheight = totalheight + Me.ItemHeight
                         Dim Hpos As Integer
-                        If totalheight > Screen.PrimaryScreen.WorkingArea.Height - Me.PointToClient(New Point(0, 0)).Y Then
+                        If totalheight > Screen.PrimaryScreen.WorkingArea.Bottom - rec.Bottom Then
                             ' Too tall to fit below, so the list opens above the control with a 2
                             ' pixel gap.
                             Hpos = rec.Top - totalheight - 2
