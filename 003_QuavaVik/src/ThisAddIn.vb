@@ -38,6 +38,7 @@ Imports Word = Microsoft.Office.Interop.Word
 #Region "Startup and Closing"
 
     Private _LoadedDocument As Word.Document
+    Private _IsUSIOfficeShutDown As Boolean
     Private ReadOnly Property LoadedDocument As Word.Document
         Get
             Return _LoadedDocument
@@ -70,7 +71,9 @@ Imports Word = Microsoft.Office.Interop.Word
             ' Removing each pane also stores its final position and size. This must happen before
             ' USIOffice shuts down.
             RemoveCustomTaskPanes(CustomTaskPaneRemoveType.All)
-            USIOffice.Shutdown()
+            If Not _IsUSIOfficeShutDown Then
+                USIOffice.Shutdown()
+            End If
         Catch ex As Exception
             USIOffice.LogException(ex)
         End Try
@@ -82,14 +85,15 @@ Imports Word = Microsoft.Office.Interop.Word
                 Exit Sub
             End If
             ' This runs before the checked-in and user checks, so every document that is not a
-            ' temp file loses its pane on close, whichever branch follows.
+            ' temp file loses its pane on close; a cancelled close adds back a pane it had.
+            Dim lblnHadPane As Boolean = Bratelin.Office.ClassModule.IsConstructed(GetCustomTaskPane_SelectWildcards(Doc))
             RemoveCustomTaskPane(Doc)
 
             ' A checked-in document with no unsaved changes closes without a prompt.
             If DocumentUtil.IsDocumentCheckedIn(Doc.FullName) AndAlso Doc.Saved Then
                 Exit Sub
             End If
-            If Not DocumentUtil.IsBratelinEnabledDocumentAndValidUser(Globals.ThisAddIn.Application.ActiveDocument.Name, False) Then
+            If Not DocumentUtil.IsBratelinEnabledDocumentAndValidUser(Doc.Name, False) Then
                 Exit Sub
             End If
 
@@ -115,6 +119,10 @@ Imports Word = Microsoft.Office.Interop.Word
                     Doc.Saved = True
                 Case AddIns.Constants.CloseResult.Cancel
                     Cancel = True
+                    If lblnHadPane Then
+                        RemoveHandler Doc.ContentControlOnEnter, AddressOf HandleContentControlClick
+                        AddCustomTaskPane_SelectTemplateWildcards(Doc)
+                    End If
             End Select
         Catch ex As Exception
             USIOffice.LogException(ex)
@@ -163,9 +171,11 @@ Imports Word = Microsoft.Office.Interop.Word
 
     Private Sub Application_Quit() Handles Application.Quit
         Try
-            ' USIOffice.Shutdown is also called from ThisAddIn_Shutdown, so it can run twice in
-            ' one session.
+            ' The panes are removed first so their settings are stored before USIOffice shuts
+            ' down. ThisAddIn_Shutdown skips USIOffice.Shutdown once it has run here.
+            RemoveCustomTaskPanes(CustomTaskPaneRemoveType.All)
             USIOffice.Shutdown()
+            _IsUSIOfficeShutDown = True
         Catch ex As Exception
             USIOffice.LogException(ex)
         End Try
