@@ -6,7 +6,7 @@ Imports Word = Microsoft.Office.Interop.Word
 
     Public Function GetDocBytes(adoc As Word.Document) As Byte()
         Dim ret As Byte() = Nothing
-        Dim docPath As String = adoc.FullName
+        Dim docPath As String = String.Empty
         Dim tempPath As String = String.Empty
         If adoc IsNot Nothing Then
             docPath = Path.Combine(adoc.Path, adoc.Name)
