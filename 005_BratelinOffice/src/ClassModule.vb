@@ -328,7 +328,7 @@ Public Module ClassModule
     ''' <summary>
     ''' Objects must be marked as Serializable
     ''' </summary>
-    Public Function DeserializeXML(Of T As Class)(ByVal aobjOutput As T, astrSerializedObject As String) As Boolean
+    Public Function DeserializeXML(Of T As Class)(ByRef aobjOutput As T, astrSerializedObject As String) As Boolean
         aobjOutput = Nothing
         Dim lobjXmlSerializer As System.Xml.Serialization.XmlSerializer
         If Attribute.IsDefined(GetType(T), GetType(SerializableAttribute)) Then
