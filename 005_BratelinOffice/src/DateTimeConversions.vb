@@ -107,9 +107,9 @@ Public Class DateTimeConversions
             Dim T As DateTime
             Dim ldatDate As DateTime = ConvertUSIInteger.ToDate(aintDate)
             Dim ldatTime As DateTime = ConvertUSIInteger.ToTime(aintTime, ablnFourDigitTime)
-            ' The date is advanced only when the time code is exactly 2400. ToTime has already
-            ' turned it into 00:00.
-            If ablnAddOneDayIfMidnight And aintTime = 2400 Then
+            ' The date is advanced only when the time code is exactly 2400 or 240000. ToTime has
+            ' already turned it into 00:00.
+            If ablnAddOneDayIfMidnight And ((ablnFourDigitTime And aintTime = 2400) Or (Not ablnFourDigitTime And aintTime = 240000)) Then
                 ldatDate = DateAndTime.DateAdd(DateInterval.Day, 1, ldatDate)
             End If
             T = New DateTime(ldatDate.Year, _
@@ -136,7 +136,7 @@ Public Class DateTimeConversions
             Dim lstrDateFormat As String = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
             If ablnFourDigitYear Then
                 ' Widens a two-digit year pattern to four digits.
-                lstrDateFormat = lstrDateFormat.Replace("yy", "yyyy")
+                If Not lstrDateFormat.Contains("yyyy") Then lstrDateFormat = lstrDateFormat.Replace("yy", "yyyy")
             End If
             Return adatDate.ToString(lstrDateFormat)
         End Function
