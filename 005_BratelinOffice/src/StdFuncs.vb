@@ -164,7 +164,7 @@ Public Module StdFuncs
 		For intIndex As Integer = 0 To aobjArrayList.Count - 1
 			' Every item must be non-null. Example: {"A","B"} gives 'A','B', or ('A','B') with
 			' parentheses. With ablnStringData False, {1,2} gives 1,2.
-			sbIn.Append(strQuote & aobjArrayList.Item(intIndex).ToString & strQuote & ",")
+			sbIn.Append(strQuote & If(ablnStringData, aobjArrayList.Item(intIndex).ToString.Replace("'", "''"), aobjArrayList.Item(intIndex).ToString) & strQuote & ",")
 		Next
 
 		' An empty list gives "" even when parentheses are requested.
@@ -278,7 +278,7 @@ Public Module StdFuncs
 
 		Try
 			' Find the class that called this routine
-			Dim currentFrame As New StackTrace
+			Dim currentFrame As New StackTrace(1)
 			Dim allFrames() As StackFrame = currentFrame.GetFrames
 			' Takes the first frame whose method's reflected type differs from the runtime type of
 			' aobjClass. Frames from its base classes also count as different.
