@@ -335,13 +335,15 @@ Partial Public Class USIDateMask
               End If
             End If
           Case 4, 6, 9, 11
-            If lintDay > 31 AndAlso lintDay < 40 Then
+            If lintDay > 30 AndAlso lintDay < 40 Then
               If aintCursorPos = mintDayStart Then
                 lstrDay = "30"
                 lintDay = 30
               Else
                 Throw luexError
               End If
+            ElseIf lintDay >= 40 Then
+              Throw luexError
             End If
           Case Else
             If lintDay >= 32 AndAlso lintDay < 40 Then
@@ -710,7 +712,7 @@ Partial Public Class USIDateMask
             lintSelStart += 1
 
             If e.Shift Then
-              Me.SelectionLength = Me.SelectionStart + lintSelStart
+              Me.SelectionLength = lintSelStart - Me.SelectionStart
             Else
               Me.SelectionLength = 0
               Me.SelectionStart = lintSelStart
@@ -829,7 +831,7 @@ Partial Public Class USIDateMask
     If lintDay = 0 OrElse lintMonth = 0 Then
       mblnValidDate = False
     Else
-      If Not mblnTwoDigitYear Then
+      If mintYearLength > 2 Then
         lstrYear = lstrDate.Substring(mintYearStart, mintYearLength)
         lintYear = CInt(lstrYear)
         If lintYear = 0 Then
