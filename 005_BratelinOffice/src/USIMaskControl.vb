@@ -60,6 +60,9 @@ Public MustInherit Class USIMaskControl
 		Select Case m.Msg
 			'* Do nothing with context menu
 			Case WM_CONTEXTMENU
+			'* Send every paste through the same validation as Ctrl+V
+			Case WM_PASTE
+				USIMaskControl_KeyDown(Me, New KeyEventArgs(Keys.Control Or Keys.V))
 			Case Else
 				MyBase.WndProc(m)
 		End Select
