@@ -665,7 +665,7 @@ Public Module ClassModule
     ''' <param name="astrSerializedObject">The serialized (xml) values.</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function DeserializeXML(Of T As Class)(ByVal aobjOutput As T, ByVal astrSerializedObject As String) As Boolean
+    Public Function DeserializeXML(Of T As Class)(ByRef aobjOutput As T, ByVal astrSerializedObject As String) As Boolean
         aobjOutput = Nothing
 
         If (Attribute.IsDefined(GetType(T), GetType(SerializableAttribute))) Then
