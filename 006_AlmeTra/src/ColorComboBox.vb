@@ -154,7 +154,7 @@ Partial Public Class ColorComboBox
                     drColor.Item("Description") = CStr(drColor.Item(Me.DescriptionColumn)) & " (" & CStr(drColor.Item(Me.CodeColumn)) & ")"
                 End If
             Next
-            If FirstRowEmpty Then
+            If FirstRowEmpty AndAlso (ablnFromCache OrElse .Rows.Find(String.Empty) Is Nothing) Then
                 drDefault = .NewRow()
                 If ablnFromCache Then
                     ' Copying the first visible row gives every column, including non-null ones, a
@@ -185,6 +185,8 @@ Partial Public Class ColorComboBox
                 drDefault.Item(Me.DescriptionColumn) = String.Empty
                 drDefault.Item("Description") = String.Empty
                 .Rows.InsertAt(drDefault, 0)
+            ElseIf FirstRowEmpty Then
+                .Rows.Find(String.Empty).Item("Description") = String.Empty
             End If
             ' Marks the colour fixes and the empty row as unchanged. The placeholder added
             ' afterwards by AddRow stays in the Added state.
@@ -193,7 +195,7 @@ Partial Public Class ColorComboBox
         ' Inserts a placeholder row coded NoResults at index 0, and the filter built next hides
         ' it. After this call the empty row sits at table index 1 but stays first in the unsorted
         ' view.
-        AddRow(ldtColor, ablnFromCache, NoResults, CStr(NoResults))
+        If ablnFromCache OrElse ldtColor.Rows.Find(NoResults) Is Nothing Then AddRow(ldtColor, ablnFromCache, NoResults, CStr(NoResults))
         ' Appended with AND so a filter copied from the cached table still applies alongside the
         ' placeholder exclusion.
         lstrEmptyRowFilter = CodeColumn & " <> '" & NoResults & "'"
@@ -211,7 +213,7 @@ Partial Public Class ColorComboBox
             If FirstRowEmpty Then
                 Call SetSelectedValue(String.Empty)
             Else
-                Call SetSelectedValue(Me.SelectedValue.ToString)
+                Call SetSelectedValue(Convert.ToString(Me.SelectedValue))
             End If
         Else
             Call SetSelectedValue(aobjCurrentValue.ToString)
@@ -371,12 +373,12 @@ Partial Public Class ColorComboBox
                         lpenBorder = New Pen(System.Drawing.SystemColors.Control)
                     End If
 GO_NEXT:
-                    lfontTemp = CType(IIf(StdFuncs.DenullInteger(ldrSelect.Item(BoldColumn)) = 0, Me.Font, New Font(Me.Font, FontStyle.Bold)), Font)
+                    lfontTemp = If(StdFuncs.DenullInteger(ldrSelect.Item(BoldColumn)) = 0, Me.Font, New Font(Me.Font, FontStyle.Bold))
 
                     If (e.State And System.Windows.Forms.DrawItemState.Selected) = System.Windows.Forms.DrawItemState.Selected Then
                         ' Selected items are always drawn in the regular font, never bold.
-                        e.Graphics.DrawString(StdFuncs.DenullString(ldrSelect.Item("Description")), Me.Font, New SolidBrush(SystemColors.HighlightText), e.Bounds.X, e.Bounds.Y)
-                        e.Graphics.DrawRectangle(New Pen(SystemColors.Highlight), e.Bounds)
+                        e.Graphics.DrawString(StdFuncs.DenullString(ldrSelect.Item("Description")), Me.Font, SystemBrushes.HighlightText, e.Bounds.X, e.Bounds.Y)
+                        e.Graphics.DrawRectangle(SystemPens.Highlight, e.Bounds)
                         e.DrawFocusRectangle()
                     Else
                         e.Graphics.FillRectangle(lbrushBack, e.Bounds)
@@ -387,6 +389,11 @@ GO_NEXT:
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            If lbrushFore IsNot Nothing Then lbrushFore.Dispose()
+            If lbrushBack IsNot Nothing Then lbrushBack.Dispose()
+            If lpenBorder IsNot Nothing Then lpenBorder.Dispose()
+            If lfontTemp IsNot Nothing AndAlso lfontTemp IsNot Me.Font Then lfontTemp.Dispose()
         End Try
     End Sub
 
