@@ -7,9 +7,9 @@ Public Class DateTimeConversions
     Public Shared Function GetHoursDifference(adatDateTime1 As Date, adatDateTime2 As Date, ablnIsDateTime1EndTime As Boolean, ablnIsDateTime2EndTime As Boolean) As Integer
         Dim lobjTimeSpan As TimeSpan = GetTimeSpanDifference(adatDateTime1, adatDateTime2, ablnIsDateTime1EndTime, ablnIsDateTime2EndTime)
 
-        ' Hours is only the hour part of the span, so days are dropped. A 26-hour span gives 2,
+        ' Whole hours of the full span, days included. A 26-hour span gives 26,
         ' and a negative span gives a negative value.
-        Return lobjTimeSpan.Hours
+        Return CInt(Math.Truncate(lobjTimeSpan.TotalHours))
     End Function
 
     Public Shared Function GetTimeSpanDifference(adatDateTime1 As Date, adatDateTime2 As Date, ablnIsDateTime1EndTime As Boolean, ablnIsDateTime2EndTime As Boolean) As TimeSpan
@@ -552,7 +552,7 @@ Public Class DateTimeConversions
                 ' For type "O", only positive offsets of 24 hours or more are split. 50 hours
                 ' becomes 2 more offset days plus 2 hours.
                 If adecHours >= 24 Then
-                    lintDayIncrement = CInt(adecHours) \ 24
+                    lintDayIncrement = CInt(Decimal.Truncate(adecHours)) \ 24
                     adecHours = adecHours Mod 24
 
                     aintOffsetDays += lintDayIncrement
@@ -713,7 +713,8 @@ Public Class DateTimeConversions
 
             '****************handles negative cases
             If (lintNewTime < 0) Then
-                lintNewTime = (lintNewTime * -1)
+                lintNewTime += 2400
+                lintDayIncrement -= 1
             End If
 
             '****************seconds are not in exponents of 60 so subtract additional 40.  handles cases
