@@ -43,7 +43,7 @@ Public Class EBMSGlobalVariables
             Return mblnShowWindowIDs
         End Get
         Set(ByVal Value As Boolean)
-            mblnShowWindowIDs = False
+            mblnShowWindowIDs = Value
         End Set
     End Property
 
@@ -52,7 +52,7 @@ Public Class EBMSGlobalVariables
             Return mblnAutoSpellCheck
         End Get
         Set(ByVal value As Boolean)
-            mblnAutoSpellCheck = False
+            mblnAutoSpellCheck = value
         End Set
     End Property
 
@@ -204,7 +204,7 @@ Public Class EBMSGlobalVariables
 
         If File.Exists(DictionaryPath & Chr(92) & DictionaryName) = False Then
             'create the dictionary file
-            File.Create(DictionaryPath & Chr(92) & DictionaryName)
+            File.Create(DictionaryPath & Chr(92) & DictionaryName).Close()
         End If
 
         Return DictionaryPath & Chr(92) & DictionaryName
