@@ -21,9 +21,9 @@ Public Class ErrorHandler
     End Sub
 
     Public Shared Sub LogEBMSException(ex As Exception, strMessage As String, Optional ablnShowMessage As Boolean = True)
-        USIOffice.LogException(ex)
+        USIOffice.LogException(New Exception(strMessage, ex))
         If ablnShowMessage Then
-            MessageBox.Show(ex.ToString)
+            MessageBox.Show(strMessage + vbCrLf + vbCrLf + ex.ToString)
         End If
         TraceLogger.TraceError(ex)
     End Sub
