@@ -18,7 +18,7 @@ Public Class ExcelReportingPopup
 			Return Me.USIMenuItems
 		End Get
 		Set(ByVal value As Menu.MenuItemCollection)
-			value = Me.USIMenuItems
+			Me.USIMenuItems = DirectCast(value, USIMenuItems)
 		End Set
 	End Property
 
