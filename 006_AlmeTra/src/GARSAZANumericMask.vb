@@ -68,7 +68,9 @@ Public Class GARSAZANumericMask
             DigitDefinition = Me.mobjDigits
         End Get
         Set(ByVal Value As Digits)
+            RemoveHandler Me.mobjDigits.DigitsChanged, mobjDelegate
             Me.mobjDigits = Value
+            AddHandler Me.mobjDigits.DigitsChanged, mobjDelegate
         End Set
     End Property
     ''' <exclude />
@@ -284,7 +286,7 @@ Public Class GARSAZANumericMask
                 strMax += "9"
             Next
             If Me.mobjDigits.PrecisionDigits > 0 Then
-                strMax += "."
+                strMax += Me.mstrDecimalSep
                 For intTemp = 0 To Me.mobjDigits.PrecisionDigits - 1
                     strMax += "9"
                 Next
@@ -421,9 +423,9 @@ Public Class GARSAZANumericMask
                     End If
             End Select
 
-            ' The result uses "N" with PrecisionDigits, so 12 + 3.456 at precision 2 shows
-            ' "15.46".
-            strValue = newValue.ToString("N" & Me.mobjDigits.PrecisionDigits)
+            ' The result uses "N", or "F" when separators are off, with PrecisionDigits, so
+            ' 12 + 3.456 at precision 2 shows "15.46".
+            strValue = newValue.ToString(CStr(IIf(Me.mblnShowSeparators, "N", "F")) & Me.mobjDigits.PrecisionDigits)
             'handle negative with calculator
             If newValue < Decimal.Zero AndAlso strValue.StartsWith("(") AndAlso strValue.EndsWith(")") Then
                 strValue = Me.mstrNegativeSign & Mid(strValue, 2, strValue.Length - 2)
@@ -640,7 +642,7 @@ Public Class GARSAZANumericMask
                         e.Handled = True
                         intStart += 1
                         If e.Shift Then
-                            Me.SelectionLength = Me.SelectionStart + intStart
+                            Me.SelectionLength = intStart - Me.SelectionStart
                         Else
                             Me.SelectionLength = 0
                             Me.SelectionStart = intStart
@@ -754,12 +756,12 @@ Public Class GARSAZANumericMask
                             intStart <= 2 Then
                         Me.SelectionLength = 0
                         Me.SelectionStart = 2
-                    ElseIf intStart > 0 OrElse Me.SelectionLength > 1 Then
+                    ElseIf intStart > 0 OrElse Me.SelectionLength > 0 Then
                         ' Back does not strip the calculator prefix. FormatString strips and
                         ' restores it, so positions stay in full-text terms.
                         strNewText = Me.Text
                         ' A plain backspace targets the character before the caret.
-                        If intLength = 1 Then intStart -= 1
+                        If Me.SelectionLength = 0 Then intStart -= 1
                         If intPrecision > 0 AndAlso _
                                 (intStart + intLength) > strNewText.IndexOf(Me.mstrDecimalSep) Then
                             strNewText = PerformMultipleDelete(strNewText, intStart, intLength)
@@ -1003,16 +1005,7 @@ Public Class GARSAZANumericMask
                 Dim intStart As Integer = Me.SelectionStart
                 Dim intLen As Integer = Me.SelectionLength
                 If intStart = 0 AndAlso Mid(Me.Text, 1, 1) = Me.mstrNegativeSign Then
-                    Dim strTest As String
-                    If Me.mstrGroupSep <> String.Empty Then
-                        strTest = Mid(Me.Text, 2).Replace(Me.mstrGroupSep, String.Empty)
-                    End If
-                    strTest = strTest.Replace(Me.mstrDecimalSep, String.Empty)
-                    If strTest.Length = mobjDigits.TotalDigits Then
-                        Me.Text = Mid(Me.Text, 3)
-                    Else
-                        Me.Text = Mid(Me.Text, 2)
-                    End If
+                    Me.Text = Mid(Me.Text, 2)
                     If intLen > Me.Text.Length Then intLen = Me.Text.Length
                 End If
 
