@@ -41,7 +41,7 @@ Partial Public Class GARSAZAPopupCalendar
     ' Add any initialization after the InitializeComponent() call.
     If Not DesignMode Then
       ' The custom font is applied only at run time. Design mode keeps the designer's Tahoma font.
-      If DenullString(UserFontFamily) <> String.Empty AndAlso DenullInteger(UserFontFamily) > 0 Then
+      If DenullString(UserFontFamily) <> String.Empty AndAlso DenullInteger(UserFontSize) > 0 Then
         dmkPopup.Font = New Font(UserFontFamily, UserFontSize, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
       End If
     End If
@@ -72,7 +72,7 @@ Partial Public Class GARSAZAPopupCalendar
   End Property
   ''' <summary>
   ''' Enabling restores the colour. Delete's yellow outranks the required colour. When neither
-  ''' applies, the current colour is left as it is.
+  ''' applies, the window colour is restored.
   ''' </summary>
   <Category("GARSAZA"), DefaultValue(True), RefreshProperties(RefreshProperties.All)> Public Overloads Property Enabled() As Boolean Implements ILayoutable.Enabled
     Get
@@ -87,6 +87,8 @@ Partial Public Class GARSAZAPopupCalendar
           dmkPopup.BackColor = Color.Yellow
         ElseIf mblnRequired Then
           dmkPopup.BackColor = RequiredFieldColor
+        Else
+          dmkPopup.BackColor = SystemColors.Window
         End If
       Else
         dmkPopup.Enabled = False
@@ -375,7 +377,7 @@ Partial Public Class GARSAZAPopupCalendar
       objE = New GARSAZAEventArgs
       objE.mobjData = mdatCurrent
       RaiseEvent DateChanged(Me, objE)
-    ElseIf dmkPopup.IsNull Then
+    ElseIf Not Disposing AndAlso dmkPopup.IsNull Then
       RaiseEvent DateNulled(Me, New GARSAZAEventArgs)
     End If
   End Sub
@@ -416,7 +418,7 @@ Partial Public Class GARSAZAPopupCalendar
       objE = New GARSAZAEventArgs
       objE.mobjData = mdatCurrent
       RaiseEvent DateChanged(Me, objE)
-    ElseIf dmkPopup.IsNull Then
+    ElseIf Not Disposing AndAlso dmkPopup.IsNull Then
       RaiseEvent DateNulled(Me, New GARSAZAEventArgs)
     End If
   End Sub
