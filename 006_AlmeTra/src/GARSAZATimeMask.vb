@@ -290,15 +290,15 @@ Public Class GARSAZATimeMask
         If ablnBlankOut AndAlso mblnAllZeros Then
             If mblnShowSeconds Then
                 If mblnMilitaryTime Then
-                    Me.Text = "00:00:00"
+                    Me.Text = "00" & mstrTimeSeparator & "00" & mstrTimeSeparator & "00"
                 Else
-                    Me.Text = "00:00:00 AM"
+                    Me.Text = "00" & mstrTimeSeparator & "00" & mstrTimeSeparator & "00 " & mstrAM
                 End If
             Else
                 If mblnMilitaryTime Then
-                    Me.Text = "00:00"
+                    Me.Text = "00" & mstrTimeSeparator & "00"
                 Else
-                    Me.Text = "00:00 AM"
+                    Me.Text = "00" & mstrTimeSeparator & "00 " & mstrAM
                 End If
             End If
 
@@ -571,7 +571,7 @@ Public Class GARSAZATimeMask
                     Else
                         intCursorPosition += 1
                         If e.Shift Then
-                            Me.SelectionLength = Me.SelectionStart + intCursorPosition
+                            Me.SelectionLength = intCursorPosition - Me.SelectionStart
                         Else
                             Me.SelectionLength = 0
                             Me.SelectionStart = intCursorPosition
@@ -601,6 +601,7 @@ Public Class GARSAZATimeMask
                     intCursorPosition += 1
                 End If
                 If intCursorPosition = mintSeparatorPosition OrElse _
+                   (mblnShowSeconds AndAlso intCursorPosition = mintSeparatorPositionSeconds) OrElse _
                    (Not mblnMilitaryTime AndAlso intCursorPosition = mintSpacePosition) Then
                     intCursorPosition += 1
                 End If
@@ -617,6 +618,7 @@ Public Class GARSAZATimeMask
                     ' stays on the zeroed digit.
                     intCursorPosition -= 1
                     If intCursorPosition = mintSeparatorPosition OrElse _
+                       (mblnShowSeconds AndAlso intCursorPosition = mintSeparatorPositionSeconds) OrElse _
                        (Not mblnMilitaryTime AndAlso intCursorPosition = mintSpacePosition) Then
                         intCursorPosition -= 1
                     End If
@@ -665,12 +667,12 @@ Public Class GARSAZATimeMask
 
                         ' The typed letter overwrites the first designator character, so typing p
                         ' on "10:30 AM" gives "10:30 pM", which matches PM and becomes "10:30 PM".
-                        intCursorPosition = mintMinuteStart + mintMinuteLength + 1
+                        intCursorPosition = mintSpacePosition + 1
                         strText = Me.Text
                         strText = strText.Substring(0, intCursorPosition) & CStr(e.KeyChar) & _
                                   strText.Substring(intCursorPosition + 1)
 
-                        strAMPM = strText.Substring(mintMinuteStart + mintMinuteLength + 1)
+                        strAMPM = strText.Substring(mintSpacePosition + 1)
                         If strAMPM.ToUpper = mstrAM.ToUpper Then
                             strAMPM = mstrAM
                         ElseIf strAMPM.ToUpper = mstrPM.ToUpper Then
@@ -679,7 +681,7 @@ Public Class GARSAZATimeMask
                             ' A letter that makes no designator leaves the text unchanged.
                             Exit Sub
                         End If
-                        strText = strText.Substring(0, mintMinuteStart + mintMinuteLength + 1) & strAMPM
+                        strText = strText.Substring(0, mintSpacePosition + 1) & strAMPM
 
                         Me.Text = strText
                         Me.SelectionLength = 0
@@ -706,7 +708,7 @@ Public Class GARSAZATimeMask
                                 End If
                                 If intCursorPosition = mintSeparatorPosition OrElse _
                                    (mblnShowSeconds AndAlso intCursorPosition = mintSeparatorPositionSeconds) OrElse _
-                                   (Not mblnMilitaryTime AndAlso intCursorPosition = 5) Then
+                                   (Not mblnMilitaryTime AndAlso intCursorPosition = mintSpacePosition) Then
                                     intCursorPosition += 1
                                 End If
                                 Me.SelectionStart = intCursorPosition
@@ -770,15 +772,15 @@ Public Class GARSAZATimeMask
                     If mblnAllZeros Then
                         If mblnShowSeconds Then
                             If mblnMilitaryTime Then
-                                Me.Text = "00:00:00"
+                                Me.Text = "00" & mstrTimeSeparator & "00" & mstrTimeSeparator & "00"
                             Else
-                                Me.Text = "00:00:00 AM"
+                                Me.Text = "00" & mstrTimeSeparator & "00" & mstrTimeSeparator & "00 " & mstrAM
                             End If
                         Else
                             If mblnMilitaryTime Then
-                                Me.Text = "00:00"
+                                Me.Text = "00" & mstrTimeSeparator & "00"
                             Else
-                                Me.Text = "00:00 AM"
+                                Me.Text = "00" & mstrTimeSeparator & "00 " & mstrAM
                             End If
                         End If
                     Else
