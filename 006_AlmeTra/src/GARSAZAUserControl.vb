@@ -155,6 +155,7 @@ Partial Public Class GARSAZAUserControl
     objInfo.AddEventHandler(aobjForm, aobjDelegate)
 
     If mobjEventHandlers.ContainsKey(strK) Then
+      objInfo.RemoveEventHandler(aobjForm, CType(mobjEventHandlers.Item(strK), DelegateItem).mobjDelegate)
       mobjEventHandlers.Item(strK) = objDeleg
     Else
       mobjEventHandlers.Add(strK, objDeleg)
