@@ -86,6 +86,8 @@ Partial Public Class USIWorkbook2
                         If objRows.Length > 0 Then
                             If MessageBox.Show(Phrases.MsgWorksheetPasteWarning & " " & Phrases.MsgContinue, Phrases.MsgWarning, MessageBoxButtons.YesNo) = DialogResult.No Then
                                 Exit Sub
+                            Else
+                                blnContinue = True
                             End If
                         End If
                     End If
@@ -228,7 +230,7 @@ Partial Public Class USIWorkbook2
             objColumnRow = Columns.Rows.Find(strColumn)
             If objColumnRow Is Nothing Then
                 'Check if the Column is hidden and we just can't see it
-                If strColumn.IndexOf("C_") > 0 Then
+                If strColumn.IndexOf("C_") = 0 Then
                     ' The Excel Names collection is 1-based. The loop stops at the first hidden
                     ' name matching the column name.
                     For intI = 1 To aobjWorkbook.Names.Count
@@ -266,7 +268,7 @@ Partial Public Class USIWorkbook2
                     If ablnCell Then
                         arowWorkSheet = TableDefinitions.Select("ID = '" & PrepareStringForFilter(astrRange) & "'")
                     End If
-                    If HasItems(arowColumn) AndAlso HasItems(arowWorkSheet) Then
+                    If Not HasItems(arowColumn) AndAlso Not HasItems(arowWorkSheet) Then
                         If (ablnCell AndAlso astrRange.IndexOf("RC_") >= 0) OrElse (Not ablnCell AndAlso astrRange.IndexOf("R_") >= 0) Then
 
                             'IT X877 we should only enter here if this is supposed to be a range (with RC_ prefix, but it doesn't have those cells anymore)
