@@ -124,9 +124,9 @@ Partial Public Class USIWorkbook2
                 strText.Append("RELATIVE FY,FP: " & intRelYear & " , " & intRelPeriod & ", ")
             Else
                 ' BegFYP must hold at least six characters, year then period. "202403" prints as
-                ' "2024-03". EndFYP is cut the same way when it differs.
+                ' "2024-03". EndFYP, when set, is cut the same way when it differs.
                 strText.Append("FYP: " & strBegFYP.Substring(0, 4) & "-" & strBegFYP.Substring(4, 2))
-                If strBegFYP <> strEndFYP Then
+                If strBegFYP <> strEndFYP AndAlso strEndFYP <> String.Empty Then
                     strText.Append(" - " & strEndFYP.Substring(0, 4) & "-" & strEndFYP.Substring(4, 2) & ", ")
                 Else
                     strText.Append(", ")
