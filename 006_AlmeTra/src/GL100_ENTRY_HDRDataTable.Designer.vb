@@ -143,6 +143,13 @@ Public Class GL100_ENTRY_HDRDataTable
         MyBase.New("GL100_ENTRY_HDR")
         Me.InitClass()
         Me.SetDefaults()
+        AddHandler Me.TableNewRow, AddressOf Me.StampNewRow
+    End Sub
+
+    Private Sub StampNewRow(ByVal sender As Object, ByVal e As Global.System.Data.DataTableNewRowEventArgs)
+        Dim stamp As Date = Date.Now
+        e.Row(Me.columnGL100_ENT_STAMP) = stamp
+        e.Row(Me.columnGL100_UPD_STAMP) = stamp
     End Sub
 
     Private Sub SetDefaults()
