@@ -62,6 +62,8 @@ Public Class LateBindingFunctions
         Dim appExcel As Object = CreateObject("Excel.Application")
 
         GetExcelVersion = CInt(appExcel.Version)
+        appExcel.Quit()
+        ReleaseCom(appExcel)
 
         System.Threading.Thread.CurrentThread.CurrentCulture = strCurCulture
     End Function
@@ -95,6 +97,8 @@ Public Class LateBindingFunctions
                 ' be deleted.
                 objTempExcel.SaveAs(astrFinalFileName, 51)
                 System.IO.File.Delete(astrTempFileName)
+            Else
+                objTempExcel.SaveAs(astrFinalFileName)
             End If
 
             'Save in xls
@@ -318,7 +322,7 @@ Public Class LateBindingFunctions
                         Case ExcelChartType.xlBarStacked
                             objChartType = 58
                         Case ExcelChartType.xlColumnStacked
-                            objChartType = 55
+                            objChartType = 52
                         Case ExcelChartType.xlLine
                             objChartType = 4
                         Case ExcelChartType.xlPie
@@ -399,7 +403,7 @@ Public Class LateBindingFunctions
             Select Case aobjActiveChart.ChartType
                 Case -4102, 5   '3d and 2d pie charts
                     blnScaleAxisAddTitle = False
-                Case 58, 61, 1, 55, 65  '3d and 2d bar charts, area, AND stacked bar charts
+                Case 58, 61, 1, 52, 55, 65  '3d and 2d bar charts, area, AND stacked bar charts
                     If aobjAxisIndex = 3 Then
                         blnScaleAxisAddTitle = False
                     End If
