@@ -75,6 +75,7 @@ Public Class SearchEvents
             ' Any exception from the query leaves an empty grid with the same five columns, so
             ' column setup and the start-date sort still find their names.
             mtblEvents = GetBlankDataSet()
+            MessageBox.Show(Me, "The event search could not be completed: " & objException.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Without the new-row placeholder, every grid row is bound to a table row.
