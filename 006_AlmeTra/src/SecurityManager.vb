@@ -86,10 +86,12 @@ Public Class SecurityManager
         objEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(objEBMSSpreadsheetDataModel)
         If objEBMSSpreadsheetDataModel IsNot Nothing Then
             tblMM900 = objEBMSSpreadsheetDataModel.tblReturnDataTable
+            ' Clearing the table keeps the result of one request from being read as the result of the
+            ' next.
+            objEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
+        Else
+            objEBMSSpreadsheetDataModel = New AddIns.DTO.EBMSSpreadsheetDataModel
         End If
-        ' Clearing the table keeps the result of one request from being read as the result of the
-        ' next.
-        objEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
 
         objEBMSSpreadsheetDataModel.strMethodName = "GetMM910SecurityData"
         dictQueryParamsValues.Add("userID", astrUserID)
@@ -98,8 +100,10 @@ Public Class SecurityManager
         objEBMSSpreadsheetDataModel = USIOffice.InternalAccess.GetEBMSSpreadsheetData(objEBMSSpreadsheetDataModel)
         If objEBMSSpreadsheetDataModel IsNot Nothing Then
             tblMM910 = objEBMSSpreadsheetDataModel.tblReturnDataTable
+            objEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
+        Else
+            objEBMSSpreadsheetDataModel = New AddIns.DTO.EBMSSpreadsheetDataModel
         End If
-        objEBMSSpreadsheetDataModel.tblReturnDataTable = Nothing
 
         objEBMSSpreadsheetDataModel.strMethodName = "GetMM911SecurityData"
         objEBMSSpreadsheetDataModel.objQueryParams = dictQueryParamsValues
