@@ -240,8 +240,8 @@ Partial Public Class SpreadSheetFunctions
             End Select
 
             ' UseTransInfo is read again because ablnDisableEvent may differ from the first check.
-            ' For "D" no Use* event flag is set here, and the event, contract and filter fields
-            ' keep their initial zero, Nothing or NullDate values.
+            ' For "D" no Use* event flag is set here. The event comes from the document info, and
+            ' the contract and filter fields keep their initial zero, Nothing or NullDate values.
             If ablnDisableEvent = False Then
                 lclDefaultUseTransInfo = DenullString(aobjDefaultRow.Item("UseTransInfo"))
 
@@ -330,6 +330,8 @@ Partial Public Class SpreadSheetFunctions
                         Else
                             aobjNewRow("UseEndDate") = "W"
                         End If
+                    Case "D"
+                        intDefEvent = lngEvent
                     Case "X"
                         ' ablnDisableEvent is ByRef, so the caller sees events switched off for
                         ' this row. EventYDN is still written below with "X".
