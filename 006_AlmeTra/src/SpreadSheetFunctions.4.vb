@@ -286,7 +286,7 @@ Partial Public Class SpreadSheetFunctions
             'Date Range
             If StdFuncs.DenullDateTime(objWorkbookDefault("BegDate")) <> AddIns.Constants.USIConstants.NullDate Then
                 strBegFYP = CDate(objWorkbookDefault("BegDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat)
-                strEndFYP = CDate(objWorkbookDefault("EndDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat)
+                strEndFYP = StdFuncs.DenullDateTime(objWorkbookDefault("EndDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat)
                 ' Same formatted dates show once; otherwise the output is "begin - end".
                 If strBegFYP = strEndFYP Then
                     objWorkbookDefault("DateRange") = strBegFYP
