@@ -296,11 +296,14 @@ Partial Public Class SpreadSheetFunctions
 
         objSpreadsheetModel = GARSAZAOffice.InternalAccess.GetEBMSSpreadsheetData(objSpreadsheetModel)
 
-        ValidateResponse(objSpreadsheetModel)
+        Dim blnEmpty As Boolean = ReturnTableIsEmpty(objSpreadsheetModel)
+        If Not blnEmpty Then
+            ValidateResponse(objSpreadsheetModel)
+        End If
 
         ' Nothing is returned when the response has no columns, no table or no rows. Only a
         ' non-empty table is keyed and cached.
-        If Not ReturnTableIsEmpty(objSpreadsheetModel) AndAlso objSpreadsheetModel.tblReturnDataTable IsNot Nothing _
+        If Not blnEmpty AndAlso objSpreadsheetModel.tblReturnDataTable IsNot Nothing _
            AndAlso objSpreadsheetModel.tblReturnDataTable.Rows.Count > 0 Then
             tblPeriodsTable = objSpreadsheetModel.tblReturnDataTable
 
@@ -330,11 +333,13 @@ Partial Public Class SpreadSheetFunctions
                                     ByVal astrSrcColumn As String) As IDataParameter
         Dim objParameter As IDataParameter = Nothing
 
-        ' DateTimeOffset gets an explicit SqlDbType. For other types, DbType is set after
+        ' DateTimeOffset and DateTime2 get an explicit SqlDbType. For other types, DbType is set after
         ' construction so that the parameter type follows the DbType value passed in.
         Select Case aobjDBType
             Case DbType.DateTimeOffset
                 objParameter = New SqlClient.SqlParameter(astrParameterName, SqlDbType.DateTimeOffset, aintSize, astrSrcColumn)
+            Case DbType.DateTime2
+                objParameter = New SqlClient.SqlParameter(astrParameterName, SqlDbType.DateTime2, aintSize, astrSrcColumn)
             Case Else
                 objParameter = New SqlClient.SqlParameter(astrParameterName, CType(aobjDBType, SqlDbType), aintSize, astrSrcColumn)
                 objParameter.DbType = aobjDBType
@@ -414,6 +419,9 @@ Partial Public Class SpreadSheetFunctions
                     strEndFYP = Utils.Mid(strEndFYP, 1, 4) & "-" & Utils.Mid(strEndFYP, 5, 2)
                 Else
                     strBegFYP = Utils.Mid(strBegFYP, 1, 4) & "-" & Utils.Mid(strBegFYP, 5, 2)
+                    If strEndFYP <> String.Empty Then
+                        strEndFYP = strBegFYP
+                    End If
                 End If
             ElseIf strEndFYP <> String.Empty Then
                 strEndFYP = Utils.Mid(strEndFYP, 1, 4) & "-" & Utils.Mid(strEndFYP, 5, 2)
