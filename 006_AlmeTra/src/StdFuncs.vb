@@ -19,7 +19,7 @@ Public Module StdFuncs
         objTripDECSP.Mode = CipherMode.ECB
         objDecrypter = objTripDECSP.CreateDecryptor
         bytarDecodedBuffer = Convert.FromBase64String(astrBase64Text)
-        Return System.Text.Encoding.ASCII.GetString(objDecrypter.TransformFinalBlock(bytarDecodedBuffer, 0, bytarDecodedBuffer.Length))
+        Return System.Text.Encoding.UTF8.GetString(objDecrypter.TransformFinalBlock(bytarDecodedBuffer, 0, bytarDecodedBuffer.Length))
     End Function
 
     Public Function Encrypt(ByVal astrText As String, ByVal astrKey As String) As String
@@ -32,7 +32,7 @@ Public Module StdFuncs
         objTripDECSP.Key = objKeyHash.ComputeHash(System.Text.Encoding.ASCII.GetBytes(astrKey))
         objTripDECSP.Mode = CipherMode.ECB
         objEncrypter = objTripDECSP.CreateEncryptor
-        bytarEncodedBuffer = System.Text.Encoding.ASCII.GetBytes(astrText)
+        bytarEncodedBuffer = System.Text.Encoding.UTF8.GetBytes(astrText)
         Return Convert.ToBase64String(objEncrypter.TransformFinalBlock(bytarEncodedBuffer, 0, bytarEncodedBuffer.Length))
     End Function
 
@@ -73,9 +73,9 @@ Public Module StdFuncs
         Else
             ablnIsNull = False
             If ablnTrimValue = True Then
-                Return DirectCast(aobjParm, String).Trim
+                Return CStr(aobjParm).Trim
             Else
-                Return DirectCast(aobjParm, String)
+                Return CStr(aobjParm)
             End If
         End If
     End Function
@@ -139,7 +139,7 @@ Public Module StdFuncs
         Dim lstrValue As String
         Dim lintValue As Integer = 0
         Try
-            If IsDBNull(aobjParm) Then
+            If aobjParm Is Nothing OrElse IsDBNull(aobjParm) Then
                 ablnIsNull = True
                 Return aintDefaultValue
             Else
@@ -192,7 +192,7 @@ Public Module StdFuncs
             Return aobjDefaultValue
         Else
             ablnIsNull = False
-            ldecVal = DirectCast(aobjParm, Decimal)
+            ldecVal = CDec(aobjParm)
             Return ldecVal
         End If
     End Function
@@ -263,7 +263,7 @@ Public Module StdFuncs
     Public Function DenullDateTimeOffset(ByVal aobjParm As Object, ByRef ablnIsNull As Boolean) As DateTimeOffset
         If IsDBNull(aobjParm) Then
             ablnIsNull = True
-            Return CType(Date.MinValue, DateTimeOffset)
+            Return DateTimeOffset.MinValue
         Else
             ablnIsNull = False
             If aobjParm IsNot Nothing AndAlso aobjParm.GetType.Equals(GetType(DateTimeOffset)) Then
@@ -321,7 +321,7 @@ Public Module StdFuncs
         Dim lstrInList As String
         If astrValues.Count > 0 Then
             If ablnStringData Then
-                lstrInList = String.Format("'{0}'", String.Join("','", astrValues)) 'String arrays
+                lstrInList = String.Format("'{0}'", String.Join("','", astrValues.Select(Function(s) If(s Is Nothing, s, s.Replace("'", "''"))))) 'String arrays
             Else
                 lstrInList = String.Join(",", astrValues) ' Numeric arrays
             End If
@@ -348,7 +348,7 @@ Public Module StdFuncs
             End If
             lsbList = New StringBuilder
             For lintIndex = 0 To aobjArrayList.Count - 1
-                lsbList.Append(lstrDelimiter & aobjArrayList(lintIndex).ToString & lstrDelimiter & ",")
+                lsbList.Append(lstrDelimiter & If(ablnStringData, aobjArrayList(lintIndex).ToString.Replace("'", "''"), aobjArrayList(lintIndex).ToString) & lstrDelimiter & ",")
             Next
             If lsbList.Length = 0 Then
                 lstrInList = String.Empty
@@ -413,7 +413,7 @@ Public Module StdFuncs
         ' Get max columns.
         Dim lobjFirstObject As Object
         Dim larrInfo() As PropertyInfo
-        If aobjList Is Nothing = False Then
+        If aobjList Is Nothing = False AndAlso aobjList.GetEnumerator.MoveNext Then
 
             ltblTable.BeginLoadData()
 
@@ -493,7 +493,7 @@ Public Module StdFuncs
 
         For Each lsfStackFrame As StackFrame In lobjStackTrace.GetFrames
             lintCount += 1
-            If lintCount > aintNumberOfCallstackLines Then
+            If lintCount > aintNumberOfCallstackLines OrElse aintNumberOfCallstackLines = Integer.MaxValue Then
                 Exit For
             Else
                 Dim lstrMethodString = lsfStackFrame.GetMethod.Module.FullyQualifiedName & " - " & lsfStackFrame.GetMethod.Name & Environment.NewLine
@@ -536,7 +536,7 @@ Public Module StdFuncs
                     lstrClassName = lsfStackFrame.GetMethod.DeclaringType.Module.Name
                     lstrClassName = lstrClassName.Substring(0, lstrClassName.LastIndexOf(".dll") + 1)
                     lstrClassName = lstrClassName & lsfStackFrame.GetFileName.Substring(lsfStackFrame.GetFileName.LastIndexOf("\") + 1)
-                    lstrClassName = lstrClassName.Substring(0, lstrClassName.ToUpper.LastIndexOf(".VB"))
+                    If lstrClassName.ToUpper.LastIndexOf(".VB") >= 0 Then lstrClassName = lstrClassName.Substring(0, lstrClassName.ToUpper.LastIndexOf(".VB"))
                 End If
 
 
@@ -569,6 +569,7 @@ Public Module StdFuncs
         Dim lstrDatePattern As String
 
         If aobjCultureInfo Is Nothing Then aobjCultureInfo = Globalization.CultureInfo.CreateSpecificCulture(astrCultureName)
+        lstrDatePattern = aobjCultureInfo.DateTimeFormat.DateSeparator
 
         If String.IsNullOrEmpty(astrDateFormat) Then
             astrDateFormat = aobjCultureInfo.DateTimeFormat.ShortDatePattern
@@ -604,7 +605,7 @@ Public Module StdFuncs
         Else
             'For the 12 hour formats set the space, military, and normal time formats
             astrTimeFormat = "hh:mm tt"
-            astrTimeSecondsFormat = "hh:mm:ss"
+            astrTimeSecondsFormat = "hh:mm:ss tt"
             astrTimeMillisecondsFormat = "hh:mm:ss.fff tt"
         End If
 
