@@ -251,7 +251,7 @@ Public Module StringModule
                 Case Else
                     Dim intValue As Integer = AscW(chrChar)
                     If intValue = 8217 Then
-                        zobjReplacement.Append("'")
+                        zobjReplacement.Append("''")
                     Else
                         zobjReplacement.Append(chrChar)
                     End If
