@@ -301,20 +301,26 @@ Partial Public NotInheritable Class ThisAddIn
           ' because of the flag.
           Case System.Windows.Forms.DialogResult.Cancel : Cancel = True : lblnClosingActiveWorkbook = True : Exit Sub
           Case System.Windows.Forms.DialogResult.No
-            ' Marking the workbook as saved stops Excel from asking its own save question after
-            ' this prompt has already been answered No.
-            Wb.Saved = True
             ' The choice is recorded as the Boolean custom property _USISaveChanges, set to
             ' False; if the property does not exist yet it is created, not linked to content.
             Dim lobjCustProps As DocumentProperties = CType(Wb.CustomDocumentProperties, DocumentProperties)
             If IsConstructed(lobjCustProps) Then
               ' don't save the workbook if the user doesn't want to save their changes
-              If IsConstructed(lobjCustProps("_USISaveChanges")) Then
-                lobjCustProps("_USISaveChanges").Value = False
+              Dim lobjSaveChangesProp As DocumentProperty = Nothing
+              Try
+                lobjSaveChangesProp = CType(lobjCustProps("_USISaveChanges"), DocumentProperty)
+              Catch
+                ' the property does not exist yet
+              End Try
+              If IsConstructed(lobjSaveChangesProp) Then
+                lobjSaveChangesProp.Value = False
               Else
                 lobjCustProps.Add("_USISaveChanges", False, MsoDocProperties.msoPropertyTypeBoolean, False)
               End If
             End If
+            ' Marking the workbook as saved stops Excel from asking its own save question after
+            ' this prompt has already been answered No.
+            Wb.Saved = True
         End Select
       End If
 
@@ -985,7 +991,11 @@ Partial Public NotInheritable Class ThisAddIn
   <DllImport("Kernel32", EntryPoint:="GetCommandLineA", _
  CharSet:=CharSet.Ansi, ExactSpelling:=True, _
  SetLastError:=True)> _
- Public Shared Function GetCommandLineA() As String
+ Private Shared Function NativeGetCommandLineA() As IntPtr
+  End Function
+
+  Public Shared Function GetCommandLineA() As String
+    Return System.Runtime.InteropServices.Marshal.PtrToStringAnsi(NativeGetCommandLineA())
   End Function
 
 #End Region
