@@ -82,7 +82,7 @@ Public Class USICaseComboBox
 			mstrDefaultValue = Value
 
 			' Trims the default to MaxLength: with MaxLength 5, "Concert" becomes "Conce".
-			If mstrDefaultValue IsNot Nothing AndAlso mstrDefaultValue.Length > MaxLength Then
+			If mstrDefaultValue IsNot Nothing AndAlso MaxLength > 0 AndAlso mstrDefaultValue.Length > MaxLength Then
 				mstrDefaultValue = Mid(mstrDefaultValue, 1, MaxLength)
 			End If
 
