@@ -612,14 +612,19 @@ Partial Public Class USIColorComboBox
 
             'The selected row is drawn with the system highlight colors
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.DrawString(strText, Me.Font, New SolidBrush(SystemColors.HighlightText), e.Bounds.X, e.Bounds.Y)
-                e.Graphics.DrawRectangle(New Pen(SystemColors.Highlight), e.Bounds)
+                e.Graphics.DrawString(strText, Me.Font, SystemBrushes.HighlightText, e.Bounds.X, e.Bounds.Y)
+                e.Graphics.DrawRectangle(SystemPens.Highlight, e.Bounds)
                 e.DrawFocusRectangle()
             Else
                 e.Graphics.FillRectangle(brRect, e.Bounds)
                 e.Graphics.DrawString(strText, fntText, brText, e.Bounds.X, e.Bounds.Y)
                 e.Graphics.DrawRectangle(penRectBorder, e.Bounds)
             End If
+
+            brText.Dispose()
+            brRect.Dispose()
+            penRectBorder.Dispose()
+            If fntText IsNot Me.Font Then fntText.Dispose()
         End If
 
     End Sub
@@ -715,7 +720,7 @@ Partial Public Class USIColorComboBox
                     intOffset = intOffset + Me.ItemHeight
 
                     'Reset initial distance between combo and dropdown box to Zero
-                    If intOffset > (Screen.PrimaryScreen.WorkingArea.Height - Me.PointToClient(New Point(0, 0)).Y) Then
+                    If intOffset > (Screen.PrimaryScreen.WorkingArea.Bottom - screenRect.Bottom) Then
                         intY = screenRect.Top - intOffset - 2
                     Else
                         'Adjust initial distance
