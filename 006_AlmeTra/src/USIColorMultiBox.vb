@@ -432,10 +432,12 @@ Public Class USIColorMultiBox
             lobjFormat.FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox
             lobjFormat.LineAlignment = StringAlignment.Center
             lobjRect = New RectangleF(0, 0, Me.Width - btnMulti.Width, Me.Height)
-            e.Graphics.DrawString(mstrMultiText, MyBase.Font, _
-               New System.Drawing.SolidBrush(CType(IIf(MyBase.Enabled, _
-               Color.Black, SystemColors.InactiveCaption), System.Drawing.Color)), _
-               lobjRect, lobjFormat)
+            Using lobjBrush As New System.Drawing.SolidBrush(CType(IIf(MyBase.Enabled, _
+               Color.Black, SystemColors.InactiveCaption), System.Drawing.Color))
+                e.Graphics.DrawString(mstrMultiText, MyBase.Font, lobjBrush, _
+                   lobjRect, lobjFormat)
+            End Using
+            lobjFormat.Dispose()
         End If
     End Sub
 
