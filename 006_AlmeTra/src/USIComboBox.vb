@@ -951,7 +951,7 @@ Partial Public Class USIComboBox
         'Add the deleted row if the selected data value is not in the list
         If astrValue <> String.Empty OrElse aintValue > 0 Then
             If Not SelectedValueExists(atblTable, astrValue, aintValue) Then
-                AddRow(atblTable, ablnFromCache, 0, astrValue, True)
+                AddRow(atblTable, ablnFromCache, aintValue, astrValue, True)
             End If
         End If
 
