@@ -68,7 +68,11 @@ Public Class USIDateMask
 
             'Get date value before resetting year formatting for the mask
             If (Me.Text <> [String].Empty) AndAlso (Me.IsNull = False) Then
-                adatDate = Me.GetDate
+                Try
+                    adatDate = Me.GetDate
+                Catch lexError As Exception
+                    adatDate = Nothing
+                End Try
             Else
                 ' Nothing is DateTime.MinValue, so the restore below is skipped for that value.
                 adatDate = Nothing
@@ -369,7 +373,7 @@ Public Class USIDateMask
             If mblnTwoDigitYear Then
                 Text = ToDateString(adatDate, mstrDateFormat)
             Else
-                Text = ToDateString(adatDate, mstrDateFormat, True)
+                Text = ToDateString(adatDate, mstrDateFormat)
             End If
             mblnValidDate = True
         End If
@@ -577,13 +581,15 @@ Public Class USIDateMask
                             End If
                         End If
                     Case 4, 6, 9, 11
-                        If (lintDay > 31) AndAlso (lintDay < 40) Then
+                        If (lintDay > 30) AndAlso (lintDay < 40) Then
                             If (aintCursorPos = mintDayStart) Then
                                 lstrDay = "30"
                                 lintDay = 30
                             Else
                                 Throw lexError
                             End If
+                        ElseIf (lintDay >= 40) Then
+                            Throw lexError
                         End If
                     Case Else
                         If (lintDay >= 32) AndAlso (lintDay < 40) Then
@@ -1206,7 +1212,7 @@ Public Class USIDateMask
 
             mblnValidDate = False
 
-        ElseIf (mblnTwoDigitYear = False) AndAlso
+        ElseIf (mintYearLength > 2) AndAlso
         CInt(lstrMaskValue.Substring(mintYearStart, mintYearLength)) = 0 Then
 
             mblnValidDate = False
