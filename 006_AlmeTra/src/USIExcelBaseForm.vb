@@ -5,6 +5,7 @@ Imports System.ComponentModel
 Imports VB = Microsoft.VisualBasic
 Imports AddIns.Util
 Imports System.Globalization
+Imports System.Linq
 Imports AddIns
 Imports AddIns.DTO
 Imports AddInManager
@@ -466,6 +467,7 @@ Partial Public Class USIExcelBaseForm
         objUSIDelegate.mobjDelegate = aobjDelegate
         aobjForm.GetType().GetEvent(astrEventName).AddEventHandler(aobjForm, aobjDelegate)
         If mobjEventHandlers.ContainsKey(strKey) Then
+            aobjForm.GetType().GetEvent(astrEventName).RemoveEventHandler(aobjForm, CType(mobjEventHandlers.Item(strKey), DelegateItem).mobjDelegate)
             mobjEventHandlers.Item(strKey) = objUSIDelegate
         Else
             mobjEventHandlers.Add(strKey, objUSIDelegate)
@@ -715,7 +717,7 @@ Partial Public Class USIExcelBaseForm
             strXMLPath &= "/" & astrPath
         End If
         objNode = mobjXML.SelectSingleNode(strXMLPath)
-        If objNode Is Nothing Then
+        If objNode Is Nothing AndAlso astrPath.Length > 0 Then
             Dim objElem As XmlElement
             objElem = mobjXML.CreateElement(astrPath)
             mobjXML.SelectSingleNode("WindowSettings/Options").AppendChild(objElem)
@@ -1083,7 +1085,7 @@ Partial Public Class USIExcelBaseForm
         objMasterDocument.LoadXml(astrMasterXML)
         objCurrentGrids = objMasterDocument.SelectNodes("WindowSettings/Grid")
 
-        For Each objCurrentGrid In objCurrentGrids
+        For Each objCurrentGrid In objCurrentGrids.Cast(Of XmlElement)().ToList()
             strTag = objCurrentGrid.GetAttribute("Tag")
             strID = objCurrentGrid.GetAttribute("ID")
 
@@ -1102,7 +1104,13 @@ Partial Public Class USIExcelBaseForm
         Next
 
         If Not IsNothing(mobjXML.SelectSingleNode("WindowSettings/Options")) Then
-            objMasterDocument.SelectSingleNode("WindowSettings/Options")
+            objNodeToReplace = objMasterDocument.ImportNode(mobjXML.SelectSingleNode("WindowSettings/Options"), True)
+            objTempGridSettings = objMasterDocument.SelectSingleNode("WindowSettings/Options")
+            If objTempGridSettings Is Nothing Then
+                objMasterDocument.DocumentElement.PrependChild(objNodeToReplace)
+            Else
+                objTempGridSettings.ParentNode.ReplaceChild(objNodeToReplace, objTempGridSettings)
+            End If
         End If
         mobjXML = objMasterDocument
     End Sub
