@@ -65,7 +65,10 @@ Public Class USILabel
         stringFormat.LineAlignment = StringAlignment.Center
 
         Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
-        e.Graphics.DrawString(mstrText, Font, New SolidBrush(Me.ForeColor), rectF, stringFormat)
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            e.Graphics.DrawString(mstrText, Font, textBrush, rectF, stringFormat)
+        End Using
+        stringFormat.Dispose()
     End Sub
 
 End Class
