@@ -150,9 +150,29 @@ Public MustInherit Class USIMaskControl
             ' ValidateText, is not offered.
             Case WM_CONTEXTMENU
                 'DO NOT call base.WndProc()
+            Case WM_PASTE
+                PasteValidated()
             Case Else
                 MyBase.WndProc(m)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Pastes clipboard text in place of the selection, through ValidateText. A rejected paste is dropped.
+    ''' </summary>
+    Private Sub PasteValidated()
+        If Enabled AndAlso Not Me.ReadOnly Then
+            Dim strClipBoardText As String = CType(Clipboard.GetDataObject.GetData(DataFormats.StringFormat), String)
+            Dim strProposedString As String = Mid(Me.Text, 1, Me.SelectionStart) & strClipBoardText & Mid(Me.Text, Me.SelectionStart + 1 + Me.SelectionLength)
+            Dim intHoldSelectionStart As Integer = Me.SelectionStart
+            Try
+                strProposedString = ValidateText(strProposedString, 0)
+                Me.Text = strProposedString
+                Me.SelectionLength = 0
+                Me.SelectionStart = intHoldSelectionStart
+            Catch ex As Exception
+            End Try
+        End If
     End Sub
 
     ''' <summary>
@@ -191,6 +211,7 @@ Public MustInherit Class USIMaskControl
                         ' Handled is set before validation, so it stays set even when ValidateText
                         ' throws.
                         e.Handled = True
+                        e.SuppressKeyPress = True
                         ' The whole proposed string is checked, with cursor position 0. If this
                         ' throws, the text and selection are left unchanged.
                         strProposedString = ValidateText(strProposedString, 0)
