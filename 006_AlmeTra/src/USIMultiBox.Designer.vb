@@ -9,7 +9,7 @@ Partial Class USIMultiBox
             components.Dispose()
         End If
 
-        ToolTip1.RemoveAll()
+        If disposing AndAlso ToolTip1 IsNot Nothing Then ToolTip1.RemoveAll()
         MyBase.Dispose(disposing)
     End Sub
 
