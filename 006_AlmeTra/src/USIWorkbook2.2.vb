@@ -99,7 +99,7 @@ Partial Public Class USIWorkbook2
         Try
             strRange = GetSelection.Name.Name
             ' Definitions are sorted by Sequence, and the paste creates new rows in that order.
-            objData = New DataView(Rows, "ID = '" & strRange & "'", "Sequence", DataViewRowState.CurrentRows)
+            objData = New DataView(Rows, "ID = '" & strRange & "'", "Sequence", DataViewRowState.CurrentRows).ToTable().DefaultView
         Catch excCom As COMException
             MessageBox.Show(Phrases.MsgNoRetrievalsInRow, Phrases.MsgInvalidRange, MessageBoxButtons.OK)
             Exit Sub
