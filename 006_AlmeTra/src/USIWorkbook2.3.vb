@@ -189,13 +189,13 @@ Partial Public Class USIWorkbook2 : Implements System.ComponentModel.INotifyProp
 
                 Me.Load(aobjWorkbook)
                 Log.WriteVerboseLog("Workbook Data Loaded", astrName)
-                Me.CheckReferenceStyle(aobjWorkbook)
                 Me.SetSecurity()
 
                 'GetDictionary Phrases
                 '------------------------------------
                 Me.Phrases = New WorkbookPhrases(objUSIDoc.OrganizationCode)
                 Me.Phrases.LoadDictionaryPhrases()
+                Me.CheckReferenceStyle(aobjWorkbook)
 
                 ' The highest existing USI_ number must be known before any sheet gets a new code
                 ' name, or generated names could repeat ones already stored.
@@ -225,6 +225,8 @@ Partial Public Class USIWorkbook2 : Implements System.ComponentModel.INotifyProp
 
             Catch ex As Exception
                 ErrorHandler.LogException(ex, True)
+            Finally
+                Me.mblnLoading = False
             End Try
 
 
