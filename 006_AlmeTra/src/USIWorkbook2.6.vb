@@ -446,7 +446,7 @@ Partial Public Class USIWorkbook2
 
       ' For sheet Sales Q1 and address $B$2:$B$40 this gives ='Sales Q1'!$B$2:$B$40. The quotes
       ' allow spaces in the sheet name.
-      strReference = "='" & objWorksheet.Name & "'!" & strAddress
+      strReference = "='" & objWorksheet.Name.Replace("'", "''") & "'!" & strAddress
       ' The third argument False makes the defined name hidden.
       aobjWorkbook.Names.Add(strName, strReference, False)
     Next
@@ -463,7 +463,7 @@ Partial Public Class USIWorkbook2
       strSheet = CStr(aobjSheets(strSheet))
       objWorksheet = CType(aobjWorkbook.Worksheets.Item(strSheet), Microsoft.Office.Interop.Excel.Worksheet)
 
-      strReference = "='" & objWorksheet.Name & "'!" & strAddress
+      strReference = "='" & objWorksheet.Name.Replace("'", "''") & "'!" & strAddress
       aobjWorkbook.Names.Add(strName, strReference, False)
       lstRef.Add(strName)
     Next
@@ -482,7 +482,7 @@ Partial Public Class USIWorkbook2
       strSheet = CStr(aobjSheets(strSheet))
       objWorksheet = CType(aobjWorkbook.Worksheets.Item(strSheet), Microsoft.Office.Interop.Excel.Worksheet)
 
-      strReference = "='" & objWorksheet.Name & "'!" & strAddress
+      strReference = "='" & objWorksheet.Name.Replace("'", "''") & "'!" & strAddress
       aobjWorkbook.Names.Add(strName, strReference, False)
       lstRef.Add(strName)
     Next
@@ -498,7 +498,7 @@ Partial Public Class USIWorkbook2
       strSheet = CStr(aobjSheets(strSheet))
       objWorksheet = CType(aobjWorkbook.Worksheets.Item(strSheet), Microsoft.Office.Interop.Excel.Worksheet)
 
-      strReference = "='" & objWorksheet.Name & "'!" & strAddress
+      strReference = "='" & objWorksheet.Name.Replace("'", "''") & "'!" & strAddress
       aobjWorkbook.Names.Add(strName, strReference, False)
       lstRef.Add(strName)
     Next
