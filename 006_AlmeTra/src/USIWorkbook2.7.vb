@@ -176,6 +176,7 @@ Partial Public Class USIWorkbook2
                         ' name resolves as a range is treated as the sheet that owns the code
                         ' name.
                         lstrBookmark = DenullString(larr(0).Item("ID"))
+                        lrngFound = Nothing
 
                         For Each lstrDupeSheet In lobjDupeSheets
                             'Try and find address USI workbbok.
@@ -194,7 +195,7 @@ Partial Public Class USIWorkbook2
                                 For Each lobjSheet In aobjWorkbook.Worksheets
                                     lstrSheetName = lobjSheet.Name
                                     If lstrSheetName <> lstrSheetWithCodeName Then
-                                        If lobjDupeSheets.Contains(lstrSheetName) Then
+                                        If lobjDupeSheets.Contains(lstrSheetName) AndAlso GetCodeName(lobjSheet) = lstrDuplicateCodeName Then
                                             ' Every other sheet sharing the code name gets a new
                                             ' value from GetNextCodeName, leaving the owner's
                                             ' tagged ranges matched to their table rows.
@@ -209,7 +210,7 @@ Partial Public Class USIWorkbook2
                         ' are renumbered, including the first one.
                         For Each lobjSheet In aobjWorkbook.Worksheets
                             lstrSheetName = lobjSheet.Name
-                            If lobjDupeSheets.Contains(lstrSheetName) Then ClearCodeName(lobjSheet)
+                            If lobjDupeSheets.Contains(lstrSheetName) AndAlso GetCodeName(lobjSheet) = lstrDuplicateCodeName Then ClearCodeName(lobjSheet)
                         Next
                     End If
                 Next
@@ -276,7 +277,8 @@ Partial Public Class USIWorkbook2
 
             ' Only the upper-cased text is compared. "FALSE" maps to CELL, "TRUE" to UPDATE, and
             ' any unknown value to CELL.
-            Select Case astrType.ToUpper()
+            astrType = astrType.ToUpper()
+            Select Case astrType
                 Case "FALSE"
                     astrType = "CELL"
                 Case "TRUE"
@@ -326,7 +328,7 @@ Partial Public Class USIWorkbook2
                 If Not astrType = "TABLE" Then lintSequence = larrRows(0).Item("Sequence") + 1
             ElseIf larrRows.Length = 0 AndAlso lstrName = String.Empty Then
                 lstrAddress = lobjSheet.Cells(aintRowIndex, aintColumnIndex).Address(Missing.Value, Missing.Value, Excel.XlReferenceStyle.xlA1)
-                lstrBookmark = "='" & lobjSheet.Name & "'!" & lstrAddress
+                lstrBookmark = "='" & lobjSheet.Name.Replace("'", "''") & "'!" & lstrAddress
                 ' New IDs come from the workbook counter; for example, NextCell 17 gives "RC_17"
                 ' and leaves the counter at 18. The last argument False adds the name as hidden.
                 lstrID = "RC_" & aobjUSIWorkbook.NextCell
@@ -394,7 +396,7 @@ Partial Public Class USIWorkbook2
         lstrAddress = lobjSheet.Columns(aintColIndex).Address(Missing.Value, Missing.Value, Excel.XlReferenceStyle.xlA1)
         ' With the defaults, Address is absolute, such as "$C:$C", giving the bookmark "='Sheet
         ' 1'!$C:$C". The quotes allow sheet names with spaces.
-        lstrBookmark = "='" & lobjSheet.Name & "'!" & lstrAddress
+        lstrBookmark = "='" & lobjSheet.Name.Replace("'", "''") & "'!" & lstrAddress
 
         If lstrID = String.Empty Then
             lstrID = "C_" & aobjUSIWorkbook.NextColumn
@@ -450,7 +452,7 @@ Partial Public Class USIWorkbook2
 
             aobjUSIWorkbook.NextRow += 1
             lstrAddress = lobjSheet.Rows(aintRowIndex).Address(Missing.Value, Missing.Value, Excel.XlReferenceStyle.xlA1)
-            lstrRange = "='" & lobjSheet.Name & "'!" & lstrAddress
+            lstrRange = "='" & lobjSheet.Name.Replace("'", "''") & "'!" & lstrAddress
             aobjWorkbook.Names.Add(lstrName, lstrRange, False)
 
             lintSequence = 1
