@@ -291,10 +291,6 @@ Partial Public Class USIWorkbook2
 
                                                 If lstrPrompt10 <> String.Empty Then
                                                     objProperties.Add("_USIPromptValues10", False, MsoDocProperties.msoPropertyTypeString, lstrPrompt10)
-
-                                                    If lstrPrompt9 <> String.Empty Then
-                                                        objProperties.Add("_USIPromptValues9", False, MsoDocProperties.msoPropertyTypeString, lstrPrompt9)
-                                                    End If
                                                 End If
                                             End If
                                         End If
