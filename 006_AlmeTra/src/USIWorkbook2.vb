@@ -262,14 +262,7 @@ Partial Public Class USIWorkbook2
         Try
             IsClosing = True
 
-            If Me.WorkbookTable.GetChanges().HasRows() OrElse
-                    Me.WorkSheetsTable.GetChanges().HasRows() OrElse
-                    Me.Columns.GetChanges().HasRows() OrElse
-                    Me.Cells.GetChanges().HasRows() OrElse
-                    Me.TableDefinitions.GetChanges().HasRows() OrElse
-                    Me.TableFields.GetChanges().HasRows() OrElse
-                    Me.Rows.GetChanges().HasRows() OrElse
-                    Me.Updates.GetChanges().HasRows() Then
+            If HasChanges() Then
                 ' Marking the workbook unsaved makes Excel prompt the user to save the pending
                 ' definition changes.
                 aobjWorkbook.Saved = False
@@ -277,8 +270,9 @@ Partial Public Class USIWorkbook2
                 If IsConstructed(lobjProperties) Then
                     ' The _USISaveChanges property is reset to False, or created as False when it
                     ' is missing.
-                    If IsConstructed(lobjProperties.Item("_USISaveChanges")) Then
-                        lobjProperties.Item("_USISaveChanges").Value = False
+                    Dim lobjSaveChanges As DocumentProperty = FindDocumentProperty(lobjProperties, "_USISaveChanges")
+                    If IsConstructed(lobjSaveChanges) Then
+                        lobjSaveChanges.Value = False
                     Else
                         lobjProperties.Add("_USISaveChanges", False, MsoDocProperties.msoPropertyTypeBoolean, False, Missing.Value)
                     End If
@@ -291,6 +285,15 @@ Partial Public Class USIWorkbook2
             ErrorHandler.LogException(ex, False)
         End Try
     End Sub
+
+    Private Shared Function FindDocumentProperty(ByVal aobjProperties As DocumentProperties, ByVal astrName As String) As DocumentProperty
+        For Each lobjProperty As DocumentProperty In aobjProperties
+            If lobjProperty.Name = astrName Then
+                Return lobjProperty
+            End If
+        Next
+        Return Nothing
+    End Function
 
     Public Sub HandleCellCopy(ByVal aobjWorkbook As Excel.Workbook)
         ' Collapses any multi-cell selection to the active cell, so only that one cell is copied.
@@ -438,12 +441,13 @@ Partial Public Class USIWorkbook2
             lobjRange = CType(aobjWorkbook.ActiveSheet, Excel.Worksheet).Columns(lintColumn)
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+            Exit Sub
         End Try
 
         Try
             ' An unnamed column throws here and is reported as having no definitions.
             lstrRangeName = DirectCast(lobjRange.Name, Excel.Name).Name
-            lobjDataView = New DataView(Columns, "ID = '" & lstrRangeName & "'", "", DataViewRowState.CurrentRows)
+            lobjDataView = New DataView(Columns, "ID = '" & lstrRangeName & "'", "", DataViewRowState.CurrentRows).ToTable().DefaultView
         Catch COMException As COMException
             MessageBox.Show(Phrases.MsgNoDefinitionsInColumn, Phrases.MsgInvalidRange, MessageBoxButtons.OK)
             Exit Sub
