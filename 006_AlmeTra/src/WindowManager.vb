@@ -223,11 +223,11 @@ Public Class WindowManager
         MapMessage(MsgStatusChanged, "Status Changed")
         MapMessage(MsgStatusNotChangedPrompt, "The status of the batch is correct.")
         MapMessage(MsgStatusNotChanged, "Status Not Changed")
-        MapMessage(MsgUndoWarningPrompt, "Undo Warning")
-        MapMessage(MsgUndoWarning, "This option will remove the selected batch id from all transactions in the batch.  The batch header will be deleted as well.  Do you want to continue?")
+        MapMessage(MsgUndoWarning, "Undo Warning")
+        MapMessage(MsgUndoWarningPrompt, "This option will remove the selected batch id from all transactions in the batch.  The batch header will be deleted as well.  Do you want to continue?")
         ' This id is already mapped above with the same text; because MapMessage replaces, the
         ' repeat changes nothing.
-        MapMessage(MsgUndoWarningPrompt, "Undo Warning")
+        MapMessage(MsgUndoWarning, "Undo Warning")
         MapMessage(MsgCannotUndoTransferred, "This option is not available for batches which have already been transferred to the general ledger.")
         MapMessage(MsgStatusChangedToPostedAR, "Status of the batch has been changed to Posted AR, as none of the items in the batch have been transferred to the General Ledger.")
         MapMessage(MsgStatusChangedToTransferred, "Status of the batch has been changed to JE Created, as all of the items in the batch have been transferred to the General Ledger.")
@@ -526,7 +526,7 @@ Public Class WindowManager
                 ' Reached when no window has this key or ablnForceNew is set. With ablnForceNew
                 ' the new form takes over the key, and the previous form is no longer reachable
                 ' through mobjWindows.
-                lfrmNewForm = CType(Activator.CreateInstance(lasmThisAssembly.GetType(astrWindow)), USIExcelBaseForm)
+                lfrmNewForm = CType(Activator.CreateInstance(lasmThisAssembly.GetType(astrWindow.Trim)), USIExcelBaseForm)
                 ' mblnOpeningPanel is True only while OpenPanelWindow is running, so forms created
                 ' on that path start out as panels before SetFormData sees them.
                 lfrmNewForm.IsPanel = mblnOpeningPanel
@@ -970,7 +970,7 @@ Public Class WindowManager
                             ' panel="true", and displaymode is absent or "panel".
                             If Not ablnOpenNewWindow Then ' Favorites
                                 lxmlAttr = CType(lxmlDoc.SelectSingleNode("command/@panel"), XmlAttribute)
-                                If lxmlAttr.InnerText = "true" Then
+                                If lxmlAttr IsNot Nothing AndAlso lxmlAttr.InnerText = "true" Then
                                     lxmlAttr = CType(lxmlDoc.SelectSingleNode("command/@displaymode"), XmlAttribute)
                                     If lxmlAttr Is Nothing OrElse lxmlAttr.InnerText = "panel" Then
                                         lblnPanel = True
@@ -995,7 +995,7 @@ Public Class WindowManager
                                         lobjParms.Add(lxmlNode.GetAttribute("name"), CType(lxmlNode.InnerXml, Integer))
 
                                     Case "string"
-                                        lobjParms.Add(lxmlNode.GetAttribute("name"), lxmlNode.InnerXml)
+                                        lobjParms.Add(lxmlNode.GetAttribute("name"), lxmlNode.InnerText)
 
                                     Case "date"
                                         ' Dates must be written month-day-year with two-digit
@@ -1094,9 +1094,10 @@ Public Class WindowManager
 
             Case "X"  'Executable
                 Try
-                    ' Errors from starting the program are ignored, and no form is returned.
+                    ' Errors from starting the program are shown in a message box, and no form is returned.
                     Shell(astrCmdLine)
                 Catch ex As Exception
+                    MsgBox(ex.ToString)
                 End Try
 
             ' Process.Start hands the command to the shell, so documents and URLs open with their
@@ -1110,7 +1111,7 @@ Public Class WindowManager
                     Dim lintPos As Integer = InStr(astrCmdLine, "@P=")
                     ' "@P=" splits the command into program and arguments. For "app.exe
                     ' @P=file.doc", "@" is at position 9, so the program is "app.exe" and the
-                    ' argument is "file.doc". Failures to start are ignored.
+                    ' argument is "file.doc". Failures to start are shown in a message box.
                     If lintPos > 0 Then
                         Dim lstrLeft As String = Mid(astrCmdLine, 1, lintPos - 1).Trim
                         Dim lstrRight As String = Mid(astrCmdLine, lintPos + 3).Trim
@@ -1122,7 +1123,7 @@ Public Class WindowManager
                     End If
 
                 Catch ex As Exception
-
+                    MsgBox(ex.ToString)
                 End Try
 
             Case "W" 'WebSite
