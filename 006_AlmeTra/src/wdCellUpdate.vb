@@ -144,9 +144,10 @@ Public Class wdCellUpdate
         'Key is sheet's code name (stored in the database), value is the sheetname
         mobjSheetNames = New Hashtable
         ' Application.Worksheets is the active workbook's sheet list. Add throws if two sheets
-        ' return the same code name.
+        ' return the same non-empty code name.
         For Each lobjSheet In ThisApplication.Worksheets
-            mobjSheetNames.Add(USIWorkbook2.GetCodeName(lobjSheet), lobjSheet.Name)
+            Dim lstrCodeName As String = USIWorkbook2.GetCodeName(lobjSheet)
+            If lstrCodeName <> String.Empty OrElse Not mobjSheetNames.ContainsKey(lstrCodeName) Then mobjSheetNames.Add(lstrCodeName, lobjSheet.Name)
         Next
 
         Call LoadDataMaps()
@@ -530,6 +531,7 @@ Public Class wdCellUpdate
 
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+            Return False
         End Try
 
         Return True
@@ -584,7 +586,7 @@ Public Class wdCellUpdate
 
             Else
 
-                dtrRows = mtblTemp.Select("Source = '" & strFieldID & "'" & " AND ID <> '" & CStr(mobjRow("ID")) & "' AND Sequence <> " & CInt(mobjRow("Sequence")))
+                dtrRows = mtblTemp.Select("Source = '" & strFieldID & "'" & " AND NOT (ID = '" & CStr(mobjRow("ID")) & "' AND Sequence = " & CInt(mobjRow("Sequence")) & ")")
 
             End If
 
@@ -610,7 +612,7 @@ Public Class wdCellUpdate
                 dtrRows = mtblTemp.Select("Source = '" & strFieldID & "' AND Sheet = '" & mstrCodeName & "'")
             Else
 
-                dtrRows = mtblTemp.Select("Source = '" & strFieldID & "' AND Sheet = '" & mstrCodeName & "' AND ID <> '" & CStr(mobjRow("ID")) & "' AND Sequence <> " & CInt(mobjRow("Sequence")))
+                dtrRows = mtblTemp.Select("Source = '" & strFieldID & "' AND Sheet = '" & mstrCodeName & "' AND NOT (ID = '" & CStr(mobjRow("ID")) & "' AND Sequence = " & CInt(mobjRow("Sequence")) & ")")
 
             End If
 
@@ -626,7 +628,7 @@ Public Class wdCellUpdate
                 If UpdateRowIsSelected() = False Then
                     dtrRows = mtblTemp.Select("(Source = 'JE112' OR Source = 'JE100') AND Sheet = '" & mstrCodeName & "'")
                 Else
-                    dtrRows = mtblTemp.Select("(Source = 'JE112' OR Source = 'JE100')  AND Sheet = '" & mstrCodeName & "' AND ID <> '" & CStr(mobjRow("ID")) & "' AND Sequence <> " & CInt(mobjRow("Sequence")))
+                    dtrRows = mtblTemp.Select("(Source = 'JE112' OR Source = 'JE100')  AND Sheet = '" & mstrCodeName & "' AND NOT (ID = '" & CStr(mobjRow("ID")) & "' AND Sequence = " & CInt(mobjRow("Sequence")) & ")")
                 End If
 
 
@@ -1109,8 +1111,9 @@ Public Class wdCellUpdate
         ' mblnLoaded is False while the grid's DataSource is replaced. This keeps the rebuild's
         ' own row removals from being taken as user deletes.
         If ClassModule.IsConstructed(e) AndAlso mblnLoaded Then
-            ' Get each row in mtblTemp
-            For Each dtrChild In mtblTemp.Rows
+            ' Get each row shown from mtblTemp
+            For Each dtrView As DataRowView In mtblTemp.DefaultView
+                dtrChild = dtrView.Row
 
                 blnFound = False
                 strChildID = StdFuncs.DenullString(dtrChild.Item("ID"))
