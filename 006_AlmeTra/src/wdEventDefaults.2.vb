@@ -151,15 +151,18 @@ Partial Public Class wdEventDefaults
     mobjSheetNames = New Hashtable
 
     ' This builds a map from the USICodeName custom property to the sheet name. Hashtable.Add
-    ' throws if two sheets yield the same key.
+    ' throws if two sheets yield the same non-empty key.
     For Each objSheet In ThisApplication.Worksheets
+      strCodeName = String.Empty
       For intIndex As Integer = 1 To objSheet.CustomProperties.Count
         If objSheet.CustomProperties.Item(intIndex).Name = "USICodeName" Then
           strCodeName = objSheet.CustomProperties.Item(intIndex).Value.ToString
           Exit For
         End If
       Next
-      mobjSheetNames.Add(strCodeName, objSheet.Name)
+      If strCodeName <> String.Empty OrElse Not mobjSheetNames.ContainsKey(strCodeName) Then
+        mobjSheetNames.Add(strCodeName, objSheet.Name)
+      End If
     Next
 
     If mobjType = WorkbookType.GL Then
@@ -258,8 +261,7 @@ Partial Public Class wdEventDefaults
         ' pixels shorter, while Sheet mode ends up 24 pixels shorter.
         Me.SetBounds(Me.Location.X, Me.Location.Y, Me.Width, Me.Height - 24)
         If mstrMode = wdEventDefaults.Mode.Sheet Then
-          ' The title uses the active sheet's name, not mshSheet.
-          Me.Text = CType(ThisApplication.ActiveSheet, Excel.Worksheet).Name & " " & USIOffice.Phrases.LookUp(PhraseIDs.Defaults)
+          Me.Text = mshSheet.Name & " " & USIOffice.Phrases.LookUp(PhraseIDs.Defaults)
         Else
           Me.SetBounds(Me.Location.X, Me.Location.Y, Me.Width, Me.Height - 24)
           Me.Text = USIOffice.Phrases.LookUp(PhraseIDs.Workbook) & " " & USIOffice.Phrases.LookUp(PhraseIDs.Defaults)
