@@ -269,7 +269,9 @@ Partial Public Class wdEventDefaults
 					End If
 				End If
 			End If
-			Call cboSource.SetSelectedValue(String.Empty)
+			If mstrMode <> Mode.Column Then
+				Call cboSource.SetSelectedValue(String.Empty)
+			End If
 		End If
 	End Sub
 
@@ -404,6 +406,7 @@ Partial Public Class wdEventDefaults
 
 #Region "Save Code"
 	Private Function Save() As Boolean
+		Dim blnNewRow As Boolean
 		Try
 			If (chkDelete.Checked) Then
 				If Not mobjRow Is Nothing Then
@@ -412,6 +415,7 @@ Partial Public Class wdEventDefaults
 					If mstrMode <> Mode.WorkBook Then
 						mobjRow.Delete()
 					Else
+						mobjRow.BeginEdit()
 						mobjRow.Item("BegFYP") = ""
 						mobjRow.Item("EndFYP") = ""
 						mobjRow.Item("FiscalYrDifference") = DBNull.Value
@@ -436,6 +440,7 @@ Partial Public Class wdEventDefaults
 						mobjRow.Item("BookStatusTo") = ""
 						mobjRow.Item("BookDateTo") = DBNull.Value
 						mobjRow.Item("BookDateFrom") = DBNull.Value
+						mobjRow.EndEdit()
 					End If
 
 					'Clear values
@@ -504,7 +509,9 @@ Partial Public Class wdEventDefaults
 							mobjRow("ID") = mstrCodeName
 							mtblWorksheets.Rows.Add(mobjRow)
 					End Select
+					blnNewRow = Not mobjRow Is Nothing
 				End If
+				mobjRow.BeginEdit()
 
 				SaveGL()
 
@@ -528,14 +535,22 @@ Partial Public Class wdEventDefaults
 						Case Mode.WorkBook
 					End Select
 				End With
+				mobjRow.EndEdit()
 			End If
 
 			' Raised after both a delete and a save so listeners re-read the stored defaults.
 			RaiseEvent ReloadDefaults(Me, Nothing)
 		Catch ex As Exception
 			Call ErrorHandler.LogException(ex, True)
-			' Reverts the partial edits made to the row before the failure.
-			mobjRow.RejectChanges()
+			' Reverts the partial edits made to the row by this attempt, and drops a row it added.
+			If Not mobjRow Is Nothing Then
+				mobjRow.CancelEdit()
+				If blnNewRow Then
+					mobjRow.RejectChanges()
+					mobjRow = Nothing
+				End If
+			End If
+			Return False
 		End Try
 
 		Return True
