@@ -220,7 +220,7 @@ Partial Public Class wdEventDefaults
                             strMessage.Append(vbCrLf)
                         End If
                         'Check Rows
-                        colFoundRows = mtblRows.Select("Sheet = '" & mstrCodeName & "' AND " & objUseCriteria.Replace("Z", "S"))
+                        colFoundRows = mtblRows.Select(objUseCriteria.Replace("Z", "W"))
                         If colFoundRows.Length > 0 Then
                             blnFound = True
                             strMessage.Append(Phrases.LookUp(1072) & ": ")
@@ -381,7 +381,7 @@ Partial Public Class wdEventDefaults
         If Not aobjStatusFrom.Enabled Then Return True
 
         Try
-            If sender Is aobjStatusFrom OrElse sender Is aobjStatusFrom Then
+            If sender Is aobjStatusFrom OrElse sender Is aobjStatusTo Then
                 Dim strFrom As String = DenullString(aobjStatusFrom.SelectedValue)
                 Dim strTo As String = DenullString(aobjStatusTo.SelectedValue)
 
