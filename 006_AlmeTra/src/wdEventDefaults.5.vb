@@ -314,6 +314,7 @@ Partial Public Class wdEventDefaults
 
   Private Sub ClearUtilizationControls()
     'Reset controls to default values
+    lblUtilDesc.Text = ""
     mltRelSpace.SetSelectedValue("")
     mltBookSpace.SetSelectedValue("")
     mltBookType.SetSelectedValue("")
