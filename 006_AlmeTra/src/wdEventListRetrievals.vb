@@ -533,7 +533,7 @@ Public Class wdEventListRetrievals
 
     ''' <summary>
     ''' Only visible worksheets enter mobjSheetNames and the sheet combo, so hidden sheets cannot be
-    ''' chosen. Hashtable.Add throws on a repeated code name.
+    ''' chosen. Hashtable.Add throws on a repeated non-empty code name.
     ''' </summary>
     Private Sub LoadControls()
         Dim tblSheets As DataTable
@@ -553,7 +553,7 @@ Public Class wdEventListRetrievals
             If objSheet.Visible = Excel.XlSheetVisibility.xlSheetVisible Then
                 Dim strSheetCodeName As String = GARSAZAWorkbook2.GetCodeName(objSheet)
                 Dim strSheetDisplayName As String = objSheet.Name
-                mobjSheetNames.Add(strSheetCodeName, strSheetDisplayName)
+                If strSheetCodeName <> String.Empty OrElse Not mobjSheetNames.ContainsKey(strSheetCodeName) Then mobjSheetNames.Add(strSheetCodeName, strSheetDisplayName)
                 drSheet = tblSheets.NewRow
                 drSheet("CODE") = strSheetCodeName
                 drSheet("DISPLAY") = strSheetDisplayName
@@ -569,6 +569,7 @@ Public Class wdEventListRetrievals
 
     Private Sub LoadGrid()
         LoadRetrievalDatamaps()
+        LoadRetrievalsDataGridView()
         SetFilter()
     End Sub
 
@@ -963,7 +964,7 @@ Public Class wdEventListRetrievals
                     strValue = txtColumn.Text.Trim
                     intColumn = ConvertLetterToCol(Mid(strValue, 1, 1))
                     If strValue.Length > 1 Then
-                        intColumn += ConvertLetterToCol(Mid(strValue, 2, 1))
+                        intColumn = intColumn * 26 + ConvertLetterToCol(Mid(strValue, 2, 1))
                     End If
                     strColDesc = GetColDesc(CStr(cboSheet.SelectedValue), intColumn)
 
@@ -1104,9 +1105,11 @@ Public Class wdEventListRetrievals
 
             rctDescription = New RectangleF(0, 0, lblDesc.Width, lblDesc.Height)
 
-            e.Graphics.DrawString(strText, Font, New SolidBrush(Color.Black), rctDescription, objStringFormat)
+            e.Graphics.DrawString(strText, Font, Brushes.Black, rctDescription, objStringFormat)
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+        Finally
+            objStringFormat.Dispose()
         End Try
     End Sub
 
