@@ -281,8 +281,9 @@ Public Class wdEventPrompt
         mobjSheetNames = New Hashtable
         For Each thisWorksheet In ThisApplication.Worksheets
             ' Keyed by code name so lookups from stored rows still work after a sheet is renamed.
-            ' Hashtable.Add throws if two worksheets report the same code name.
-            mobjSheetNames.Add(GARSAZAWorkbook2.GetCodeName(thisWorksheet), thisWorksheet.Name)
+            ' Hashtable.Add throws if two worksheets report the same non-empty code name.
+            Dim strCodeName As String = GARSAZAWorkbook2.GetCodeName(thisWorksheet)
+            If strCodeName <> String.Empty OrElse Not mobjSheetNames.ContainsKey(strCodeName) Then mobjSheetNames.Add(strCodeName, thisWorksheet.Name)
         Next
 
         LoadFiscalPeriod()
@@ -628,7 +629,6 @@ Public Class wdEventPrompt
 
         End If
 
-        mintEventID = cboEvent.EventID
         Me.Cursor = Cursors.Arrow
 
     End Sub
@@ -671,11 +671,11 @@ Public Class wdEventPrompt
             ltblContract.Columns.Add("CA200_SEQ", GetType(System.Int32))
             ltblContract.Columns.Add("COMP_CONTRACT", GetType(System.String))
 
-            ' An empty description in the event args triggers a lookup by ID. A zero ID leaves the
-            ' label blank.
-            If e.EventDesc = "" Then
-                If e.EventID > 0 Then
-                    lblEventDesc.Text = SpreadSheetFunctions.GetEventDescription(mstrOrgCode, e.EventID)
+            ' Missing event args or an empty description triggers a lookup by ID. A zero ID leaves
+            ' the label blank.
+            If e Is Nothing OrElse e.EventDesc = "" Then
+                If intEventID > 0 Then
+                    lblEventDesc.Text = SpreadSheetFunctions.GetEventDescription(mstrOrgCode, intEventID)
                 End If
             Else
                 lblEventDesc.Text = e.EventDesc
