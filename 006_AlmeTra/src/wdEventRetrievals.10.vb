@@ -193,7 +193,7 @@ Partial Public Class wdEventRetrievals
         If txtAccountTo.Visible AndAlso txtAccountTo.Enabled AndAlso txtAccountFrom.Text.Trim > txtAccountTo.Text.Trim Then
             Utils.MsgBox(GARSAZAOffice.Phrases.LookUp(1042), MessageBoxButtons.OK, GARSAZAOffice.Phrases.LookUp(1043))
             Return False
-        ElseIf txtSubAccountTo.Visible AndAlso txtAccountTo.Enabled AndAlso txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim Then
+        ElseIf txtSubAccountTo.Visible AndAlso txtSubAccountTo.Enabled AndAlso txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim Then
             Utils.MsgBox(GARSAZAOffice.Phrases.LookUp(1044), MessageBoxButtons.OK, GARSAZAOffice.Phrases.LookUp(1045))
             Return False
         End If
