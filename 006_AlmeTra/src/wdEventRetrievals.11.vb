@@ -221,8 +221,9 @@ Partial Public Class wdEventRetrievals
                         ' In Row mode only finding a row matters, because EnableEventControls is
                         ' then called without it.
                         rows = mtblColumns.Select("Sheet = '" & mstrCodeName & "'")
-                        For Each objRow In rows
-                            If StdFuncs.DenullString(objRow.Item("UseTransInfo")) <> String.Empty Then
+                        For Each objColRow As DataRow In rows
+                            If StdFuncs.DenullString(objColRow.Item("UseTransInfo")) <> String.Empty Then
+                                objRow = objColRow
                                 Exit For
                             End If
                         Next
@@ -529,6 +530,7 @@ Partial Public Class wdEventRetrievals
 #Region " Utilization Information "
 
     Private Sub ClearUtilizationControls()
+        lblUtilDesc.Text = ""
         mltRelSpace.SetSelectedValue("")
         mltBookSpace.SetSelectedValue("")
         mltBookType.SetSelectedValue("")
@@ -588,8 +590,9 @@ Partial Public Class wdEventRetrievals
                         rows = mtblColumns.Select("Sheet = '" & mstrCodeName & "'")
                         ' In Row mode only finding a row matters, because
                         ' EnableUtilizationControls is then called without it.
-                        For Each objRow In rows
-                            If StdFuncs.DenullString(objRow.Item("UseUtilization")) <> String.Empty Then
+                        For Each objColRow As DataRow In rows
+                            If StdFuncs.DenullString(objColRow.Item("UseUtilization")) <> String.Empty Then
+                                objRow = objColRow
                                 Exit For
                             End If
                         Next
