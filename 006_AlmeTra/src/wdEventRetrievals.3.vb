@@ -271,7 +271,7 @@ Partial Public Class wdEventRetrievals
 
         Try
             mintRetrievalsSplitter = CType(OtherSettings("")("VerticalBar2Position").InnerText, Integer)
-            If mintRetrievalsSplitter < 45 OrElse mintRetrievalsSplitter >= 40 Then
+            If mintRetrievalsSplitter <= 24 OrElse mintRetrievalsSplitter >= 100 Then
                 'Put bar about a quarter of the way down
                 mintRetrievalsSplitter = 25
             End If
