@@ -467,8 +467,8 @@ Partial Public Class wdEventRetrievals
         If objRow Is Nothing OrElse DenullString(objRow.Item("UseTransInfo")) = String.Empty Then
             objRow = mtblWorkSheets.Rows.Find(Me.mstrCodeName)
             If objRow Is Nothing OrElse DenullString(objRow.Item("UseTransInfo")) = String.Empty Then
-                ' Rows(0) raises on an empty workbook table instead of returning Nothing.
-                objRow = mtblWorkbook.Rows(0)
+                ' An empty workbook table leaves objRow as Nothing, so the blank choice is selected.
+                If mtblWorkbook.Rows.Count > 0 Then objRow = mtblWorkbook.Rows(0) Else objRow = Nothing
                 If objRow Is Nothing OrElse DenullString(objRow.Item("UseTransInfo")) = String.Empty Then
                     cboUseEvent.SetSelectedValue("")
                 Else
@@ -547,7 +547,7 @@ Partial Public Class wdEventRetrievals
         If objRow Is Nothing OrElse DenullString(objRow.Item("UseUtilization")) = String.Empty Then
             objRow = mtblWorkSheets.Rows.Find(Me.mstrCodeName)
             If objRow Is Nothing OrElse DenullString(objRow.Item("UseUtilization")) = String.Empty Then
-                objRow = mtblWorkbook.Rows(0)
+                If mtblWorkbook.Rows.Count > 0 Then objRow = mtblWorkbook.Rows(0) Else objRow = Nothing
                 If objRow Is Nothing OrElse DenullString(objRow.Item("UseUtilization")) = String.Empty Then
                     cboUseUtilization.SetSelectedValue("")
                 Else
