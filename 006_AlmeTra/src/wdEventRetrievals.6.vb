@@ -166,7 +166,7 @@ Partial Public Class wdEventRetrievals
                 If blnExit Then
                     mobjRow = Nothing
                     ClearControls()
-                End If
+                Else
 
                 LoadGLAccountData()
 
@@ -198,6 +198,7 @@ Partial Public Class wdEventRetrievals
                 End If
 
                 EnableDisableControls()
+                End If
             End If
 
             ' Counts retrieval rows flagged DEL = True. This only ever disables Apply; it is never
