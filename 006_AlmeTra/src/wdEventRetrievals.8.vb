@@ -306,22 +306,16 @@ Partial Public Class wdEventRetrievals
                 Select Case i
                     Case 1
                         Me.lblTA1.Visible = False : Me.mltTA1.Visible = False
-                        blnUseTransAnalysis1 = True
                     Case 2
                         Me.lblTA2.Visible = False : Me.mltTA2.Visible = False
-                        blnUseTransAnalysis1 = True
                     Case 3
                         Me.lblTA3.Visible = False : Me.mltTA3.Visible = False
-                        blnUseTransAnalysis1 = True
                     Case 4
                         Me.lblTA4.Visible = False : Me.mltTA4.Visible = False
-                        blnUseTransAnalysis2 = True
                     Case 5
                         Me.lblTA5.Visible = False : Me.mltTA5.Visible = False
-                        blnUseTransAnalysis2 = True
                     Case 6
                         Me.lblTA6.Visible = False : Me.mltTA6.Visible = False
-                        blnUseTransAnalysis2 = True
                 End Select
             Else
                 Select Case i
