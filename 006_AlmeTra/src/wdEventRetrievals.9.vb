@@ -220,6 +220,8 @@ Partial Public Class wdEventRetrievals
             End With
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+
+            Return False
         End Try
 
         Return True
@@ -266,6 +268,7 @@ Partial Public Class wdEventRetrievals
 
                             'Contract
                             .Item("Contract") = DBNull.Value
+                            .Item("ContractDesc") = ""
                             If Me.cboContract.Enabled AndAlso StdFuncs.DenullString(Me.cboContract.SelectedValue) <> String.Empty AndAlso StdFuncs.DenullInteger(Me.cboContract.SelectedValue) > 0 Then
                                 .Item("Contract") = StdFuncs.DenullInteger(Me.cboContract.SelectedValue)
                                 .Item("ContractDesc") = Me.cboContract.Text
@@ -328,6 +331,7 @@ Partial Public Class wdEventRetrievals
                         .Item("StatusTo") = ""
                         .Item("EndDateFrom") = DBNull.Value
                         .Item("EndDateTo") = DBNull.Value
+                        .Item("EndDateRange") = ""
                         .Item("Function") = DBNull.Value
                         .Item("Contract") = DBNull.Value
                         .Item("ContractDesc") = ""
@@ -345,6 +349,7 @@ Partial Public Class wdEventRetrievals
                 .Item("StatusTo") = ""
                 .Item("EndDateFrom") = DBNull.Value
                 .Item("EndDateTo") = DBNull.Value
+                .Item("EndDateRange") = ""
                 .Item("Function") = DBNull.Value
                 .Item("Contract") = DBNull.Value
                 .Item("ContractDesc") = ""
@@ -516,6 +521,7 @@ Partial Public Class wdEventRetrievals
                             .Item("BegAcctMasked") = StdFuncs.DenullString(drGL.Item("GL001_ACCOUNT_MASKED"))
                         Else
                             .Item("BegAcctMasked") = Me.txtAccountFrom.Text
+                            .Item("BegAcctDesc") = ""
                         End If
                     End If
 
@@ -559,6 +565,8 @@ Partial Public Class wdEventRetrievals
                     .Item("BegAcct") = ""
                     .Item("EndAcct") = ""
                     .Item("Summary") = ""
+                    .Item("BegAcctDesc") = ""
+                    .Item("BegAcctMasked") = ""
                     .Item("EndAcctDesc") = ""
                     .Item("EndAcctMasked") = ""
                     .Item("BegSubAcct") = ""
@@ -605,6 +613,7 @@ Partial Public Class wdEventRetrievals
                 .Item("TransType") = ""
                 .Item("TransDateFrom") = DBNull.Value
                 .Item("TransDateTo") = DBNull.Value
+                .Item("TransDateRange") = ""
             End If
         End With
     End Sub
