@@ -220,6 +220,7 @@ Partial Public Class wdEventRun
         Catch ex As Exception
         End Try
 
+        Try
         For Each dr In resultsTable.Rows
             intCol = CInt(dr("Column"))
             intRow = CInt(dr("Row"))
@@ -233,11 +234,13 @@ Partial Public Class wdEventRun
         ' covers.
         CreateTables(mobjTableResults)
 
-        Try
-            ThisApplication.CalculateFull()
-            ThisApplication.Calculation = objCalculation
+        Finally
+            Try
+                ThisApplication.CalculateFull()
+                ThisApplication.Calculation = objCalculation
 
-        Catch ex As Exception
+            Catch ex As Exception
+            End Try
         End Try
 
         lblProgress.Text = USIOffice.Phrases.LookUp(1325)
