@@ -124,9 +124,9 @@ Partial Public Class wdEventRun
                 Exit For
             End If
         Next
-        ' The name points at the top-left cell of arngRange as a relative address. For example, a
-        ' range starting at B10 on sheet Data gives ='Data'!B10.
-        lstrAddress = arngRange.Range("A1").Address(False, False)
+        ' The name points at the top-left cell of arngRange as an absolute address. For example, a
+        ' range starting at B10 on sheet Data gives ='Data'!$B$10.
+        lstrAddress = arngRange.Range("A1").Address(True, True)
 
         lstrReference = "='" & arngRange.Worksheet.Name & "'" & "!" & lstrAddress
 
