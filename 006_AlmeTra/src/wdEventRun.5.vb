@@ -180,7 +180,7 @@ Partial Public Class wdEventRun
                                 End If
                             End If
 
-                        Case "JE210", "JE211", "JE212"
+                        Case "JE210", "JE211", "JE212", "JE213", "JE214", "JE215"
                             GetUpdateRangeValue(astrSheet, lngRow, lngColumn, "STRING", dobjValue, dvSource, 1000000000, 0, False, False)
                             If dobjValue IsNot Nothing Then
                                 If StdFuncs.DenullString(dobjValue).Trim <> String.Empty Then
