@@ -377,10 +377,14 @@ Partial Public Class wdEventRun
             mstrTaxOrg = arowGL101.GL101_ORG_CODE
         End If
 
-        ' Takes the rate with the latest effective date strictly before today, so a rate that
-        ' starts today is not used until tomorrow. If no rate row matches, indexing the first
-        ' result throws, and nothing in this method catches it.
-        decTaxRate = DenullDecimal(mtblTaxRates.Select("EV373_TAX_RES_TYPE = '" & astrTaxType & "' AND EV373_TAX_RES_CODE = '" & astrTaxCode & "' AND EV373_EFF_DATE < '" & CStr(Convert.ToDateTime(Date.Today.Date)) & "'", "EV373_EFF_DATE DESC")(0).Item("EV373_RATE"))
+        ' Takes the rate with the latest effective date on or before today. If no rate row
+        ' matches, a message is shown and no rows are created.
+        Dim vecRateRows() As DataRow = mtblTaxRates.Select("EV373_TAX_RES_TYPE = '" & astrTaxType & "' AND EV373_TAX_RES_CODE = '" & astrTaxCode & "' AND EV373_EFF_DATE <= '" & CStr(Convert.ToDateTime(Date.Today.Date)) & "'", "EV373_EFF_DATE DESC")
+        If vecRateRows.Length = 0 Then
+            Utils.MsgBox(USIOffice.Phrases.LookUp(1365) & " " & astrTaxType & CStr(Utils.IIf(astrTaxCode.Trim() = String.Empty, "", " " & astrTaxCode)) & ".", MessageBoxButtons.OK, USIOffice.Phrases.LookUp(1126))
+            Return False
+        End If
+        decTaxRate = DenullDecimal(vecRateRows(0).Item("EV373_RATE"))
 
         decUnits = DenullDecimal(rowTAX.Item("EV370_PER_NBR_UNITS"))
         strRounding = DenullString(CObj(rowTAX.Item("EV370_ROUND_CHRG")))
@@ -613,8 +617,10 @@ Partial Public Class wdEventRun
             mobjTaxGLAccounts.Add(strKey, strGLAcct)
 
         Catch ex As Exception
-            ' On an exception nothing is cached, and the ByRef outputs keep the values they came
-            ' in with. The next call for the same key queries again.
+            ' On an exception nothing is cached, and the ByRef outputs are set to empty strings.
+            ' The next call for the same key queries again.
+            astrGLAccount = String.Empty
+            astrGLSubAccount = String.Empty
             ErrorHandler.LogException(ex, True)
         End Try
     End Sub
