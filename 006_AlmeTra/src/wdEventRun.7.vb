@@ -108,10 +108,10 @@ Partial Public Class wdEventRun
 
     If IsNotConstructed(mobjTaxResources) Then mobjTaxResources = New Dictionary(Of String, DataRow)
 
-    ' The effective date is not part of the key, so the row found for the first date asked is
-    ' returned for every later date with the same org, type and code. A miss is cached as Nothing,
+    ' The effective date is part of the key, so each date with the same org, type and code gets
+    ' its own row. A miss is cached as Nothing,
     ' so it is not asked for again.
-    strKey = astrOrgCode & "|" & astrTaxType & "|" & astrTaxCode
+    strKey = astrOrgCode & "|" & astrTaxType & "|" & astrTaxCode & "|" & aobjEffDate.Ticks.ToString
     If mobjTaxResources.ContainsKey(strKey) Then
       rowReturn = mobjTaxResources(strKey)
     Else
