@@ -160,8 +160,10 @@ Partial Public Class wdEventRun : Inherits USIExcelBaseForm
             Exit Sub
 
         Catch ex As InvalidCastException
-            ' A non-numeric economic-impact cell fails in CDec and ends up here, with nothing
-            ' logged or sent.
+            ' A non-numeric economic-impact cell fails in CDec and ends up here; it is logged
+            ' and nothing is sent.
+            ErrorHandler.LogException(ex, True)
+
             If Not tlngTransaction Is Nothing Then tlngTransaction.Rollback()
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
