@@ -186,7 +186,7 @@ Public Class wdGLAccounts
         ' means no preset account.
         mstrAccountForSubSelection = StdFuncs.DenullString(aobjData("GLAccount"))
         If aobjData.Contains("DoNotAllowInactive") Then
-            mblnDoNotAllowInactive = aobjData.Contains("DoNotAllowInactive")
+            mblnDoNotAllowInactive = CBool(aobjData("DoNotAllowInactive"))
         Else
             mblnDoNotAllowInactive = False
         End If
