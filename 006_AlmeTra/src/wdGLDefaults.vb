@@ -411,10 +411,10 @@ Public Class wdGLDefaults
 
     End Sub
     ''' <summary>
-    ''' The adjust-by-organization option applies only when the "**" org row is selected.
+    ''' The adjust-by-organization option applies only at workbook level, when the "**" org row is selected.
     ''' </summary>
     Private Sub SetAdjustFYPVisible()
-        If StdFuncs.DenullString(cboOrg.SelectedValue) = "**" Then
+        If mstrMode = Mode.WorkBook AndAlso StdFuncs.DenullString(cboOrg.SelectedValue) = "**" Then
             chkAdjustFYP.Visible = True
         Else
             chkAdjustFYP.Visible = False
@@ -445,7 +445,7 @@ Public Class wdGLDefaults
                 ' handler.
                 chkAdjustFYP.Visible = True
                 If mstrMode = Mode.Sheet Then
-                    Me.Text = CType(ThisApplication.ActiveSheet, Microsoft.Office.Interop.Excel.Worksheet).Name & " " & USIOffice.Phrases.LookUp(1060)
+                    Me.Text = mshSheet.Name & " " & USIOffice.Phrases.LookUp(1060)
                     ' panSource, 25 pixels high, is hidden in this mode, so the form is shortened
                     ' by the same amount.
                     Me.SetBounds(Me.Location.X, Me.Location.Y, Me.Width, Me.Height - 25)
@@ -965,7 +965,7 @@ Public Class wdGLDefaults
 
             Select Case mstrMode
                 Case Mode.Sheet
-                    objRow = mtblWorkbook.Rows(0)
+                    objRow = If(mtblWorkbook.Rows.Count > 0, mtblWorkbook.Rows(0), Nothing)
                     ' For a sheet, event info set on the workbook preselects "W".
                     If ClassModule.IsNotConstructed(Me.mobjRow) AndAlso StdFuncs.DenullString(objRow("UseTransInfo")) <> String.Empty Then
                         cboUseEvent.SetSelectedValue("W")
@@ -992,7 +992,7 @@ Public Class wdGLDefaults
             End Select
 
             'Sources---------------------------------
-            cboSource.SetSelectedValue(String.Empty)
+            If mstrMode <> Mode.Column Then cboSource.SetSelectedValue(String.Empty)
 
 
         End If
@@ -1228,16 +1228,19 @@ Public Class wdGLDefaults
         Dim strEndFYP As String
 
         Dim objRow As DataRow
+        Dim blnNewRow As Boolean
 
         Try
             If chkDelete.Checked Then
                 If Not mobjRow Is Nothing Then
+                    If Not ValidateReferences() Then Return False
                     ' Sheet and column rows are deleted from the shared table. The workbook row is
                     ' never removed; instead it is reset to "**", AdjustFYP "N" and empty period
                     ' and event fields, because other levels read Rows(0).
                     If mstrMode <> Mode.WorkBook Then
                         mobjRow.Delete()
                     Else
+                        mobjRow.BeginEdit()
                         mobjRow("Org") = "**"
                         mobjRow("AdjustFYP") = "N"
                         mobjRow("BegFYP") = ""
@@ -1253,6 +1256,7 @@ Public Class wdGLDefaults
                         mobjRow("StatusTo") = ""
                         mobjRow("EndDateTo") = DBNull.Value
                         mobjRow("EndDateFrom") = DBNull.Value
+                        mobjRow.EndEdit()
 
                     End If
                     txtDesc.Text = ""
@@ -1293,12 +1297,13 @@ Public Class wdGLDefaults
                 End If
 
 
-                ' The workbook row is expected to exist already. Column rows come from
+                ' An empty workbook table gets its row here. Column rows come from
                 ' GetNewColumn, and sheet rows are keyed by the code name in ID.
                 If mobjRow Is Nothing Then
                     Select Case mstrMode
                         Case Mode.WorkBook
-                            'The workbook row has already been created we just need to update it
+                            mobjRow = mtblWorkbook.NewRow
+                            mtblWorkbook.Rows.Add(mobjRow)
                         Case Mode.Column
                             mobjRow = USIWorkbook2.GetNewColumn(ThisWorkbook, Me.mobjUSIWorkbook, mtblDefaults, Me.mrngRange.Column, Nothing)
                         Case Mode.Sheet
@@ -1306,7 +1311,9 @@ Public Class wdGLDefaults
                             mobjRow("ID") = mstrCodeName
                             mtblWorksheets.Rows.Add(mobjRow)
                     End Select
+                    blnNewRow = Not mobjRow Is Nothing
                 End If
+                mobjRow.BeginEdit()
 
                 objRow = mobjRow
                 'GL Definitions section
@@ -1397,6 +1404,7 @@ Public Class wdGLDefaults
                         'Do nothing
 
                 End Select
+                mobjRow.EndEdit()
             End If
             ' Raised after a delete as well as after an update, so listeners reload the shared
             ' tables in both cases.
@@ -1407,7 +1415,13 @@ Public Class wdGLDefaults
             ErrorHandler.LogException(ex, True)
             ' Undoes pending edits on the row after a failed save, leaving the shared table as it
             ' was before the attempt.
-            Me.mobjRow.RejectChanges()
+            If Not Me.mobjRow Is Nothing Then
+                Me.mobjRow.CancelEdit()
+                If blnNewRow Then
+                    Me.mobjRow.RejectChanges()
+                    Me.mobjRow = Nothing
+                End If
+            End If
         End Try
 
         Return False
@@ -1600,7 +1614,7 @@ Public Class wdGLDefaults
                         objReturnMsg.Append(Utils.vbCrLf)
                     End If
 
-                    objLevelRows = mtblRows.Select("Sheet = '" & mstrCodeName & "' AND " & strDelete.Replace("Z", "S"))
+                    objLevelRows = mtblRows.Select(strDelete.Replace("Z", "W"))
                     If objLevelRows.Length > 0 Then
                         ContainsReference = True
                         objReturnMsg.Append(USIOffice.Phrases.LookUp(1072) & ": ")
@@ -1917,7 +1931,7 @@ Public Class wdGLDefaults
 
                         If mobjCurrencies Is Nothing Then
                             panCurrency.Visible = False
-                        ElseIf mobjCurrencies.Count = 1 Then
+                        ElseIf mobjCurrencies.Count <= 1 Then
                             panCurrency.Visible = False
                         Else
                             panCurrency.Visible = True
@@ -2378,6 +2392,10 @@ Public Class wdGLDefaults
             ' after the row data is in place.
             If Me.mblnLoaded = True Then
                 EnableFYP()
+                If mblnDisableFYP Then
+                    nmkRelYear.Enabled = True
+                    nmkRelPeriod.Enabled = True
+                End If
             End If
             cboSource.Enabled = True
             cboGroup.Enabled = True
