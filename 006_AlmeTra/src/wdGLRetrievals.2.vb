@@ -28,9 +28,11 @@ Partial Public Class wdGLRetrievals
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' This sits outside the disposing check, so every Dispose call clears all tooltip text,
+        ' This runs only on an explicit Dispose, where it clears all tooltip text,
         ' and it does so before the base class disposes.
-        objToolTip.RemoveAll()
+        If disposing Then
+            objToolTip.RemoveAll()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 
