@@ -410,9 +410,8 @@ Partial Public Class wdGLRetrievals
                 With drv
 
                     If StdFuncs.DenullInteger(drv("Event")) > 0 Then
-                        ' The description comes from the form's SelectEvent.EventID, not from the
-                        ' row's own Event value; the row value only decides whether to fill it.
-                        drv("EventDesc") = SpreadSheetFunctions.GetEventDescription(mstrOrgCode, Me.SelectEvent.EventID)
+                        ' The description comes from the row's own Event value.
+                        drv("EventDesc") = SpreadSheetFunctions.GetEventDescription(mstrOrgCode, StdFuncs.DenullInteger(drv("Event")))
                     End If
                     strOrg = GetOrg(drv.Row)
 
@@ -615,7 +614,7 @@ Partial Public Class wdGLRetrievals
     ''' <summary>
     ''' Writes grid changes back to the workbook's row or cell settings. Only rows in the Added or
     ''' Modified state are written; Unchanged rows are skipped. A failed AcceptRowChanges returns
-    ''' False and nothing is written. An exception is logged, and the function still returns True.
+    ''' False and nothing is written. An exception is logged, and the function returns False.
     ''' </summary>
     Private Function Save(ByVal ablnFromDelete As Object) As Boolean
         Dim drv As DataRowView
@@ -694,6 +693,7 @@ Partial Public Class wdGLRetrievals
 
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+            Return False
         End Try
 
         Return True
