@@ -99,7 +99,12 @@ Partial Public Class wdGLRetrievals
 				' Looks up the count for one analysis field. For intCount = 3 the filter is
 				' strPrefix = 'GL133' AND strSuffix = '03'. A zero or null count hides that
 				' field's label and list.
-				intAnalysisCount = DenullInteger(tblGLAccountOrgCounts.Select("strPrefix = '" & strPrefix & "' AND strSuffix = '" & strSuffix & "'").FirstOrDefault().Item("objValue"))
+				drCounts = tblGLAccountOrgCounts.Select("strPrefix = '" & strPrefix & "' AND strSuffix = '" & strSuffix & "'")
+				If drCounts.Length = 0 Then
+					intAnalysisCount = 0
+				Else
+					intAnalysisCount = DenullInteger(drCounts(0).Item("objValue"))
+				End If
 				If intAnalysisCount = 0 Then
 
 					Select Case intCount
