@@ -92,6 +92,7 @@ Partial Public Class wdGLRetrievals
                         .Item("StatusTo") = ""
                         .Item("EndDateFrom") = DBNull.Value
                         .Item("EndDateTo") = DBNull.Value
+                        .Item("EndDateRange") = ""
                         .Item("Function") = DBNull.Value
                 End Select
             Else
@@ -107,6 +108,7 @@ Partial Public Class wdGLRetrievals
                 .Item("StatusTo") = ""
                 .Item("EndDateFrom") = DBNull.Value
                 .Item("EndDateTo") = DBNull.Value
+                .Item("EndDateRange") = ""
                 .Item("Function") = DBNull.Value
 
             End If
@@ -492,6 +494,8 @@ Partial Public Class wdGLRetrievals
                 .Item("BegAcct") = ""
                 .Item("EndAcct") = ""
                 .Item("Summary") = ""
+                .Item("BegAcctDesc") = ""
+                .Item("BegAcctMasked") = ""
                 .Item("EndAcctDesc") = ""
                 .Item("EndAcctMasked") = ""
                 .Item("BegSubAcct") = ""
@@ -587,13 +591,13 @@ Partial Public Class wdGLRetrievals
         End If
 
         ' Accounts are compared as trimmed strings, not numbers, so a range of "9" to "10" is
-        ' rejected because "9" sorts after "1". Both the account and sub-account checks depend on
-        ' whether the account-to box is enabled, not the sub-account boxes.
+        ' rejected because "9" sorts after "1". Each check depends on whether its own To box is
+        ' enabled.
         If (txtAccountTo.Enabled AndAlso txtAccountFrom.Text.Trim > txtAccountTo.Text.Trim) Then
             MsgBox(Phrases.LookUp(1042), MsgBoxStyle.OkOnly, Phrases.LookUp(1043))
             ValidateRetrieval = False
             Exit Function
-        ElseIf (txtAccountTo.Enabled AndAlso txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim) Then
+        ElseIf (txtSubAccountTo.Enabled AndAlso txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim) Then
             MsgBox(Phrases.LookUp(1044), MsgBoxStyle.OkOnly, Phrases.LookUp(1045))
             ValidateRetrieval = False
             Exit Function
