@@ -671,8 +671,9 @@ Partial Public Class wdGLRetrievals
                     ' Outside Cell mode the first column default on this sheet with a non-empty
                     ' UseTransInfo is taken.
                     drs = mtblColumns.Select("Sheet = '" & mstrCodeName & "'")
-                    For Each dr In drs
-                        If StdFuncs.DenullString(dr("UseTransInfo")) <> String.Empty Then
+                    For Each drCol As DataRow In drs
+                        If StdFuncs.DenullString(drCol("UseTransInfo")) <> String.Empty Then
+                            dr = drCol
                             Exit For
                         End If
                     Next
