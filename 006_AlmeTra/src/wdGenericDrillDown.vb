@@ -430,7 +430,7 @@ Public Class wdGenericDrillDown
     End Sub
 
     Private Sub wdGenericDrillDown_BeforeSaveSettings(ByVal sender As Object, ByVal e As USIEventArgs) Handles Me.BeforeSaveSettings
-        Dim lintVerticalScale As Integer
+        Dim lintVerticalScale As Integer = mintVerticalScale
 
         'WRITE ANY INSTANCE DATA
         Try
@@ -630,6 +630,9 @@ Public Class wdGenericDrillDown
             e.Graphics.DrawString(lstrText, Me.Font, lbrsWriteBrush, lrctWriteArea, lobjFormat)
         Catch lobjException As Exception
             ErrorHandler.LogException(lobjException, True)
+        Finally
+            If lbrsWriteBrush IsNot Nothing Then lbrsWriteBrush.Dispose()
+            lobjFormat.Dispose()
         End Try
 
     End Sub
@@ -678,9 +681,8 @@ Public Class wdGenericDrillDown
                 ' and 12 gives GL142 and 12.
                 lstrPrefix = "GL" & (130 + lintCount).ToString
                 lstrSuffix = lintCount.ToString("00")
-                ' Expects a row for every prefix and suffix pair. FirstOrDefault returns Nothing
-                ' when none matches, and the Item call then throws.
-                lintGLLvlCount = DenullInteger(larlGLCounts.Select("strPrefix = '" & lstrPrefix & "' AND strSuffix = '" & lstrSuffix & "'").FirstOrDefault().Item("objValue"))
+                ' A prefix and suffix pair with no row counts as 0.
+                lintGLLvlCount = DenullInteger(larlGLCounts.Select("strPrefix = '" & lstrPrefix & "' AND strSuffix = '" & lstrSuffix & "'").FirstOrDefault()?.Item("objValue"))
                 If lintGLLvlCount <> 0 Then
                     Select Case lintCount
                         Case 1
@@ -1315,7 +1317,7 @@ Public Class wdGenericDrillDown
                 lstrColumns.Add("GL101_FISCAL_PERIOD")
                 lstrColumns.Add("GL101_SOURCE")
                 lstrColumns.Add("GL101_ENTRY_NBR")
-                lstrColumns.Add("GL101_ACCOUNT")
+                lstrColumns.Add("GL101_ACCT_CODE")
                 lstrColumns.Add("GL001_DESC")
                 lstrColumns.Add("GL101_AMT")
                 lstrColumns.Add("EV200_EVT_DESC")
