@@ -273,6 +273,7 @@ Public Class wdInitializeRetrievals
                                 dto.strMethodName = "FixFiscalPeriods"
                                 Dim blnReturnVal As Boolean = GARSAZAOffice.InternalAccess.GetEBMSSpreadsheetData(dto).blnReturnBool
                                 If blnReturnVal Then
+                                    dto.strMethodName = "FiscalPeriodMM012_MODULEIS90"
                                     dto = GARSAZAOffice.InternalAccess.GetEBMSSpreadsheetData(dto)
 
                                     If dto.tblReturnDataTable IsNot Nothing Then mtblFiscalPeriods = dto.tblReturnDataTable
@@ -355,7 +356,7 @@ Public Class wdInitializeRetrievals
                         If DenullDateTime(rowRetrievalPer("MM012_PERIOD_ENDATE")) <> DenullDateTime(rowBasePer("MM012_PERIOD_ENDATE")) _
                         OrElse DenullDateTime(rowRetrievalPer("MM012_PERIOD_STDATE")) <> DenullDateTime(rowBasePer("MM012_PERIOD_STDATE")) Then
                             'Get all of the FYP's for the retrieval organization with an end date that matches the mapped fiscal period.
-                            rowPers = mtblFiscalPeriods.Select("MM012_ORG_CODE = '" & Replace(astrRetrievalOrg, "'", "''") & "' AND MM012_PERIOD_ENDATE = '#" & DenullDateTime(rowBasePer("MM012_PERIOD_ENDATE")).ToString & "#'", "MM012_FYP")
+                            rowPers = mtblFiscalPeriods.Select("MM012_ORG_CODE = '" & Replace(astrRetrievalOrg, "'", "''") & "' AND MM012_PERIOD_ENDATE = #" & DenullDateTime(rowBasePer("MM012_PERIOD_ENDATE")).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#", "MM012_FYP")
                             If rowPers.Length > 0 Then
                                 'Find the FYP with the same start and end date.
                                 rowPer = rowPers(0)
@@ -439,6 +440,8 @@ Public Class wdInitializeRetrievals
         mstrRelSpace = ""
         mstrBookType = ""
         mstrSpaceType = ""
+        mstrUsage = ""
+        mstrCapacity = ""
         mstrBookStatusFrom = ""
         mstrBookStatusTo = ""
         mdatBookFrom = AddIns.Constants.GARSAZAConstants.NullDate
@@ -1002,6 +1005,9 @@ Public Class wdInitializeRetrievals
                                     Case "R"
                                         strSource = rowRowView("Source")
                                         strCurrency = DenullString(rowRowView("Currency"))
+                                    Case Else
+                                        strSource = String.Empty
+                                        strCurrency = String.Empty
                                 End Select
                                 AddDataRow(strSource, strCurrency, strSheet, intRow, intColumn, "R", rowRowView.Row)
 
@@ -1119,6 +1125,8 @@ Public Class wdInitializeRetrievals
                         End Select
                     End If
 
+                    strColSource = String.Empty
+                    strColCurrency = String.Empty
                     'See if a single source is defined on the column and if the provides defaults for the retrieval.
                     Select Case DenullString(rowCell("UseSource"))
                         ' "C" reads the source and currency stored on the column temp row, and "L"
@@ -1257,7 +1265,7 @@ Public Class wdInitializeRetrievals
                     ' tblSheetsTemp stays empty, and cells and tables find no sheet row.
                     If rowBookTemp IsNot Nothing Then
                         'Get Defaults form Book Table
-                        rowBookTemp = mtblWorkbook.Rows(0)
+                        rowBookTemp = tblBookTemp.Rows(0)
                         SetDates(rowBookTemp)
                         SetBook(rowBookTemp)
 
@@ -2695,7 +2703,7 @@ Public Class wdInitializeRetrievals
             rowNew("Source") = astrSource
 
             'Load the local currency if defined at the org level.
-            If astrCurrency Is Nothing OrElse astrCurrency = String.Empty Then astrCurrency = GetLocalCurrency(mstrOrgCode)
+            If astrCurrency Is Nothing OrElse astrCurrency = String.Empty Then astrCurrency = GetLocalCurrency(mstrOrg)
             rowNew("Currency") = astrCurrency
             rowNew("Multiplier") = DenullInteger(aobjRow("Multiplier"))
 
