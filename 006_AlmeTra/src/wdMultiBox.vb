@@ -72,6 +72,7 @@ Public Class wdMultiBox
     ''' </summary>
     Private Sub selectandclose()
         If Not mblnFired Then
+            mblnFired = True
 
             Dim objdata As New USIEventArgs
             ' Handlers receive the list's selected indices, not the values.
@@ -244,7 +245,7 @@ Public Class wdMultiBox
                         End If
                     Next
                     If Not blnInCollection Then
-                        insta = lbMulti.FindString(CStr(CType(objItems.Item(intcount), DataRowView).Row(1)))
+                        insta = lbMulti.SelectedIndices.Item(intcount)
                         lbMulti.SetSelected(insta, False)
                         Exit For
                     End If
