@@ -137,20 +137,21 @@ Public Class wdReportNoteLegend
     End Sub
     Private Sub LoadRows()
         With fgLegend
+            .Items.Clear()
             ' Only USIEXL adds rows. Any other report ID leaves the list empty.
             Select Case mstrReportID
                 Case "USIEXL"
-                    .Items.Add(New Object() {"@Organization", LookupMessage(MsgOrgCode)})
-                    .Items.Add(New Object() {"@Event", LookupMessage(MSgEventID)})
-                    .Items.Add(New Object() {"@Function", LookupMessage(MsgFunctionID)})
-                    .Items.Add(New Object() {"@Account", LookupMessage(MSgAccountCode)})
-                    .Items.Add(New Object() {"@Meeting", LookupMessage(MsgMeetingID)})
-                    .Items.Add(New Object() {"@FiscalYr", LookupMessage(MsgFiscalYr)})
-                    .Items.Add(New Object() {"@FiscalPeriod", LookupMessage(MsgFiscalPeriod)})
-                    .Items.Add(New Object() {"@FYP", LookupMessage(MsgFYP)})
-                    .Items.Add(New Object() {"@BegFYP", LookupMessage(MsgBegFYP)})
-                    .Items.Add(New Object() {"@EndFYP", LookupMessage(MsgEndFYP)})
-                    .Items.Add(New Object() {"@Quote", LookupMessage(MsgQuoteSequence)})
+                    .Items.Add("@Organization - " & LookupMessage(MsgOrgCode))
+                    .Items.Add("@Event - " & LookupMessage(MSgEventID))
+                    .Items.Add("@Function - " & LookupMessage(MsgFunctionID))
+                    .Items.Add("@Account - " & LookupMessage(MSgAccountCode))
+                    .Items.Add("@Meeting - " & LookupMessage(MsgMeetingID))
+                    .Items.Add("@FiscalYr - " & LookupMessage(MsgFiscalYr))
+                    .Items.Add("@FiscalPeriod - " & LookupMessage(MsgFiscalPeriod))
+                    .Items.Add("@FYP - " & LookupMessage(MsgFYP))
+                    .Items.Add("@BegFYP - " & LookupMessage(MsgBegFYP))
+                    .Items.Add("@EndFYP - " & LookupMessage(MsgEndFYP))
+                    .Items.Add("@Quote - " & LookupMessage(MsgQuoteSequence))
 
             End Select
         End With
