@@ -225,7 +225,7 @@ Partial Public Class wdTableRetrievals
             ErrorHandler.LogException(ex, True)
             ' This undoes the row edits, so a failed save leaves the table as it was. Save then
             ' returns False and the form stays open.
-            mobjRow.RejectChanges()
+            If mobjRow IsNot Nothing Then mobjRow.RejectChanges()
 
         End Try
         Return False
