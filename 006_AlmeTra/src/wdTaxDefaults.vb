@@ -201,7 +201,7 @@ Public Class wdTaxDefaults
             Case Mode.WorkBook, Mode.Sheet
                 ' Sheet mode shows organization, book, dates and description.
                 If mstrMode = Mode.Sheet Then
-                    Text = ThisApplication.ActiveSheet.Name & " " & GARSAZAOffice.Phrases.LookUp(1060)
+                    Text = mshSheet.Name & " " & GARSAZAOffice.Phrases.LookUp(1060)
                     panOrg.Visible = True
                     panDates.Visible = True
                     panBook.Visible = True
@@ -319,7 +319,7 @@ Public Class wdTaxDefaults
                 Case Mode.WorkBook
 
                 Case Mode.Sheet
-                    Dim objBookRow As DataRow = mtblWorkbook.Rows(0)
+                    Dim objBookRow As DataRow = If(mtblWorkbook.Rows.Count > 0, mtblWorkbook.Rows(0), Nothing)
             End Select
         End If
     End Sub
@@ -381,6 +381,8 @@ Public Class wdTaxDefaults
                 If mobjRow Is Nothing Then
                     Select Case mstrMode
                         Case Mode.WorkBook
+                            mobjRow = mtblWorkbook.NewRow
+                            mtblWorkbook.Rows.Add(mobjRow)
                         Case Mode.Sheet
                             ' New sheet rows are keyed by code name so LoadData's Find locates
                             ' them next time.
@@ -426,7 +428,7 @@ Public Class wdTaxDefaults
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
             ' Reverts this row's uncommitted edits after a failure.
-            mobjRow.RejectChanges()
+            If mobjRow IsNot Nothing Then mobjRow.RejectChanges()
         End Try
         Return False
     End Function
