@@ -611,13 +611,14 @@ Public Class wdTaxDetail
         Try
             ' ToFileTime gives an 18-digit count of 100-nanosecond ticks, so the name is about 28
             ' characters, under Excel's 31-character limit. A duplicate or refused name throws,
-            ' and the method then leaves without a message.
+            ' and the method then shows the error and leaves.
             sSheetName = "TaxExport_" & Date.Now.ToFileTime
             ' Worksheets.Add with no arguments inserts the sheet before the active sheet and makes
             ' it active.
             ThisSheet = ThisWorkbook.Worksheets.Add()
             ThisSheet.Name = sSheetName
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Exit Sub
         End Try
 
