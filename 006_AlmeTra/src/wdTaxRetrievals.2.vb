@@ -15,8 +15,9 @@ Partial Public Class wdTaxRetrievals
 #Region "Security"
 
     Public Overrides Function CheckSecurity() As Boolean
-        ' The check uses mstrOrgCode, which is set by SetFormData.
-        SecurityManager.HasAccess(mstrOrgCode, 1110, True)
+        ' The check uses mstrOrgCode, which is set by SetFormData. A result of 0 grants access; any
+        ' other value refuses the form.
+        If SecurityManager.HasAccess(mstrOrgCode, 1110, True) <> 0 Then Return False
         Return MyBase.CheckSecurity
     End Function
 
