@@ -326,7 +326,7 @@ Partial Public Class wdTaxRetrievals
 
                 'Set the Date Range
                 If mdatBegDate = NullDate Then
-                    strStartDate = DenullDateTime(.Item("BegDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat)
+                    If DenullDateTime(.Item("BegDate")) <> NullDate Then strStartDate = DenullDateTime(.Item("BegDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat) Else strStartDate = String.Empty
                     If strStartDate <> String.Empty Then
                         strEndDate = DenullDateTime(.Item("EndDate")).ToString(USIOffice.EBMSInitializationModel.strDateFormat)
                         strDateRange = strStartDate
@@ -447,6 +447,7 @@ Partial Public Class wdTaxRetrievals
             End If
         Catch ex As Exception
             ErrorHandler.LogException(ex, True)
+            Return False
         End Try
 
         Return True
