@@ -100,7 +100,7 @@ Partial Public Class wdTaxRetrievals
                 Return False
             End If
         End If
-        If txtSubAccountTo.Visible AndAlso txtAccountTo.Enabled Then
+        If txtSubAccountTo.Visible AndAlso txtSubAccountTo.Enabled Then
             If txtSubAccountFrom.Text.Trim > txtSubAccountTo.Text.Trim Then
                 Utils.MsgBox(USIOffice.Phrases.LookUp(1044), MessageBoxButtons.OK, USIOffice.Phrases.LookUp(1137))
                 Return False
@@ -430,9 +430,9 @@ Partial Public Class wdTaxRetrievals
                 Case "txtAccountTo"
                     OpenSelectGLAccount(False, 2)
                 Case "txtSubAccountTo"
-                    OpenSelectGLAccount(True, 1)
-                Case "txtSubAccountFrom"
                     OpenSelectGLAccount(True, 2)
+                Case "txtSubAccountFrom"
+                    OpenSelectGLAccount(True, 1)
             End Select
         End If
 
