@@ -198,10 +198,9 @@ Partial Public Class wdTaxRetrievals
                 components.Dispose()
             End If
         End If
-        ' This runs whether or not disposing is True, so it also runs on the finalizer path. It
-        ' comes before MyBase.Dispose so the tooltip's links to this form's controls are dropped
-        ' before the base class releases the form.
-        objToolTip.RemoveAll()
+        ' This runs only on an explicit Dispose. It comes before MyBase.Dispose so the tooltip's
+        ' links to this form's controls are dropped before the base class releases the form.
+        If disposing Then objToolTip.RemoveAll()
         MyBase.Dispose(disposing)
     End Sub
 
