@@ -27,9 +27,9 @@ Partial Public Class wdEventRetrievals
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' This clears the tooltip text registered for every control before the controls themselves
-        ' are torn down.
-        objToolTip.RemoveAll()
+        ' On an explicit Dispose this clears the tooltip text registered for every control before
+        ' the controls themselves are torn down.
+        If disposing Then objToolTip.RemoveAll()
         ' Tab pages taken out of tabMain are no longer its children, so disposing the form would
         ' skip them. Putting each one back lets MyBase.Dispose dispose all three pages with the
         ' rest of the controls.
