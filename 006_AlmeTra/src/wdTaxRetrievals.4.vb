@@ -67,9 +67,8 @@ Partial Public Class wdTaxRetrievals
 				strColumnSuffix = "GL" & (130 + intIndex).ToString
 				strColumnPrefix = intIndex.ToString("00")
 
-				' Each of the twelve pairs must have a row in the table. FirstOrDefault gives
-				' Nothing when none matches, and the Item call then fails.
-				intCount = DenullInteger(dtbAAOrgCounts.Select("strPrefix = '" & strColumnSuffix & "' AND strSuffix = '" & strColumnPrefix & "'").FirstOrDefault().Item("objValue"))
+				' A pair with no row in the table counts as 0.
+				intCount = DenullInteger(dtbAAOrgCounts.Select("strPrefix = '" & strColumnSuffix & "' AND strSuffix = '" & strColumnPrefix & "'").FirstOrDefault()?.Item("objValue"))
 
 				'If there are no org codes in the list for this analysis code, then
 				'hide the analysis code map and the label
