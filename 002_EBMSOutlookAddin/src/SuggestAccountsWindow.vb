@@ -66,6 +66,7 @@ Public Class SuggestAccountsWindow
 
             Me.OnOkClose()
         End If
+        objSearchAccountWindow.Dispose()
     End Sub
     Private Sub grdAccounts_DoubleClick(sender As Object, e As EventArgs) Handles grdAccounts.DoubleClick
         Me.OnSelection()
