@@ -105,6 +105,16 @@ Public Class CalendarTests
     End Sub
 
     <Fact>
+    Public Sub SendingAMeetingWhoseWindowIsNotActiveBooksIt()
+        Dim objMeeting As Outlook.AppointmentItem = OpenMeeting("Behind", Space()).AppointmentItem
+        OpenMeeting("In front", Nothing)
+
+        Assert.True(objMeeting.DoSend())
+        Dim intEventID As Integer = CInt(objMeeting.UserProperties("Bratelin Event ID").Value)
+        Assert.Equal("Behind", ServerEvent(intEventID)("EV200_EVT_DESC"))
+    End Sub
+
+    <Fact>
     Public Sub DeletingABookedMeetingCancelsItsEvent()
         Dim objMeeting As Outlook.AppointmentItem = OpenMeeting("To cancel", Space()).AppointmentItem
         Assert.True(objMeeting.DoSend())
