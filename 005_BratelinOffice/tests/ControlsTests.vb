@@ -86,6 +86,17 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub DateMaskRefusesThe31stOfAThirtyDayMonth()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Dim ldtmMask As New TypingDateMask
+        Using lfrmForm = Shown(ldtmMask)
+            ldtmMask.SelectionStart = 0
+            ldtmMask.Type("0431")
+            Assert.Equal("04/30/0000", ldtmMask.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub JsonHelpersRoundTripDateTimeInfo()
         Dim lobjInfo As New DateTimeInfo(#6/1/2024 10:00:00 AM#, TimeZoneInfo.Utc)
         Dim lstrJson = USIOfficeJSON.ObjectToJSON(lobjInfo)
