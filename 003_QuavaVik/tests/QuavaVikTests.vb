@@ -42,6 +42,12 @@ Public Class QuavaVikTests
     End Sub
 
     <Fact>
+    Public Sub ClosingWithCancelKeepsTheWildcardsPane()
+        Dim result = Run("word", "QuavaVik.dll", Template & "click btnShowSelectWildcards" & vbLf & "wait 1000" & vbLf & "close" & vbLf & "press modal Cancel" & vbLf & "wait 500" & vbLf & "panes")
+        Assert.Contains("SelectTemplateWildcards visible=True", result.Output.Substring(result.Output.LastIndexOf("> panes")))
+    End Sub
+
+    <Fact>
     Public Sub DocumentInformationListsTheDocumentsFields()
         ' press finds a label by its text, and reports a label the window lacks.
         Dim result = Run("word", "QuavaVik.dll", Template & "click btnDocumentInformationRibbon" & vbLf & "press modal ""Sequence: 101""" & vbLf &
