@@ -55,6 +55,14 @@ Public Class ExcelHostTests
     End Sub
 
     <Fact>
+    Public Sub RowDefinitionsPastedOntoTheirOwnRowAreKept()
+        ' Row 2's definition copied and pasted onto row 2, answering Yes to replace the existing ones, is still there.
+        Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000103.xlsx", "wait 1500", "select $2:$2", "menuclick row popupUSIRowCopy", "select $2:$2",
+            "menuclick row popupUSIRowPaste", "press modal Yes", "wait 500", "select A2", "ribbon ddSelection"))
+        Assert.Contains("selected=""SOURCE: Event invoiced revenue""", lstrOutput.Substring(lstrOutput.LastIndexOf("> ribbon ddSelection")))
+    End Sub
+
+    <Fact>
     Public Sub WorksheetDefinitionsKeepTheTitle()
         ' The worksheet title entered in wdTaxDefaults is there when the window opens again.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "click btnWorksheet", "wait 1000", "set modal txtDesc ""Tax sheet""",
