@@ -856,7 +856,7 @@ Public Class wdEventListRetrievals
 #Region "GARSAZAWorkbook2 Interop Events"
 
     Private Sub wdEventListRetrievals_BeforeSaveSettings(ByVal sender As Object, ByVal e As GARSAZAEventArgs) Handles MyBase.BeforeSaveSettings
-        Dim intNewVerticalScale As Integer
+        Dim intNewVerticalScale As Integer = mintVerticalScale
         Dim objElement As XmlElement
 
         Try
