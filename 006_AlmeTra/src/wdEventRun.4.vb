@@ -128,7 +128,7 @@ Partial Public Class wdEventRun
         ' range starting at B10 on sheet Data gives ='Data'!$B$10.
         lstrAddress = arngRange.Range("A1").Address(True, True)
 
-        lstrReference = "='" & arngRange.Worksheet.Name & "'" & "!" & lstrAddress
+        lstrReference = "='" & arngRange.Worksheet.Name.Replace("'", "''") & "'" & "!" & lstrAddress
 
         ' An existing name is deleted and added again so that it takes the new reference.
         If lblnExists = False Then
