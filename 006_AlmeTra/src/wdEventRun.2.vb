@@ -72,9 +72,10 @@ Partial Public Class wdEventRun
 
 			mobjSheetNames = New Hashtable
 			For Each objSheet As Excel.Worksheet In ThisApplication.Worksheets
-				' Keys are sheet code names. A duplicate makes Hashtable.Add throw, and the outer
-				' handler then skips the rest of the load, including the retrieval run.
-				mobjSheetNames.Add(USIWorkbook2.GetCodeName(objSheet), objSheet.Name)
+				' Keys are sheet code names. A duplicate non-empty one makes Hashtable.Add throw, and
+				' the outer handler then skips the rest of the load, including the retrieval run.
+				Dim strCodeName As String = USIWorkbook2.GetCodeName(objSheet)
+				If strCodeName <> String.Empty OrElse Not mobjSheetNames.ContainsKey(strCodeName) Then mobjSheetNames.Add(strCodeName, objSheet.Name)
 			Next
 
 			mtblErrors = New DataTable
