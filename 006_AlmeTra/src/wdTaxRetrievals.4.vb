@@ -437,7 +437,7 @@ Partial Public Class wdTaxRetrievals
 		'******************************************************************************
 		'Purpose:	Accepts the current changes.
 		'Inputs:	None
-		'Returns:	True
+		'Returns:	True, or False when an error stops it
 		'******************************************************************************
 
 		'Select the row to update/insert.
@@ -493,6 +493,8 @@ Partial Public Class wdTaxRetrievals
 
 		Catch ex As Exception
 			ErrorHandler.LogException(ex, True)
+
+			Return False
 		End Try
 
 		Return True
