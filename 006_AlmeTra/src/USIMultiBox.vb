@@ -777,7 +777,10 @@ Public Class USIMultiBox
             lobjFormat.LineAlignment = StringAlignment.Center
 
             lrctArea = New RectangleF(0, 0, Width - btnMulti.Width, Height)
-            e.Graphics.DrawString(mstrMultiText, Font, New SolidBrush(CType(IIf(Enabled, Color.Black, SystemColors.InactiveCaption), Color)), lrctArea, lobjFormat)
+            Using lobjBrush As New SolidBrush(CType(IIf(Enabled, Color.Black, SystemColors.InactiveCaption), Color))
+                e.Graphics.DrawString(mstrMultiText, Font, lobjBrush, lrctArea, lobjFormat)
+            End Using
+            lobjFormat.Dispose()
         End If
     End Sub
 
