@@ -6,7 +6,7 @@ Partial Class USIColorMultiBox
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ToolTip1.RemoveAll()
+        If disposing Then ToolTip1.RemoveAll()
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents btnMulti As System.Windows.Forms.Button
