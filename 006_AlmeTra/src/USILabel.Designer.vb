@@ -15,7 +15,7 @@ Partial Class USILabel
 				components.Dispose()
 			End If
 		End If
-		objToolTip.RemoveAll()
+		If disposing Then objToolTip.RemoveAll()
 		MyBase.Dispose(disposing)
 	End Sub
 
