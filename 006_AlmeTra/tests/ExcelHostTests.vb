@@ -39,6 +39,13 @@ Public Class ExcelHostTests
     End Sub
 
     <Fact>
+    Public Sub RunRetrievalsNameASinglePeriodOnce()
+        ' After a run, a retrieval of one fiscal period shows that period once, as year-period.
+        Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "click btnRun", "wait 500", "click btnRetrievals", "wait 500", "grid modal grdRetrievals"))
+        Assert.Matches("0: Sheet1 \| B2 \| Field: GL actual, period to date, Fiscal Period: \d{4}-\d{2}, GL Account: 4000,", lstrOutput)
+    End Sub
+
+    <Fact>
     Public Sub SelectionInfoNamesTheCellsDefinition()
         ' The ribbon's Selection drop-down names the selected cell's source.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000108.xlsx", "wait 1500", "select B3", "ribbon ddSelection"))
