@@ -190,10 +190,8 @@ Partial Public Class InspectorWrapper
             Case "MeetingStatus"
                 ' Both panes must exist before their visibility can follow the new status.
                 If mobjFinderTaskPane.IsConstructed AndAlso mobjSpaceTaskPane.IsConstructed Then
-                    Dim Wrapper As InspectorWrapper = Me
-
-                    mobjFinderTaskPane.Visible = FinderControl.IsVisible(Wrapper)
-                    mobjSpaceTaskPane.Visible = SpaceControl.IsVisible(Wrapper)
+                    mobjFinderTaskPane.Visible = FinderControl.IsVisible(Me)
+                    mobjSpaceTaskPane.Visible = SpaceControl.IsVisible(Me)
                     ' Invalidating makes the ribbon query this control's callbacks again.
                     ThisAddIn.mobjRibbon.InvalidateControl("EBMS")
                 End If
