@@ -144,16 +144,12 @@ Public Class SuggestAccountsWindow
 
         Dim dt As DataTable
         ' A copy is bound, so customizing the grid's table leaves the cached table unchanged.
-        If mobjEmails.Contains(Me.EmailList) Then
-            dt = ServiceProxy.GetDefaultAccountsByEmail(Settings.OrgCode, Me.EmailList)
-            If dt.IsConstructed Then dt = dt.Copy Else dt = New DataTable
-            dt.Merge(mtblSuggestedAccounts)
-        Else
-            dt = ServiceProxy.GetDefaultAccountsByEmail(Settings.OrgCode, Me.EmailList)
-            If dt.IsConstructed Then dt = dt.Copy
-        End If
+        dt = ServiceProxy.GetDefaultAccountsByEmail(Settings.OrgCode, Me.EmailList)
+        If dt.IsConstructed Then dt = dt.Copy
 
         dt.ConstructIfNeeded
+        ' The accounts searched for this email list are added to the service's defaults.
+        If mobjEmails.Contains(Me.EmailList) Then dt.Merge(mtblSuggestedAccounts)
         Return dt
     End Function
 
