@@ -306,12 +306,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim lobjCustProps As DocumentProperties = CType(Wb.CustomDocumentProperties, DocumentProperties)
             If IsConstructed(lobjCustProps) Then
               ' don't save the workbook if the user doesn't want to save their changes
-              Dim lobjSaveChangesProp As DocumentProperty = Nothing
-              Try
-                lobjSaveChangesProp = CType(lobjCustProps("_USISaveChanges"), DocumentProperty)
-              Catch
-                ' the property does not exist yet
-              End Try
+              Dim lobjSaveChangesProp As DocumentProperty = USIWorkbook2.FindDocumentProperty(lobjCustProps, "_USISaveChanges")
               If IsConstructed(lobjSaveChangesProp) Then
                 lobjSaveChangesProp.Value = False
               Else

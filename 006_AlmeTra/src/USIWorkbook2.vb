@@ -286,7 +286,7 @@ Partial Public Class USIWorkbook2
         End Try
     End Sub
 
-    Private Shared Function FindDocumentProperty(ByVal aobjProperties As DocumentProperties, ByVal astrName As String) As DocumentProperty
+    Friend Shared Function FindDocumentProperty(ByVal aobjProperties As DocumentProperties, ByVal astrName As String) As DocumentProperty
         For Each lobjProperty As DocumentProperty In aobjProperties
             If lobjProperty.Name = astrName Then
                 Return lobjProperty
