@@ -82,7 +82,7 @@ namespace AddIns.DTO
 
             if (other != null)
             {
-                if (typeField < other.typeField || ID < other.ID)
+                if (typeField < other.typeField || (typeField == other.typeField && ID < other.ID))
                 {
                     return -1;
                 }
