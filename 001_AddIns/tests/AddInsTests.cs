@@ -182,5 +182,18 @@ namespace AddIns.Tests
                 Assert.Same(model, client.GetUSIDocumentModel("80000005.xlsx"));
             }
         }
+
+        [Fact]
+        public void SourcesSortByTypeThenID()
+        {
+            var data = new DTO.MergeTemplateSource { ID = 5, Type = TemplateSourceType.DataSource, Description = "Data" };
+            var subject = new DTO.MergeTemplateSource { ID = 1, Type = TemplateSourceType.Subject, Description = "Subject" };
+            var sources = new List<DTO.MergeTemplateSource> { subject, data };
+            sources.Sort();
+            Assert.Equal(new[] { data, subject }, sources);
+            var untyped = new System.Collections.ArrayList { subject, data };
+            untyped.Sort();
+            Assert.Equal(new object[] { data, subject }, untyped.ToArray());
+        }
     }
 }

@@ -99,7 +99,7 @@ namespace AddIns.DTO
         {
             if (mergeTemplate != null)
             {
-                if (typeField < mergeTemplate.typeField || ID < mergeTemplate.ID)
+                if (typeField < mergeTemplate.typeField || (typeField == mergeTemplate.typeField && ID < mergeTemplate.ID))
                 {
                     return -1;
                 }
