@@ -195,5 +195,13 @@ namespace AddIns.Tests
             untyped.Sort();
             Assert.Equal(new object[] { data, subject }, untyped.ToArray());
         }
+
+        [Fact]
+        public void VersionedDocumentNamesParse()
+        {
+            string docClass; int seq, version;
+            Assert.True(DocumentUtil.TryParseDocumentName("W0000012_v2.docx", out docClass, out seq, out version));
+            Assert.Equal("W", docClass); Assert.Equal(12, seq); Assert.Equal(2, version);
+        }
     }
 }

@@ -42,7 +42,7 @@ namespace AddIns.Util
                     docName         = docName.ToUpper();
 
                     //this should match most document naming conventions specified to this point
-                    var matchDocName = Regex.Match(docName, @"^(?<prefix>.)(?<seq>\d{7})((?:_v)(?<version>\d+))?\.(?<ext>\w+)$");
+                    var matchDocName = Regex.Match(docName, @"^(?<prefix>.)(?<seq>\d{7})((?:_V)(?<version>\d+))?\.(?<ext>\w+)$");
                     if(matchDocName.Groups.HasItems())
                     {
                         docClass        = matchDocName.Groups["prefix"].Value;
