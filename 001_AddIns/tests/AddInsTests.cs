@@ -202,6 +202,8 @@ namespace AddIns.Tests
             string docClass; int seq, version;
             Assert.True(DocumentUtil.TryParseDocumentName("W0000012_v2.docx", out docClass, out seq, out version));
             Assert.Equal("W", docClass); Assert.Equal(12, seq); Assert.Equal(2, version);
+            Assert.True(DocumentUtil.TryParseDocumentName("S000101_v3.docx", out docClass, out seq, out version));
+            Assert.Equal("S", docClass); Assert.Equal(101, seq); Assert.Equal(3, version);
         }
     }
 }

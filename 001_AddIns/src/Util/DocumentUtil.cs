@@ -198,7 +198,7 @@ namespace AddIns.Util
                 {
                     foundClass = docClass;
                     int.TryParse(docName.Substring(1, indexOfUnderscoreV - 1), out docSeqKey);
-                    int.TryParse(docName.Substring(indexOfUnderscoreV + 2, 2), out versionNumber);
+                    int.TryParse(new string(docName.Substring(indexOfUnderscoreV + 2).TakeWhile(char.IsDigit).ToArray()), out versionNumber);
                     if(docName.Contains("."))
                         docExtension = docName.Substring(docName.LastIndexOf(".") + 1);
                 }
