@@ -51,10 +51,10 @@ Public Class SearchEventSuitesWindow
     #Region "Private Methods"
 
     Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
-        ' The grid loads first, so its function filter comes from the list as it stood before this
-        ' click; a new event's function list is used from the next refresh on.
-        LoadGrid()
+        ' The function list is refilled first, so the grid's function filter comes from the list of
+        ' the event ID being searched.
         SearchEventFunctions()
+        LoadGrid()
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click

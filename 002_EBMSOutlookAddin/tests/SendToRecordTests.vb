@@ -107,6 +107,24 @@ Public Class SendToRecordTests
         Assert.Equal(Screen.AllScreens.Length, objReport.Attachments.Count)
     End Sub
 
+    <Fact>
+    Public Sub TheEventSuiteSearchTakesTheFunctionsOfTheEventSearched()
+        ' A suite of event 1102, an event with no functions.
+        USIOutlook.ServiceProxy.RetrieveTable("INSERT INTO EV_SUITES VALUES ('02',3,'S201','Suite 201',1102,NULL,'ICE','Ice Rink')")
+        SelectNewMail("Mail for a suite", "02")
+        Dim intRows As Integer = -1
+        OutlookHost.OnDialog(Of SearchEventSuitesWindow)(Sub(w)
+                                                              w.txbxEventID.Text = "1101"
+                                                              w.btnRefresh.PerformClick()
+                                                              w.txbxEventID.Text = "1102"
+                                                              w.btnRefresh.PerformClick()
+                                                              intRows = w.grdEventSuites.Rows.Count
+                                                              w.btnCancel.PerformClick()
+                                                          End Sub)
+        Call New OutlookFunctions(Host.App).Open(OutlookFunctions.Action.EventSuite, OutlookFunctions.Source.ContextMenu)
+        Assert.Equal(1, intRows)
+    End Sub
+
     ''' <summary>
     ''' A received mail with an attachment, the only one selected in the Inbox; the organisation set.
     ''' </summary>
