@@ -729,19 +729,19 @@ Public Class SelectTemplateWildcards
                 '   content: |wildcard|   selection:  |^^wildcard|
                 '   content: |wildcard|   selection:   |wildcard^^|
                 Dim objInsertRange = aobjInsertRange
-                ' Example: a caret at 10, where a control starts, moves the selection end to 9. A
-                ' caret at 20, where a control ends, moves the selection start to 21. The new
-                ' range is taken from the Selection and validated again, since it may now touch a
-                ' neighbouring control.
+                ' Example: a caret at 10, where a control starts, moves the selection to 9. A
+                ' caret at 20, where a control ends, moves it to 21 (after a drop, from the point
+                ' range). The new range is taken from the Selection and validated again, since it
+                ' may now touch a neighbouring control.
                 Dim eValidationResult = ValidateInsertRange(Doc, objInsertRange)
                 Select Case eValidationResult
                     Case InsertRangeValidationResult.MatchesContentControlStart
-                        objSelection.End = aobjInsertRange.End - 1
+                        objSelection.SetRange(aobjInsertRange.Start - 1, aobjInsertRange.End - 1)
                         objInsertRange = objSelection.Range
                         ' Revaluate end result
                         eValidationResult = ValidateInsertRange(Doc, objInsertRange)
                     Case InsertRangeValidationResult.MatchesContentControlEnd
-                        objSelection.Start = aobjInsertRange.Start + 1
+                        objSelection.SetRange(aobjInsertRange.Start + 1, aobjInsertRange.End + 1)
                         objInsertRange = objSelection.Range
                         ' Revaluate end result
                         eValidationResult = ValidateInsertRange(Doc, objInsertRange)
