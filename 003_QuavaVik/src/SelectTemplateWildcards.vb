@@ -839,7 +839,7 @@ Public Class SelectTemplateWildcards
                                 ' ends at 30 leaves the caret at 31.
                                 Result = InsertWildcardResult.Inserted
                                 ' Set the selection point to be after the new wildcard.
-                                objSelection.Start = PictureControl.Range.End + 1
+                                objSelection.SetRange(PictureControl.Range.End + 1, PictureControl.Range.End + 1)
 
                             Case Else
 
@@ -858,7 +858,7 @@ Public Class SelectTemplateWildcards
                                 ' the caret still reports Inserted.
                                 Result = InsertWildcardResult.Inserted
                                 ' Set the selection point to be after the new wildcard.
-                                objSelection.Start = Control.Range.End + 1
+                                objSelection.SetRange(Control.Range.End + 1, Control.Range.End + 1)
 
                         End Select
                         ' Remove focus from the content, because the 
