@@ -130,7 +130,7 @@ Imports Bratelin.Office
                 Call GARSAZAOffice.LogException(ex)
 
             Finally
-                CurrentOwner = Nothing
+                If Not UndoRecord.IsRecordingCustomRecord Then CurrentOwner = Nothing
 
             End Try
 
@@ -166,8 +166,8 @@ Imports Bratelin.Office
                 Call GARSAZAOffice.LogException(ex)
 
             Finally
-                ' The owner is cleared whether or not the record was ended here.
-                CurrentOwner = Nothing
+                ' The owner is cleared only once no record is running, so a rejected end keeps it.
+                If Not UndoRecord.IsRecordingCustomRecord Then CurrentOwner = Nothing
 
             End Try
 
