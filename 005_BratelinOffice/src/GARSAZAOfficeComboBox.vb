@@ -656,8 +656,9 @@ Public Class GARSAZAOfficeComboBox : Inherits ComboBox
                 'Fix problem with 1 char lookups
                 ClearSelection()
 
-                ' Row-index keys are passed as Integer to the typed overload.
-                If UseRowIndexAsValueMember Then
+                ' Row-index keys are passed as Integer to the typed overload; a selection that
+                ' ClearSelection emptied stays empty.
+                If UseRowIndexAsValueMember AndAlso SelectedValue IsNot Nothing Then
                     SetSelectedValue(CInt(SelectedValue))
                 Else
                     SetSelectedValue(SelectedValue)
