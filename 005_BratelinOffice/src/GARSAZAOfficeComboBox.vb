@@ -461,7 +461,7 @@ Public Class GARSAZAOfficeComboBox : Inherits ComboBox
 
     Protected Overrides Sub OnEnter(ByVal e As System.EventArgs)
         Dim lDtvSource As DataView
-        Dim lDtrRow As DataRow
+        Dim lDtrRow As DataRowView
         Dim lintIndex As Integer
         Dim lstrText As String
 
@@ -483,7 +483,7 @@ Public Class GARSAZAOfficeComboBox : Inherits ComboBox
             lDtvSource.RowFilter = mstrDefaultFilter
             Text = lstrText
 
-            For Each lDtrRow In lDtvSource.Table.Rows
+            For Each lDtrRow In lDtvSource
                 If lDtrRow.Item(ValueMember).Equals(SelectedValue) Then
                     SelectedIndex = lintIndex
                     RaiseGARSAZASelectionChanged()
