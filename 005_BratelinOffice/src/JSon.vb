@@ -91,11 +91,11 @@ Public Class USIOfficeJSON
 	Public Shared Function JSONToObjectInsertSpace(astrJSONString As String, aobjType As Type) As Object
 		Dim strJson As String = astrJSONString
 
-		' Every comma gains a space, including commas inside string values, so "a,b" in a value is
-		' read back as "a, b".
+		' Every comma between tokens gains a space; a string token is matched whole and kept as it
+		' is, so "a,b" in a value is read back as "a,b".
 		If Not String.IsNullOrEmpty(strJson) Then
 			' Replace Spaces
-			strJson = strJson.Replace(",", ", ")
+			strJson = RegularExpressions.Regex.Replace(strJson, """(?:[^""\\]|\\.)*""|,", Function(m) If(m.Value = ",", ", ", m.Value))
 		End If
 		Return JSONToObject(strJson, aobjType)
 	End Function
