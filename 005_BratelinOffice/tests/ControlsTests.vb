@@ -9,6 +9,12 @@ Public Class ControlsTests
             Text = astrText
             OnKeyUp(New KeyEventArgs(Keys.A))
         End Sub
+        Public Sub EnterIt()
+            OnEnter(EventArgs.Empty)
+        End Sub
+        Public Function TabOut() As Boolean
+            Return ProcessDialogKey(Keys.Tab)
+        End Function
     End Class
 
     Private Class TypingDateMask : Inherits USIDateMask
@@ -106,6 +112,41 @@ Public Class ControlsTests
         Assert.Equal(lobjInfo.UniversalDateTime, lobjBack.UniversalDateTime)
         ' 10:00 UTC in June is 05:00 in the database's zone (Central, daylight time).
         Assert.Equal(#6/1/2024 5:00:00 AM#, lobjInfo.USIDatabaseDateTime)
+    End Sub
+
+    <Fact>
+    Public Sub JsonInsertSpaceKeepsCommasInsideValues()
+        Dim lobjBack = CType(USIOfficeJSON.JSONToObjectInsertSpace("[""a,b"",""c""]", GetType(List(Of String))), List(Of String))
+        Assert.Equal({"a,b", "c"}, lobjBack.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ComboEnteredWhileNarrowedKeepsTheSelectedItem()
+        Dim lcboCombo As New TypingCombo
+        Using lfrmForm = Shown(lcboCombo)
+            lcboCombo.Load(New List(Of City) From {New City With {.Code = "AMS", .Name = "Amsterdam"},
+                New City With {.Code = "BER", .Name = "Berlin"}, New City With {.Code = "BRN", .Name = "Bern"}}, "Name", "Code")
+            lcboCombo.Type("Ber")
+            lcboCombo.SelectedIndex = 0
+            lcboCombo.EnterIt()
+            Assert.Equal("BER", lcboCombo.SelectedValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ComboTabbedOutWithUnmatchedTextStaysCleared()
+        Dim lcboCombo As New TypingCombo
+        Using lfrmForm = Shown(lcboCombo)
+            lfrmForm.Controls.Add(New TextBox)
+            lcboCombo.Load(New List(Of City) From {New City With {.Code = "AMS", .Name = "Amsterdam"},
+                New City With {.Code = "BER", .Name = "Berlin"}}, "Name")
+            lcboCombo.Focus()
+            lcboCombo.SelectedIndex = 1
+            lcboCombo.EnterIt()
+            lcboCombo.Text = "zzz"
+            lcboCombo.TabOut()
+            Assert.Equal(-1, lcboCombo.SelectedIndex)
+        End Using
     End Sub
 
 End Class
