@@ -108,6 +108,8 @@ Partial Public Class ColorComboBox
         Dim drColor As DataRow
         Dim drDefault As DataRow
         Dim lstrEmptyRowFilter As String
+        ' The empty row's code: empty text, or 0 in an integer code column (as in USIColorComboBox).
+        Dim lobjEmptyCode As Object = If(atblColor.Columns(Me.CodeColumn).DataType Is GetType(String), CObj(String.Empty), 0)
         If ablnFromCache Then
             ' Don't add rows/values to the cache tables
             ' Copy the DataTable
@@ -126,8 +128,8 @@ Partial Public Class ColorComboBox
             ' Set the PK
             ldtColor = atblColor
             ' Outside the cache path the caller's table is changed in place: key, added columns,
-            ' colour fixes, inserted rows and row filter all stay on it. With this key set, a
-            ' loaded row whose code is empty or equals NoResults makes the later InsertAt throw.
+            ' colour fixes, inserted rows and row filter all stay on it. With this key set, a loaded
+            ' row whose code is the empty row's or equals NoResults makes the later InsertAt throw.
             ldtColor.PrimaryKey = New DataColumn() {ldtColor.Columns(Me.CodeColumn)}
         End If
         With ldtColor
@@ -154,7 +156,7 @@ Partial Public Class ColorComboBox
                     drColor.Item("Description") = CStr(drColor.Item(Me.DescriptionColumn)) & " (" & CStr(drColor.Item(Me.CodeColumn)) & ")"
                 End If
             Next
-            If FirstRowEmpty AndAlso (ablnFromCache OrElse .Rows.Find(String.Empty) Is Nothing) Then
+            If FirstRowEmpty AndAlso (ablnFromCache OrElse .Rows.Find(lobjEmptyCode) Is Nothing) Then
                 drDefault = .NewRow()
                 If ablnFromCache Then
                     ' Copying the first visible row gives every column, including non-null ones, a
@@ -177,7 +179,7 @@ Partial Public Class ColorComboBox
                         Next
                     End If
                 End If
-                drDefault.Item(Me.CodeColumn) = String.Empty
+                drDefault.Item(Me.CodeColumn) = lobjEmptyCode
                 ' -1 marks the empty row's colours, unlike the non-zero values given to loaded
                 ' rows with a null or 0 colour.
                 drDefault.Item(Me.BackColorColumn) = -1
@@ -186,7 +188,7 @@ Partial Public Class ColorComboBox
                 drDefault.Item("Description") = String.Empty
                 .Rows.InsertAt(drDefault, 0)
             ElseIf FirstRowEmpty Then
-                .Rows.Find(String.Empty).Item("Description") = String.Empty
+                .Rows.Find(lobjEmptyCode).Item("Description") = String.Empty
             End If
             ' Marks the colour fixes and the empty row as unchanged. The placeholder added
             ' afterwards by AddRow stays in the Added state.

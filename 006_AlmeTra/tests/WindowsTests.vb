@@ -69,4 +69,19 @@ Public Class WindowsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ColorComboLoadsIntegerCodesUnderItsEmptyFirstRow()
+        For Each lblnFromCache As Boolean In {False, True}
+            Dim ltbl As New DataTable
+            ltbl.Columns.Add("EV130_STATUS_CODE", GetType(Integer)) : ltbl.Columns.Add("EV130_STATUS_DESC")
+            ltbl.Columns.Add("EV130_STS_COLOR", GetType(Integer)) : ltbl.Columns.Add("EV130_TXT_COLOR", GetType(Integer))
+            ltbl.Rows.Add(5, "Open", 255, 0)
+            Using lfrm As New System.Windows.Forms.Form, lcbo As New ColorComboBox
+                lfrm.Controls.Add(lcbo)
+                lcbo.LoadColorCombo(ltbl, Nothing, lblnFromCache)
+                Assert.Equal({"", "Open (5)"}, lcbo.Items.Cast(Of DataRowView).Select(Function(r) CStr(r("Description"))))
+            End Using
+        Next
+    End Sub
+
 End Class
