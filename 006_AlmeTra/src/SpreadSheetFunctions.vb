@@ -359,7 +359,7 @@ Partial Public Class SpreadSheetFunctions
                         lobjParams.Add(lobjSQLParam)
 
                     Case "@Account"
-                        lstrAccount = StdFuncs.DenullInteger(aobjDocInfo.Item("AccountCode"))
+                        lstrAccount = StdFuncs.DenullString(aobjDocInfo.Item("AccountCode"))
 
                         lobjSQLParam.strParamName = litem
                         lobjSQLParam.intParamDataType = EnumParamTypeClass.ParamTypeEnum.dbTypeText
