@@ -427,7 +427,14 @@ Partial Public Class SpreadSheetFunctions
                 lstrCellName = Mid(astrSQL, intIndex + 2, intFinish - intIndex - 1)
                 lstrSheet = StdFuncs.DenullString(arowTable("Sheet"))
 
-                lobjValue = ThisApplication.Worksheets(mobjSheetNames(lstrSheet)).Range(lstrCellName).Value
+                ' Brackets that name no cell (a quoted name such as [Description]) stay in the SQL,
+                ' and the scan goes on after them.
+                Try
+                    lobjValue = ThisApplication.Worksheets(mobjSheetNames(lstrSheet)).Range(lstrCellName).Value
+                Catch ex As Exception
+                    intStart = intFinish
+                    Continue Do
+                End Try
 
                 ' An empty cell is sent as the text "99".
                 If lobjValue Is Nothing Then lobjValue = "99"
@@ -463,11 +470,8 @@ Partial Public Class SpreadSheetFunctions
                 ElseIf TypeOf (lobjValue) Is Double Then
 
                     Dim dblValue As Double = CDbl(lobjValue)
-                    ' Convert.ToInt32 raises OverflowException outside the Int32 range. That, like
-                    ' any other failure in this loop, drops into the empty Catch and ends the
-                    ' scan. The parameters built so far are still returned, and later brackets
-                    ' stay in the SQL text.
-                    Dim intValue As Integer = Convert.ToInt32(CDec(lobjValue))
+                    ' A value outside the Int32 range is sent as an amount.
+                    Dim intValue As Integer = If(Math.Abs(dblValue) <= Integer.MaxValue, Convert.ToInt32(CDec(lobjValue)), 0)
 
                     Dim lobjSQLParamD As SQLParameterDataObject = New SQLParameterDataObject()
                     If dblValue = intValue Then
