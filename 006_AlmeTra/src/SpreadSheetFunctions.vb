@@ -638,9 +638,9 @@ Partial Public Class SpreadSheetFunctions
         Dim lobjSqlPropertyValue As EBMSSpreadsheetDataModel = New EBMSSpreadsheetDataModel()
         Dim objQueryParams As Dictionary(Of String, String) = New Dictionary(Of String, String)()
 
-        ' The cache key is the org and table number joined by "|". The multi-org flag and analysis
-        ' number are not part of it. GetTransAnalysisCodeMultiOrgTable builds the same key.
-        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber)
+        ' The cache key is the org, table number, multi-org flag and analysis number joined by "|".
+        ' GetTransAnalysisCodeMultiOrgTable adds "|Trans".
+        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString())
 
         If TableIsDefined(tblAnalysisCodeTable) = True Then
 
@@ -679,7 +679,7 @@ Partial Public Class SpreadSheetFunctions
             End If
 
             If ShouldAddTableToCache(tblAnalysisCodeTable, lobjSqlPropertyValue) Then
-                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber, tblAnalysisCodeTable)
+                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString(), tblAnalysisCodeTable)
             End If
 
 
@@ -693,8 +693,8 @@ Partial Public Class SpreadSheetFunctions
         Dim lobjSqlPropertyValue As EBMSSpreadsheetDataModel = New EBMSSpreadsheetDataModel()
         Dim objQueryParams As Dictionary(Of String, String) = New Dictionary(Of String, String)()
 
-        ' Same key format as GetAnalysisCodeMultiOrgTable.
-        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber)
+        ' The key of GetAnalysisCodeMultiOrgTable with "|Trans" added.
+        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString() + "|Trans")
 
         If TableIsDefined(tblAnalysisCodeTable) = True Then
 
@@ -729,7 +729,7 @@ Partial Public Class SpreadSheetFunctions
             End If
 
             If ShouldAddTableToCache(tblAnalysisCodeTable, lobjSqlPropertyValue) Then
-                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber, tblAnalysisCodeTable)
+                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString() + "|Trans", tblAnalysisCodeTable)
             End If
 
             Return tblAnalysisCodeTable
