@@ -430,9 +430,10 @@ Public Class USIMultiBox
 
                     ' Display text is cut so the whole string fits MaxLength. For example, with
                     ' MaxLength 20, "Widget Assembly" (15) plus " (WA-100)" (9) makes 24, so the
-                    ' display is cut by 4 to "Widget Asse (WA-100)".
+                    ' display is cut by 4 to "Widget Asse (WA-100)". A code text longer than MaxLength
+                    ' is left off, and the display alone is cut to MaxLength.
                     If lstrFullText.Length > ldcToColumn.MaxLength And ldcToColumn.MaxLength > 0 Then
-                        lstrDisplay = lstrDisplay.Substring(0, lstrDisplay.Length - (lstrFullText.Length - ldcToColumn.MaxLength))
+                        lstrDisplay = lstrDisplay.Substring(0, If(lstrAppend.Length > ldcToColumn.MaxLength, Math.Min(lstrDisplay.Length, ldcToColumn.MaxLength), lstrDisplay.Length - (lstrFullText.Length - ldcToColumn.MaxLength)))
                         If lstrAppend.Length > ldcToColumn.MaxLength Then
                             lstrFullText = lstrDisplay
                         Else
