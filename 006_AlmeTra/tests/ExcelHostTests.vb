@@ -97,6 +97,14 @@ Public Class ExcelHostTests
     End Sub
 
     <Fact>
+    Public Sub TableDefinitionTakesTheDocumentsAccountCode()
+        ' @Account is the spreadsheet's account code as text: 80000103 is filed to account A000100.
+        Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000103.xlsx", "wait 1500", "select A6", "click btnTable", "set modal txtDesc ""Account""",
+            "set modal txtSQL ""SELECT @Account AS ACC""", "press modal OK", "click btnRun", "wait 1500", "cells"))
+        Assert.Contains("    A6 = A000100", lstrOutput)
+    End Sub
+
+    <Fact>
     Public Sub SavedWindowSettingsAreReadBackOnTheNextOpen()
         ' File > Save Settings stores the window's selected tab on the server; the next open selects it again.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "select $2:$2", "click btnRow", "wait 1500",
