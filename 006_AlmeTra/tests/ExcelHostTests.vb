@@ -97,6 +97,15 @@ Public Class ExcelHostTests
     End Sub
 
     <Fact>
+    Public Sub TableDefinitionTakesTheCellsAfterAQuotedNameAndABigNumber()
+        ' A bracketed alias that names no cell stays in the SQL; [B5] beyond the Int32 range and [A5] after it still become parameters.
+        Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000104.xlsx", "wait 1500", "type A5 4000", "type B5 5000000000", "select A6", "click btnTable",
+            "set modal txtDesc ""Big""", "set modal txtSQL ""SELECT GL001_DESC AS [Description], [B5] AS Big FROM GL001 WHERE GL001_ORG_CODE = @Organization AND GL001_ACCOUNT = [A5] AND GL001_SUB_ACCOUNT = '100'""",
+            "press modal OK", "click btnRun", "wait 1500", "cells"))
+        Assert.Contains(String.Join(vbLf, "    A6 = Space rental revenue", "    B6 = 5000000000"), lstrOutput.Replace(vbCrLf, vbLf))
+    End Sub
+
+    <Fact>
     Public Sub TableDefinitionTakesTheDocumentsAccountCode()
         ' @Account is the spreadsheet's account code as text: 80000103 is filed to account A000100.
         Dim lstrOutput As String = Excel(String.Join(vbLf, "open 80000103.xlsx", "wait 1500", "select A6", "click btnTable", "set modal txtDesc ""Account""",
