@@ -85,6 +85,15 @@ Public Class RunTests
         Answering(Sub() lobjExcel.Close(False), Nothing, "No")
     End Sub
 
+    <Fact>
+    Public Sub AnalysisCodeLookupsKeepTransactionAndMultiOrgCodesApart()
+        ' The seed's analysis 1 of org 01 is N and S, with transaction analysis 1 P100; org 02 adds E.
+        Dim lobjCodes As Func(Of DataTable, String) = Function(t) String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(r) r("CODE")))
+        Assert.Equal("N,S", lobjCodes(SpreadSheetFunctions.GetAnalysisCodeMultiOrgTable("01", False, "131", 1)))
+        Assert.Equal("P100", lobjCodes(SpreadSheetFunctions.GetTransAnalysisCodeMultiOrgTable("01", False, "131", 1)))
+        Assert.Equal("E,N,S", lobjCodes(SpreadSheetFunctions.GetAnalysisCodeMultiOrgTable("01", True, "131", 1)))
+    End Sub
+
     ''' <summary>The seed's journal upload 80000106: header B1:B6 (org, period, source, entry, date, description) and lines in rows 9-10.</summary>
     Private Function Upload(astrDesc As String, adecAmount2 As Decimal, ByRef aobjLog As List(Of String)) As List(Of String)
         Dim lobjExcel As Excel.Workbook = Nothing
