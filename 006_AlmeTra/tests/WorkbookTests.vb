@@ -17,4 +17,14 @@ Public Class WorkbookTests
         Assert.True(USIWorkbook2.IsUSIWorkbook(lobjExcel))
     End Sub
 
+    <Fact>
+    Public Sub ACodeLongerThanTheDisplayColumnLeavesTheDisplayAlone()
+        Dim ltbl As New DataTable
+        ltbl.Columns.Add("DISPLAY", GetType(String)).MaxLength = 10
+        ltbl.Columns.Add("CODE", GetType(String))
+        Dim lrow As DataRow = ltbl.Rows.Add("North", "NORTHERN-REGION")
+        Call New USIMultiBox().BindControl(ltbl.DefaultView, "DISPLAY", "CODE", "", False, True, False)
+        Assert.Equal("North", lrow("DISPLAY"))
+    End Sub
+
 End Class
