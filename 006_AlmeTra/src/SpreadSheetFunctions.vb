@@ -640,7 +640,8 @@ Partial Public Class SpreadSheetFunctions
 
         ' The cache key is the org, table number, multi-org flag and analysis number joined by "|".
         ' GetTransAnalysisCodeMultiOrgTable adds "|Trans".
-        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString())
+        Dim lstrCacheKey As String = astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString()
+        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(lstrCacheKey)
 
         If TableIsDefined(tblAnalysisCodeTable) = True Then
 
@@ -679,7 +680,7 @@ Partial Public Class SpreadSheetFunctions
             End If
 
             If ShouldAddTableToCache(tblAnalysisCodeTable, lobjSqlPropertyValue) Then
-                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString(), tblAnalysisCodeTable)
+                AddIns.AddInManager.SetAddinCache(lstrCacheKey, tblAnalysisCodeTable)
             End If
 
 
@@ -694,7 +695,8 @@ Partial Public Class SpreadSheetFunctions
         Dim objQueryParams As Dictionary(Of String, String) = New Dictionary(Of String, String)()
 
         ' The key of GetAnalysisCodeMultiOrgTable with "|Trans" added.
-        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString() + "|Trans")
+        Dim lstrCacheKey As String = astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString() + "|Trans"
+        Dim tblAnalysisCodeTable As DataTable = AddIns.AddInManager.GetAddinCache(Of DataTable)(lstrCacheKey)
 
         If TableIsDefined(tblAnalysisCodeTable) = True Then
 
@@ -729,7 +731,7 @@ Partial Public Class SpreadSheetFunctions
             End If
 
             If ShouldAddTableToCache(tblAnalysisCodeTable, lobjSqlPropertyValue) Then
-                AddIns.AddInManager.SetAddinCache(astrOrgCode + "|" + astrTableNumber + "|" + ablnMultiOrg.ToString() + "|" + aintAnalysisNumber.ToString() + "|Trans", tblAnalysisCodeTable)
+                AddIns.AddInManager.SetAddinCache(lstrCacheKey, tblAnalysisCodeTable)
             End If
 
             Return tblAnalysisCodeTable
